@@ -1,0 +1,62 @@
+Partial Class frmTrend
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents btnLp0 As System.Windows.Forms.Button
+    Friend WithEvents txtPV0 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP0 As System.Windows.Forms.TextBox
+    Friend WithEvents txtOU0 As System.Windows.Forms.TextBox
+    Friend WithEvents txtOU1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV1 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp1 As System.Windows.Forms.Button
+    Friend WithEvents txtOU3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV3 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp3 As System.Windows.Forms.Button
+    Friend WithEvents txtOU2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV2 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp2 As System.Windows.Forms.Button
+    Friend WithEvents txtOU7 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP7 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV7 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp7 As System.Windows.Forms.Button
+    Friend WithEvents txtOU6 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP6 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV6 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp6 As System.Windows.Forms.Button
+    Friend WithEvents txtOU5 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP5 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV5 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp5 As System.Windows.Forms.Button
+    Friend WithEvents txtOU4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtSP4 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPV4 As System.Windows.Forms.TextBox
+    Friend WithEvents btnLp4 As System.Windows.Forms.Button
+    Friend WithEvents picGraph As System.Windows.Forms.PictureBox
+    Friend WithEvents HScrollBar1 As System.Windows.Forms.HScrollBar
+    Friend WithEvents lblTm0 As System.Windows.Forms.Label
+    Friend WithEvents lblTm1 As System.Windows.Forms.Label
+    Friend WithEvents lblTm2 As System.Windows.Forms.Label
+    Friend WithEvents lblTm3 As System.Windows.Forms.Label
+    Friend WithEvents lblTm4 As System.Windows.Forms.Label
+    Friend WithEvents btnSingle As System.Windows.Forms.Button
+    Friend WithEvents btnSummary As System.Windows.Forms.Button
+    Friend WithEvents lblSpan As System.Windows.Forms.Label
+    Friend WithEvents btnZoom As System.Windows.Forms.Button
+    Friend WithEvents cmbSpan As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbTmMode As System.Windows.Forms.ComboBox
+    Friend WithEvents btnZmOut As System.Windows.Forms.Button
+    Friend WithEvents btnRead As System.Windows.Forms.Button
+    Friend WithEvents picLine1 As System.Windows.Forms.PictureBox
+    Friend WithEvents picLine2 As System.Windows.Forms.PictureBox
+    Friend WithEvents picLine3 As System.Windows.Forms.PictureBox
+    Friend WithEvents picLine4 As System.Windows.Forms.PictureBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents lblEFT As System.Windows.Forms.Label
+
+End Class

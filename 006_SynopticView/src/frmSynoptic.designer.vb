@@ -1,0 +1,51 @@
+Partial Class frmSynoptic
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnLabel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnVessel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnPump As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnFilter As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnFlowCtrl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnAddBtl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnLpStat As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnPicture As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnLine As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmbColor As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbStyle As System.Windows.Forms.ComboBox
+    Friend WithEvents mnuLinePopup As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ColorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLineBlack As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLineRed As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLineGreen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLineBlue As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WidthToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWidth1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWidth2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWidth3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWidth4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StyleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuStyleNone As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuStyleArrow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuStyleDot As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLineDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuLineMagenta As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCtrlPopup As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuProperties As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDeleteCtrl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LineCopyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LineCutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnPaste As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents mnuToFront As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToBack As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmProgram
+    Inherits System.Windows.Forms.Form
+
+End Class
