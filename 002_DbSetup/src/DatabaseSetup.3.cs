@@ -5,8 +5,6 @@ using System.Timers;
 using System.Data;
 using System.Data.SqlClient;
 
-using Microsoft.SqlServer.Management.Common;
-using Microsoft.SqlServer.Management.Smo;
 
 using NbsEventLogger;
 
@@ -986,7 +984,7 @@ namespace DbSetup
             {
                 // The full exception text, including the database and table names, is written to
                 // the log file before the error is classified.
-                eventLogger.LogEvent(NBSEventLogger.LogType.ERROR, NBSEventLogger.LogTargets.FILE, " " + sTrace.GetFrame(1).GetMethod() + " Databasesetup.AddDb  Database Name is " + databaseName + ", Table name is " + table + " -  " + ex.ToString());
+                eventLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, " " + sTrace.GetFrame(1).GetMethod() + " Databasesetup.AddDb  Database Name is " + databaseName + ", Table name is " + table + " -  " + ex.ToString());
                 // The SQL Server error number is mapped to a SqlExceptionType by
                 // getExceptiondetails.
                 sqlInformation.SqlError = getExceptiondetails(ex.Number);
@@ -1006,7 +1004,7 @@ namespace DbSetup
             {
                 // Failures that are not SQL errors land here, such as a list element of the wrong
                 // type or a null arrayList. They are reported as Others.
-                eventLogger.LogEvent(NBSEventLogger.LogType.ERROR, NBSEventLogger.LogTargets.FILE, " " + sTrace.GetFrame(1).GetMethod() + " Databasesetup.AddDb  Database Name is " + databaseName + ", Table name is " + table + " -  " + ex.ToString());
+                eventLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, " " + sTrace.GetFrame(1).GetMethod() + " Databasesetup.AddDb  Database Name is " + databaseName + ", Table name is " + table + " -  " + ex.ToString());
                 sqlInformation.SqlError = SqlInformation.SqlExceptionType.Others;
                 sqlInformation.ExceptionMessage = ex.Message;
 

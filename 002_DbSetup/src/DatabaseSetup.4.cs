@@ -5,9 +5,6 @@ using System.Collections;
 using System.Diagnostics;
 using System.Net.Mail;
 using System.Windows.Forms;
-using Microsoft.SqlServer.Management.Smo;
-using Microsoft.SqlServer.Management.Common;
-using Microsoft.SqlServer.Management.Sdk;
 using QuavovexEventLogger;
 
 

@@ -3,7 +3,6 @@ using System.Diagnostics;
 using System.Data.SqlClient;
 using System.Data;
 using System.Windows.Forms;
-using Microsoft.SqlServer.Management.Smo;
 using QuavovexEventLogger;
 
 

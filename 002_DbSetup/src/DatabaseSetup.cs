@@ -695,15 +695,6 @@ namespace DbSetup
             }
         }
 
-        /// <summary>
-        /// Converts a value into text for a quoted SQL literal by doubling single quotes. For
-        /// example, O'Brien becomes O''Brien. Null becomes the empty string, so the column receives
-        /// '' and not NULL.
-        /// </summary>
-        private static string SqlText(object value)
-        {
-            return value == null ? string.Empty : value.ToString().Replace("'", "''");
-        }
         #endregion       
       } 
         #endregion

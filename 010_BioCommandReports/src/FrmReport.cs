@@ -84,7 +84,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReport.Form1_Load -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReport.Form1_Load -  " + ex.ToString());
             }
         }
 
@@ -297,7 +297,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReport.DFGeneralSetDataSource -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReport.DFGeneralSetDataSource -  " + ex.ToString());
             }
         }
 
@@ -316,7 +316,7 @@ namespace BioCommandReports
             }
             catch(Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReport.ButtonDisplayTrend_Click -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReport.ButtonDisplayTrend_Click -  " + ex.ToString());
             }
 
         }
@@ -344,7 +344,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayAll_Click -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayAll_Click -  " + ex.ToString());
 	        }     
         }
 
@@ -386,7 +386,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayLoopParameters_Click -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayLoopParameters_Click -  " + ex.ToString());
 	        }     
         }
         
@@ -427,7 +427,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayAll_Click -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayAll_Click -  " + ex.ToString());
             }     
         }
 
@@ -450,7 +450,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayAll_Click -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayAll_Click -  " + ex.ToString());
 	        }       
         }
 
@@ -472,7 +472,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.DisplayUserDefinedEventLog -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.DisplayUserDefinedEventLog -  " + ex.ToString());
 	        }  
         }
 
@@ -493,7 +493,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayReports_Click -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ButtonDisplayReports_Click -  " + ex.ToString());
             }
         }
         
@@ -584,7 +584,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ReportPreparation -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ReportPreparation -  " + ex.ToString());
             }
         }
 
@@ -635,7 +635,7 @@ namespace BioCommandReports
             }
             catch (Exception ex)
             {
-                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ERROR, QUAVOVEXEventLogger.LogTargets.BOTH, "CrystalReportViewer1_ReportRefresh -  " + ex.ToString());
+                errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "CrystalReportViewer1_ReportRefresh -  " + ex.ToString());
             }
         }       
     }
