@@ -10,6 +10,12 @@ if [ -z "${DISPLAY:-}" ]; then
   sleep 1
 fi
 dotnet build BioCommand.sln -v q -nologo
+# SQL Server stand-in (stubs/SqlServer): tests get a fresh data folder, programs keep theirs.
+if ! (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null; then
+  data=""; [ "${1:-test}" = test ] && data=$(mktemp -d)
+  SQLSTANDIN_DATA=$data dotnet stubs/SqlServer/bin/SqlServer.dll > /tmp/sqlserver-standin.log 2>&1 &
+  for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
+fi
 case "${1:-test}" in
   test) dotnet test BioCommand.sln --no-build -nologo ;;
   *) exec mono "bin/$1.exe" ;;

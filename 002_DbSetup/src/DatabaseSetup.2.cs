@@ -161,15 +161,14 @@ namespace DbSetup
                         Alarm alarmData = obj as Alarm;
                         if (databaseName == recipeDatabase)
                         {
-                            // The placeholders appear in the order LoLo, Lo, Hi, HiHi. The
-                            // parameters below are added in the order LoLo, Lo, HiHi, Hi. The null
-                            // checks follow the order they were added in, not the column order.
-                            sqlcmd = "INSERT INTO " + table + " VALUES ( @p0 , @p1 , @LoLoLim , @LoLim ,@HiLim , @HiHiLim , @p2 , @p3 , @p4 , @p5 , @p6 , @p7,@p8) ";
+                            // The placeholders follow the column order LoLo, Lo, HiHi, Hi. The null
+                            // checks follow the order the parameters are added in.
+                            sqlcmd = "INSERT INTO " + table + " VALUES ( @p0 , @p1 , @LoLoLim , @LoLim ,@HiHiLim , @HiLim , @p2 , @p3 , @p4 , @p5 , @p6 , @p7,@p8) ";
                             textValues = new object[] { alarmData.LoopID, alarmData.Type, alarmData.LoShutDownList, alarmData.HiShutDownList, alarmData.Priority, alarmData.Enable.ToString(), alarmData.Audible.ToString(), alarmData.UserName, alarmData.RecipeID };
                         }
                         else
                         {
-                            sqlcmd = "INSERT INTO " + table + " VALUES ( @p0 , @p1 , @LoLoLim , @LoLim ,@HiLim , @HiHiLim , @p2 , @p3 , @p4 , @p5 , @p6 , @p7) ";
+                            sqlcmd = "INSERT INTO " + table + " VALUES ( @p0 , @p1 , @LoLoLim , @LoLim ,@HiHiLim , @HiLim , @p2 , @p3 , @p4 , @p5 , @p6 , @p7) ";
                             textValues = new object[] { alarmData.LoopID, alarmData.Type, alarmData.LoShutDownList, alarmData.HiShutDownList, alarmData.Priority, alarmData.Enable.ToString(), alarmData.Audible.ToString(), alarmData.UserName };
                         }
                         command.CommandText = sqlcmd;

@@ -559,7 +559,7 @@ namespace DbSetup
 
                             strSQL = "INSERT INTO " + table + " VALUES ( '" + SqlText(b.BatchName) + "' , '" + SqlText(b.Description) + "' , '" +
                                             SqlText(b.RecipeID) + "', @DataLogInterval" + ParameterCole + " ,'" + SqlText(b.Owner) + "' , '" + SqlText(b.DateTime) + "' , '" +
-                                            "' , '" + b.DisplayDecimalHours.ToString() + "' , '" + SqlText(b.FolderID) + "') " ;
+                                            b.DisplayDecimalHours.ToString() + "' , '" + SqlText(b.FolderID) + "') " ;
 
 
                             SQLAddCommand.CommandText = strSQL;
@@ -966,16 +966,15 @@ namespace DbSetup
                 //**************************************************************************************************************************************//
 
                     default:
-                        // Any table name without a case reaches here without touching the
+                        // Any table name without a case returns here without touching the
                         // database.
                         sqlInformation.SqlError = SqlInformation.SqlExceptionType.TableNotFound;
-                        break;
+                        return sqlInformation;
                 }//end switch
 
                 // This is the normal path. The connection is closed here, and finally checks it
                 // again.
                 OpenConnection.Close();
-                // This is assigned after the switch and overwrites whatever the switch set.
                 sqlInformation.SqlError = SqlInformation.SqlExceptionType.Success;
                 return sqlInformation;
 

@@ -457,13 +457,12 @@ namespace DbSetup
 
                         foreach (DataRow row in dt.Rows)
                         {
-                            // Matches on BatchID and changes name and running state in the
-                            // in-memory row.
+                            // Matches on BatchID and writes the name and running state.
                             if ((decimal)row[0] == batchViewMapping.BatchID)
                             {
                                 row[1] = batchViewMapping.BatchName;
                                 row[2] = batchViewMapping.Running;
-                                sqlInformation.NumberofRowsEffected = sqlInformation.NumberofRowsEffected;
+                                sqlInformation.NumberofRowsEffected = sqlInformation.NumberofRowsEffected + adapter.Update(dt);
                             }
                         }
                         break;
@@ -599,14 +598,12 @@ namespace DbSetup
                         EFT eft = obj as EFT;
                         foreach (DataRow row in dt.Rows)
                         {
-                            // EFT rows match on EFTID in column 0, and the same value is also
-                            // written to column 1.
+                            // EFT rows match on EFTID in column 0.
                             if ((decimal)row[0] == eft.EFTID)
                             {
-                                row[1] = eft.EFTID;
-                                row[2] = eft.StartTime;
-                                row[3] = eft.EndTime;
-                                row[4] = eft.Assumed;
+                                row[1] = eft.StartTime;
+                                row[2] = eft.EndTime;
+                                row[3] = eft.Assumed;
                                 sqlInformation.NumberofRowsEffected = sqlInformation.NumberofRowsEffected + adapter.Update(dt);
 
                             }
@@ -689,13 +686,13 @@ namespace DbSetup
                     // A table name not listed here changes no rows.
                     default:
                         sqlInformation.SqlError = SqlInformation.SqlExceptionType.TableNotFound;
-                        break;
+                        return sqlInformation;
                     #endregion
                 }
                 // The connection may already be closed, because Fill and Update close what they
                 // opened. Closing a closed connection does nothing.
                 connection.Close();
-                // This runs after the switch for every table name, so it sets the final status of
+                // This runs after the switch for every listed table, so it sets the final status of
                 // the call.
                 sqlInformation.SqlError = SqlInformation.SqlExceptionType.Success;
                 return sqlInformation;

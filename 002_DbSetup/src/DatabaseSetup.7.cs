@@ -17,6 +17,7 @@ namespace DbSetup
                 case 2601: return SqlInformation.SqlExceptionType.UniqueConstriantViolation;
                 case 2627: return SqlInformation.SqlExceptionType.PrimaryKeyViolation;
                 case 1801: return SqlInformation.SqlExceptionType.DatabaseAlreadyExists;
+                case 2714: return SqlInformation.SqlExceptionType.TableAlreadyExist;
                 case 911: return SqlInformation.SqlExceptionType.CouldNotFindDB;
                 case 4060: return SqlInformation.SqlExceptionType.CouldNotOpenDB;
                 default: return SqlInformation.SqlExceptionType.Others;

@@ -22,7 +22,11 @@ namespace DbSetup
             CouldNotFindDB=8,
             CouldNotOpenDB=9,
             Others=10,
-            DeletedDatabase=11
+            DeletedDatabase=11,
+            TableAlreadyExist=12,
+            NoError=Success,
+            Successful=Success,
+            Alarm=UniqueConstriantViolation
         }
 
         public SqlExceptionType SqlError { get; set; }
