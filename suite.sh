@@ -16,6 +16,10 @@ if ! (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null; then
   SQLSTANDIN_DATA=$data dotnet stubs/SqlServer/bin/SqlServer.dll > /tmp/sqlserver-standin.log 2>&1 &
   for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
 fi
+# Bioreactor controller stand-in (stubs/Controller) on the port that TCPModbusOPC.xml names.
+if [ "${1:-test}" != test ] && ! (echo > /dev/tcp/127.0.0.1/502) 2>/dev/null; then
+  mono bin/Controller.exe 502 > /tmp/controller-standin.log 2>&1 &
+fi
 case "${1:-test}" in
   test) dotnet test BioCommand.sln --no-build -nologo ;;
   *) exec mono "bin/$1.exe" ;;

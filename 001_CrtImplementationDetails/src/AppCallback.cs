@@ -31,4 +31,10 @@ public class AppCallback
         pszSZReason = (char*)pSZReason;
             Module1.ShutdownServer(pszSZReason, true);
     }
+
+    // the instance the server runs as: its ProgID
+    public string mGetServerInstanceInfo()
+    {
+        return Module1.ProgID;
+    }
 }
