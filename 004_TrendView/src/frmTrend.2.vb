@@ -749,10 +749,11 @@ Partial Public Class frmTrend
         Do
             miAxisMode = miAxisMode + 1
             If miAxisMode >= 8 Then miAxisMode = 0
-            ' The first named loop found becomes the single axis, and the form repaints to draw
-            ' it. The search wraps around at most once.
+            ' The first named loop found becomes the single axis, is saved, and the form repaints
+            ' to draw it. The search wraps around at most once.
             If msLpNames(miAxisMode) = "" Then
             Else
+                SaveGraphSettingsToDB()
                 Refresh()
                 Exit Sub
             End If

@@ -48,9 +48,9 @@ Partial Public Class frmTrend
 
             Next j
 
-            ' Modes below 7 are single-loop views and jump to the first summary view that has
+            ' Modes below 8 are single-loop views and jump to the first summary view that has
             ' loops: 8 (PID, loops 0-3), 9 (CV, loops 4-7) or 10 (all).
-            If Me.miAxisMode < 7 Then   'Any loop graphs
+            If Me.miAxisMode < 8 Then   'Any loop graphs
                 If bPID Then
                     Me.miAxisMode = 8
                 ElseIf bCV Then
@@ -59,7 +59,7 @@ Partial Public Class frmTrend
                     Me.miAxisMode = 10
                 End If
             Else
-                ' From 7 upward the modes step on, skipping 9 when no CV loop is named. Past
+                ' From 8 upward the modes step on, skipping 9 when no CV loop is named. Past
                 ' 10 they wrap to the first available summary mode.
                 Me.miAxisMode = Me.miAxisMode + 1
                 If Me.miAxisMode = 9 And bCV = False Then Me.miAxisMode = 10

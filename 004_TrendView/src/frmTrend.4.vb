@@ -74,8 +74,11 @@ Partial Public Class frmTrend
             'read the data from the database
             moDB.GetDb(sSQL, trendtable1, msDBName)
 
-            ' With no rows, dtTrend is left as the caller passed it.
-            If trendtable1.Rows.Count <= 0 Then Exit Sub
+            ' With no rows, dtTrend is emptied, so nothing of an earlier window is plotted.
+            If trendtable1.Rows.Count <= 0 Then
+                dtTrend = New DataTable
+                Exit Sub
+            End If
 
             'Distinct returns a new datatable, filtered by the timestamp. 
             trendTable2 = SelectDistinct("TimeStamp", trendtable1)
@@ -122,9 +125,9 @@ Partial Public Class frmTrend
                             If trendTable2.Rows.Count > 0 Then
                                 Dim datalogEnumerator = trendtable1.AsEnumerable
                                 Dim distinctEnumerator = trendTable2.AsEnumerable
-                                ' Only DataLog rows whose Datetime exactly equals a kept timestamp
-                                ' survive. Rows merged into a bucket by SelectDistinct are dropped
-                                ' here.
+                                ' SelectDistinct has moved every DataLog row onto its bucket's
+                                ' timestamp, so each loop's rows join their bucket. Of several rows
+                                ' in one bucket, the last merged wins.
                                 Dim innerResult = (From record In datalogEnumerator
                                                   Join distinctRecord In distinctEnumerator
                                                   On record("Datetime") Equals distinctRecord("Datetime")
@@ -206,13 +209,16 @@ Partial Public Class frmTrend
         For i As Integer = 0 To SourceTable.Rows.Count - 1
             row = SourceTable.Rows(i)
             ' A row starts a new timestamp only when it is more than tminutes seconds after the
-            ' last one kept. Rows are taken in the order the query returns them. The 2000 start
-            ' date makes the first row after it always kept.
+            ' last one kept; any other row is moved onto the last kept timestamp. Rows are taken
+            ' in the order the query returns them. The 2000 start date makes the first row after
+            ' it always kept.
             If DateDiff(DateInterval.Second, tempDateTime, row("Datetime")) > tminutes Then
                 tempDateTime = row("Datetime")
                 myNewRow = dt.NewRow()
                 myNewRow("Datetime") = tempDateTime
                 dt.Rows.Add(myNewRow)
+            Else
+                row("Datetime") = tempDateTime
             End If
         Next
         SelectDistinct = dt

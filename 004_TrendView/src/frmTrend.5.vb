@@ -172,7 +172,7 @@ Partial Public Class frmTrend
             btnSummary.Text = ResMgr.GetString("strSummary")
             btnEvent.Text = ResMgr.GetString("strEvent")
             btnZoom.Text = ResMgr.GetString("strZoom")
-            btnZmOut.Text = ResMgr.GetString("strZoomOut")
+            btnZmOut.Text = ResMgr.GetString("strZmOut")
             btnRead.Text = ResMgr.GetString("strRead")
 
         Catch excep As Exception

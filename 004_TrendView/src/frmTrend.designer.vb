@@ -749,7 +749,7 @@ Partial Class frmTrend
         Me.lblEvDesc.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblEvDesc.Location = New System.Drawing.Point(582, 147)
         Me.lblEvDesc.MaximumSize = New System.Drawing.Size(200, 2)
-        Me.lblEvDesc.MinimumSize = New System.Drawing.Size(2, 30)
+        Me.lblEvDesc.MinimumSize = New System.Drawing.Size(0, 30)
         Me.lblEvDesc.Name = "lblEvDesc"
         Me.lblEvDesc.Size = New System.Drawing.Size(2, 30)
         Me.lblEvDesc.TabIndex = 65

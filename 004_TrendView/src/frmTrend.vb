@@ -148,7 +148,7 @@ Partial Public Class frmTrend
         ' This tests the DBType argument because msDBType has already been rewritten to "Batch"
         ' and would not match. For any other type mbReadCfg keeps its False default.
         If DBType = "Report" Then
-            mbReadCfg = True     'Turn off reading this module's configuration
+            mbReadCfg = True     'Turn on reading this module's configuration
         End If
         Call LocalizeForm()
         Call FillControlArrays()
@@ -259,6 +259,14 @@ Partial Public Class frmTrend
         If moErrLog IsNot Nothing Then
             moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.INFO, NbsEventLogger.NBSEventLogger.LogTargets.ALL, "frmTrend Created")
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A new view (as constructor 5) with the global variables (as constructor 7).
+    ''' </summary>
+    Public Sub New(ByVal DBName As String, ByVal DBType As String, ByVal TrendID As Integer, ByVal CurrStat As DataTable, ByVal ErrLog As NbsEventLogger.NBSEventLogger, ByVal DefName As String, ByVal GVar As GlobalVariables.GlobalVar)
+        Me.New(DBName, DBType, TrendID, CurrStat, ErrLog, DefName)
+        moGV = GVar
     End Sub
 
     ''' <summary>
