@@ -21,6 +21,6 @@ if [ "${1:-test}" != test ] && ! (echo > /dev/tcp/127.0.0.1/502) 2>/dev/null; th
   mono bin/Controller.exe 502 > /tmp/controller-standin.log 2>&1 &
 fi
 case "${1:-test}" in
-  test) dotnet test BioCommand.sln --no-build -nologo ;;
+  test) dotnet test BioCommand.sln --no-build -nologo -m:1 ;;
   *) exec mono "bin/$1.exe" ;;
 esac
