@@ -1227,7 +1227,7 @@ Public Class frmMain
                     QUAVOVEXCfg.Devices(idx).LpMax = 32
 
                 ElseIf QUAVOVEXCfg.Devices(idx).Protocol = "TCPMOD" Then
-                    AFS = New TCPModbus.clsTCPModbusSkt(QUAVOVEXCfg.Devices(idx).Name, QUAVOVEXCfg.Devices(idx).ID, QUAVOVEXCfg.Devices(idx).Port)
+                    AFS = New TCPModbus.clsTCPModbusSkt(QUAVOVEXCfg.Devices(idx).Name, QUAVOVEXCfg.Devices(idx).ID, QUAVOVEXCfg.Devices(idx).Port, If(QUAVOVEXCfg.Devices(idx).Option1 = "", TCPModbus.TCPModbusSrv.DefaultPort, CInt(QUAVOVEXCfg.Devices(idx).Option1)))
                     ' Scaleup and Connected are read after this two-second wait. With the second
                     ' wait below, each TCP device holds the UI thread for at least four seconds.
                     System.Threading.Thread.Sleep(2000)
@@ -1253,15 +1253,16 @@ Public Class frmMain
 
                     TCPSkt = AFS
 
-                    For x = 0 To QUAVOVEXCfg.Devices(idx).LpMax
-                        QUAVOVEXCfg.Devices(idx).Item(x) = "none"
-                    Next
-
+                    ' An offline controller keeps the loops it has, so that Save does not drop them.
                     If TCPSkt.Connected = False Then
                         QUAVOVEXCfg.Devices(idx).Status = "InActive"
                     Else
                         QUAVOVEXCfg.Devices(idx).Status = "Active"
                         QUAVOVEXCfg.Devices(idx).Option1 = TCPSkt.TCPPort
+
+                        For x = 0 To QUAVOVEXCfg.Devices(idx).LpMax
+                            QUAVOVEXCfg.Devices(idx).Item(x) = "none"
+                        Next
 
                         For Each lp As String In TCPSkt.Controller.Loops.Keys
                             Dim nLp As TCPModbus.clsQUAVOVEXLoop
@@ -1507,9 +1508,9 @@ Public Class frmMain
                 If ans = MsgBoxResult.Yes Then
                     'write the file configuration
                     WriteXMLFile(QUAVOVEXCfg.AFSCFGFILE, "AFS")
-                    ' Only the AFS and MOD files are written on this path; cmdSave also writes the
-                    ' MODBUSAB and TCP files.
                     WriteXMLFile(QUAVOVEXCfg.MODCFGFILE, "MOD")
+                    WriteXMLFile(QUAVOVEXCfg.BIOFLOPROABFILE, "MODBUSAB")
+                    WriteXMLFile(QUAVOVEXCfg.TCPMODFILE, "TCPMOD")
                     Me.cmdClose.Enabled = False
                     Me.Text += "  -- Closing"
                     End
@@ -1532,7 +1533,7 @@ Public Class frmMain
     End Function
 
     Private Sub cmdRmvAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRmvAll.Click
-        Dim ans As System.MsgBoxResult
+        Dim ans As MsgBoxResult
         Dim idx As Int16
 
         ans = MsgBox("Are you sure you want to remove all controllers from the server configuration?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "Remove All Controllers")

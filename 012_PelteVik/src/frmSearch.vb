@@ -328,7 +328,6 @@ Public Class frmSearch
                 ' Returns to the idle state; the next click ("Back") falls into the final Else
                 ' branch.
                 bAbort = True
-                mybold.Dispose()
             End If
 
         ElseIf btnSearch.Text = "Cancel" And TabControl.SelectedIndex = TEDIT Then
@@ -530,6 +529,8 @@ Public Class frmSearch
                     ' Only this line and the edit OK path clear mCancel.
                     mCancel = False
                     'hide form (do NOT close!!!)
+                    ' With a result set, ending the dialog by Hide also re-enables the main window under Mono.
+                    Me.DialogResult = DialogResult.OK
                     Me.Hide()
 
                 Else
@@ -555,7 +556,6 @@ Public Class frmSearch
             btnClose.Text = "Close"
             btnClose.Enabled = True
             TabControl.SelectedIndex = TSTATUS
-            ctrlfont.Dispose()
         End If
     End Sub
 

@@ -38,12 +38,13 @@ namespace TCPModbus
             Start();
         }
 
-        public clsTCPModbusSkt(string Name, int ID, string HostName)
+        public clsTCPModbusSkt(string Name, int ID, string HostName, int Port = TCPModbusSrv.DefaultPort)
         {
             Controller = new clsTCPController();
             Controller.ControllerName = Name;
             Controller.ControllerID = ID;
             Controller.HostName = HostName;
+            Controller.TCPPort = Port;
             mDiscover = true;
             Start();
         }
