@@ -1981,8 +1981,9 @@ Public Class ProgControl
                 msElement = "Mode" Or msElement = "Direction" Then
         Else
             ' After a list pick, miIndexA keeps the picked index. ShowControls then shows the
-            ' spinner only for loop entries, at index 2 or more.
-            If cmbChg Then
+            ' spinner only for loop entries, at index 2 or more. Mono raises TextChanged for a pick
+            ' before DropDownClosed, while the list is still dropped down.
+            If cmbChg Or cmbA.DroppedDown Then
                 'If this is before cmbA.Text is changed it writes to the display
                 ShowControls(0)
                 cmbChg = False
@@ -2015,6 +2016,13 @@ Public Class ProgControl
         End If
     End Sub
     ''' <summary>
+    ''' Mono raises no TextChanged when an item of a DropDownList combo is picked, so the pick of a
+    ''' setpoint-style loop marks the element dirty here.
+    ''' </summary>
+    Private Sub cmbA_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbA.SelectedIndexChanged
+        If cmbA.DropDownStyle = ComboBoxStyle.DropDownList Then mbDirty = True
+    End Sub
+    ''' <summary>
     ''' Rejects any string containing a comma before using IsNumeric, which would accept a grouped
     ''' value such as "1,000". For example, "1,000" gives False and "12.5" gives True.
     ''' </summary>
@@ -2039,7 +2047,7 @@ Public Class ProgControl
         miIndexC = cmbC.SelectedIndex
         ' When the flag is set it is cleared after one use, so only the text change that follows a
         ' pick skips validation.
-        If cmbChg Or cmbC.Text = "" Then
+        If cmbChg Or cmbC.DroppedDown Or cmbC.Text = "" Then
             'If this is before cmbC.Text is changed it writes to the display
             ShowControls(1)
             cmbChg = False

@@ -558,8 +558,8 @@ Public Class clsLink
     ''' <summary>
     ''' A released sizer is reported as DragSizerEnd, again with this link as sender.
     ''' </summary>
-    Private Sub moSizer_ReleaseSizer(ByVal Index As Integer, ByVal X As Single, ByVal Y As Single) Handles moSizer.ReleaseSizer
-        RaiseEvent DragSizerEnd(Me, Index, X, Y)
+    Private Sub moSizer_ReleaseSizer(ByVal Index As Integer) Handles moSizer.ReleaseSizer
+        RaiseEvent DragSizerEnd(Me, Index, 0, 0)
     End Sub
 
 #End Region

@@ -44,6 +44,7 @@ Public Class clsSizerControl
 
 #Region "Decalrations"
 	Private mSelIndex As Integer
+	Private mbNoMove As Boolean
 
     Private ReadOnly HostForm As Form
     Private oCtrl As Control
@@ -102,6 +103,7 @@ Public Class clsSizerControl
 		Dim I, t, l, w, h As Integer
 
 		oCtrl = Ctrl
+		mbNoMove = False
 		l = Ctrl.Left
 		t = Ctrl.Top
 		w = Ctrl.Width
@@ -135,6 +137,7 @@ Public Class clsSizerControl
 
 		' In line mode, only boxes 0 and 7 are used, each centred on its point. Target is not
 		' changed here.
+		mbNoMove = False
 		Me(0).Left = P1.X - 2
 		Me(0).Top = P1.Y - 2
 		Me(7).Left = P2.X - 2
@@ -143,6 +146,29 @@ Public Class clsSizerControl
 		Me(0).Visible = True
 		Me(7).Visible = True
 
+	End Sub
+
+	' Marks the control as selected: the eight boxes are shown but cannot be dragged.
+	Public Sub ShowSizersNoMove(ByVal Ctrl As Control)
+		ShowSizers(Ctrl)
+		mbNoMove = True
+	End Sub
+
+	' Line mode with one free end: only box 0 (start) or box 7 (end) is shown.
+	Public Sub ShowStartSizer(ByVal P1 As Point)
+		mbNoMove = False
+		Me(0).Left = P1.X - 2
+		Me(0).Top = P1.Y - 2
+		Me(0).Visible = True
+		Me(7).Visible = False
+	End Sub
+
+	Public Sub ShowEndSizer(ByVal P2 As Point)
+		mbNoMove = False
+		Me(7).Left = P2.X - 2
+		Me(7).Top = P2.Y - 2
+		Me(7).Visible = True
+		Me(0).Visible = False
 	End Sub
 
 	Public Sub HideSizers()
@@ -195,6 +221,7 @@ Public Class clsSizerControl
 		Dim Index, lCounter As Int32
 
 		Index = CType(CType(sender, System.Windows.Forms.PictureBox).Tag, Int32)
+		If mbNoMove Then Exit Sub
 		' All boxes turn SlateBlue while a drag is in progress.
 		mSelIndex = Index
 		For lCounter = 0 To 7

@@ -75,7 +75,7 @@ Partial Public Class frmProgram
 						Exit For
 					End If
 				Next j
-				If udtProgInfo Is Nothing Then
+				If ctrl.RecordID = 0 Then
 					MsgBox("Add new program record failed")
 					Exit Sub
 				End If
@@ -161,7 +161,7 @@ Partial Public Class frmProgram
 						Exit For
 					End If
 				Next j
-				If udtProgInfo Is Nothing Then
+				If link.RecordID = 0 Then
 					MsgBox("Add new synoptic line record failed")
 					Exit Sub
 				End If

@@ -17,13 +17,6 @@ Partial Public Class frmProgram
     Public Delegate Sub RequestUnlockEventHandler(ByVal Sender As Object, ByVal e As ChildFormEventArgs)
 
 
-    ''' <summary>
-    ''' Items in both collections carry a Selected flag, and that flag decides what copy, cut and
-    ''' the post-paste link connection act on.
-    ''' </summary>
-    Private Property colLinks As clsLinkCollection
-    Private Property colProgCtrl As clsPBlkCollection
-
 #End Region
 
 #Region "Menu Item Handlers ********************************************************************************************************************************************"
@@ -570,7 +563,7 @@ Partial Public Class frmProgram
     Private Sub btnLock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLock.Click
         Dim NotifyEventArg As ChildFormEventArgs
 
-        NotifyEventArg = New ChildFormEventArgs("ProgramView Locked")
+        NotifyEventArg = New ChildFormEventArgs("ProgramView Lock")
         NotifyEventArg.BatchName = msDBName
         RaiseEvent RequestUnlock(Me, NotifyEventArg)
         LockToolbar()
