@@ -519,6 +519,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
             // Both grids share one BindingSource; rebinding it moves the navigator to whichever
             // grid is shown.
             BindingSource1.DataSource = dtPV;
+            dgvDisplayPV.DataSource = null; // Mono's grid keeps its old columns when only the BindingSource gets a new table
             dgvDisplayPV.DataSource = BindingSource1;
             BindingNavigator1.BindingSource = BindingSource1;
             // Column 0 is the DateTime key, newest first.

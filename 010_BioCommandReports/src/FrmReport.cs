@@ -10,7 +10,6 @@ using DbSetup;
 using QuavovexEventLogger;
 using DataLog;
 using CrystalDecisions.CrystalReports.Engine;
-using CrystalDecisions.Shared;
 using TrendView;
 using System.Threading;
 using System.Globalization;
@@ -104,11 +103,11 @@ namespace BioCommandReports
                 dataLog.DisplayPV(batch.BatchName, ref _DataLogPV);
                 // The replacement time column's type follows the time format. Other formats add no
                 // column, and then the row loop below throws.
-                if (dataLog.timeFrmt == DataLogFrm.TimeFormat.EFT)
+                if (dataLog.timeFrmt == DataLogFrm.TimeFormat.CalendarTime)
                     _DataLogPV.Columns.Add("DateTimeNew", System.Type.GetType("System.DateTime"));
-                else if (dataLog.timeFrmt == DataLogFrm.TimeFormat.Standard)
+                else if (dataLog.timeFrmt == DataLogFrm.TimeFormat.HHMMSS)
                     _DataLogPV.Columns.Add("DateTimeNew", System.Type.GetType("System.String"));
-                else if (dataLog.timeFrmt == DataLogFrm.TimeFormat.UniversalTime)
+                else if (dataLog.timeFrmt == DataLogFrm.TimeFormat.DecimalHRS)
                     _DataLogPV.Columns.Add("DateTimeNew", System.Type.GetType("System.Single"));
 
                 foreach (DataRow row in _DataLogPV.Rows)

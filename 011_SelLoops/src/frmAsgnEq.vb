@@ -121,6 +121,7 @@ Public Class frmAsgnEq
     ''' manages the wait cursor itself.
     ''' </summary>
     Private Sub frmAsgnEq_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        LocalizeForm()
         GroupBox1.Text = msBrowsing
 
         moDb = New DatabaseSetup(moErrLog)
@@ -582,6 +583,7 @@ Public Class frmAsgnEq
             Dim sPath As String = Application.StartupPath
             Dim srList As New System.IO.StreamReader(sPath & "\NBSServerList.txt")
             Dim sList As String = UCase(srList.ReadToEnd)
+            srList.Close()
             If InStr(sList, UCase(Servername)) > 0 Then
                 Return True
             Else
@@ -977,7 +979,7 @@ Public Class frmAsgnEq
     ''' <summary>
     ''' Assigns the first row whose LoopName equals LpName and whose Equipment cell is empty; rows
     ''' already assigned in this session are skipped. Tag paths are built as Equipment.Loop.Suffix,
-    ''' so equipment "Ctl_3" and loop "TIC1" give "Ctl_3.TIC1.PV" through "Ctl_3.TIC1.SPHighLim".
+    ''' so equipment "Ctl_3" and loop "TIC1" give "Ctl_3.TIC1.PV" through "Ctl_3.TIC1.Primary".
     ''' The pale-green colour marks the row for SaveLoopAssignments.
     ''' </summary>
     Private Sub ChangeNBSEquipment(ByVal Server As String, ByVal LpName As String, ByVal Equipment As String, ByVal EqID As Integer)
@@ -1003,6 +1005,7 @@ Public Class frmAsgnEq
                 dgvLoops.Rows(iLp).Cells("OPCServerTagIDTotal").Value = Equipment & "." & LpName & ".Total"
                 dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPL").Value = Equipment & "." & LpName & ".SPLowLim"
                 dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPH").Value = Equipment & "." & LpName & ".SPHighLim"
+                dgvLoops.Rows(iLp).Cells("Unused1").Value = Equipment & "." & LpName & ".Primary"
 
                 ' Only an alias ending in "_", as left by FillLoopsGrid, is rebuilt: loop TIC1 on
                 ' "Ctl_3" gets the alias "TIC1_3".

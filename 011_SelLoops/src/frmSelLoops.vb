@@ -2039,6 +2039,7 @@ Public Class frmSelLoops
             strStartPath = Application.StartupPath
             Dim objSR As IO.StreamReader = New IO.StreamReader(strStartPath & "\NBSServerList.txt")
             Dim StreamText As String = UCase(objSR.ReadToEnd)
+            objSR.Close()
             If InStr(StreamText, UCase(Servername), CompareMethod.Binary) > 0 Then
                 Return True
             Else

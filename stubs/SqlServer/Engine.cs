@@ -183,6 +183,9 @@ namespace SqlServerStandIn
             {
                 DataRow c = schema.Rows[i];
                 names[i] = r.GetName(i);
+                // SQL Server names a listed column as the query spells it; SQLite as the table does.
+                Match spelled = Regex.Match(sql, @"[.\[\s,](" + Regex.Escape(names[i]) + @")\b", RegexOptions.IgnoreCase);
+                if (spelled.Success && !sql.Contains("*")) names[i] = spelled.Groups[1].Value;
                 bool key = c["IsKey"] is true;
                 string decl = Convert.ToString(c["DataTypeName"]);
                 if (c["BaseTableName"] is DBNull || Convert.ToString(c["BaseTableName"]) == "") decl = "";
