@@ -17,7 +17,8 @@ Partial Public Class frmSynoptic
     Private miTimerCount As Integer
 
     ''' <summary>
-    ''' Screen point for the next paste. When it is set, a single pasted element is moved there.
+    ''' Form point for the next paste, set by a right click on the form. When it is set, a single
+    ''' pasted element is moved there.
     ''' </summary>
     Private moPastePoint As Object
 
@@ -261,6 +262,7 @@ Partial Public Class frmSynoptic
         If mbReadCfg Then
             mbReadCfg = False
             ReadSynopticConfig()
+            SetFormTitle()
             pnlStatus.BringToFront()
         End If
         Try
@@ -305,8 +307,8 @@ Partial Public Class frmSynoptic
                                 SynItem.PV = CSng(drstat("PV"))
                                 SynItem.SP = CSng(drstat("SP"))
                                 SynItem.OU = CSng(drstat("Output"))
-                                SynItem.Mode = drstat("Mode")
-                                SynItem.Units = drstat("Units")
+                                SynItem.Mode = drstat("Mode").ToString()
+                                SynItem.Units = drstat("Units").ToString()
                                 SynItem.UpdateElement()
                                 Exit For
                             End If
@@ -447,7 +449,7 @@ Partial Public Class frmSynoptic
 
         For Each SynItem In colSynCtrl
             If SynItem.Selected = True Then
-                SynItem.SendToBack()
+                SynItem.MoveToBack()
             End If
         Next
 
@@ -459,14 +461,14 @@ Partial Public Class frmSynoptic
 
         For Each SynItem In colSynCtrl
             If SynItem.Selected = True Then
-                SynItem.BringToFront()
+                SynItem.MoveToFront()
             End If
         Next
 
     End Sub
 
 
-    Private Sub frmSynoptic_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) 'SYView
+    Private Sub frmSynoptic_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize 'SYView
         pnlStatus.Left = 0
         pnlStatus.Width = Me.ClientRectangle.Width
 

@@ -68,7 +68,7 @@ Partial Public Class frmSynoptic
     ''' KeyPreview lets the form see key presses before the focused control, so Shift and Delete are
     ''' caught anywhere on the form.
     ''' </summary>
-    Private Sub frmSynoptic_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSynoptic_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         KeyPreview = True
         cmbColor.Focus()
     End Sub
@@ -79,7 +79,7 @@ Partial Public Class frmSynoptic
     ''' A new view is saved in full only when the user gives it a new name. Otherwise only the
     ''' view-name row is written. ParentNotify is raised on every close, after any rename notice.
     ''' </summary>
-    Private Sub frmSynoptic_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmSynoptic_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim oSynEvent As ChildFormEventArgs
 
         If mbNewForm Then
@@ -111,6 +111,7 @@ Partial Public Class frmSynoptic
 
 Reinput:
         Dim dlgViewname As New frmRenameView
+        dlgViewname.Text = LangStrings.strReName
         dlgViewname.Viewname = msViewName
         dlgViewname.ShowDialog()
         sNewName = dlgViewname.Viewname
@@ -300,7 +301,7 @@ Reinput:
                             Exit For
                         End If
                     Next
-                    If myDbInfo Is Nothing Then
+                    If ctrl.RecordID = -1 Then
                         MsgBox("Add new synoptic record failed")
                         Exit Sub
                     End If
@@ -377,7 +378,7 @@ Reinput:
                             Exit For
                         End If
                     Next
-                    If myDbInfo Is Nothing Then
+                    If line.RecordID = -1 Then
                         MsgBox("Add new synoptic line record failed")
                         Exit Sub
                     End If
@@ -486,7 +487,7 @@ Reinput:
 #End Region
 
 #Region "Key Presses"
-    Private Sub frmSynoptic_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmSynoptic_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.Shift Then mbShift = True
     End Sub
 
@@ -494,7 +495,7 @@ Reinput:
     ''' The shift flag is cleared on any key release, before the read-only check, so it resets even
     ''' when editing is blocked.
     ''' </summary>
-    Private Sub frmSynoptic_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmSynoptic_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         mbShift = False
 
         If mbReadOnly Then Exit Sub
@@ -508,7 +509,7 @@ Reinput:
 #End Region
 
 #Region "Toolbar"
-    Private Sub btnValve_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnValve_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddBtl.Click, btnFilter.Click, btnFlowCtrl.Click, btnLabel.Click, btnPump.Click, btnVessel.Click
         ToolBarButtonHandler(sender)
     End Sub
 

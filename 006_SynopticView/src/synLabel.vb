@@ -17,6 +17,18 @@ Public Class synLabel
         End Set
     End Property
 
+    ''' <summary>
+    ''' The label text is kept in Param, so it is saved, copied and read back with the element.
+    ''' </summary>
+    Public Overrides Property Param() As String
+        Get
+            Return msLblText
+        End Get
+        Set(ByVal Value As String)
+            msLblText = Value
+        End Set
+    End Property
+
     Public Overrides Sub UpdateElement()
         Me.Refresh()
     End Sub
