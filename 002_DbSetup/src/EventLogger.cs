@@ -21,7 +21,7 @@ namespace NbsEventLogger
             Error = 2, Errors = 2, ErrorMsg = 2, ErrorMessage = 2, ERR = 2, MSG_ERROR = 2, ERROR_MESSAGE = 2,
             System_error = 2, SystemError = 2, ltErr = 2, LogError = 2, LOG_ERROR = 2, ErrorOccurred = 2,
             SimpleExc = 2, RecoverableError = 2, EventError = 2, Error_Notify = 2, Exception = 2,
-            ApplicationError = 2, Application = 2, FAILURE_AUDIT = 2, Error_LogType = 2,
+            ApplicationError = 2, Application = 2, FAILURE_AUDIT = 2, Error_LogType = 2, LogFiles = 2,
             Warning = 4,
             Information = 8, INFO = 8, Startup = 8, Starts = 8, Comment = 8, Audit = 8,
             PrintDebug = 16, ErrorDebug = 16,

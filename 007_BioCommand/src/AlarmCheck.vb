@@ -15,7 +15,7 @@ Public Class AlarmCheck
     Private culture As System.Globalization.CultureInfo
     Private alarmAL As New ArrayList
     Private currentstatusDT, currentAlarmsDT As DataTable
-    Private db As New DatabaseSetup(errorLogger)
+    Private db As DatabaseSetup
     ''' <summary>
     ''' Only moCSMutex is taken around reads of currentstatusDT; currentAlarmsDT and alarmsDT are
     ''' changed without it.
@@ -30,7 +30,6 @@ Public Class AlarmCheck
     Private Sub Initialize()
         Try
             moCSMutex = New Mutex
-            ' The worker starts as soon as the constructor calls this, before mainFrm is set.
             alarmT = New Thread(New ThreadStart(AddressOf AlarmThread))
             alarmT.Start()
         Catch ex As Exception
@@ -68,11 +67,13 @@ Public Class AlarmCheck
                     ' A row for this AlarmID in currentAlarmsDT means the alarm is active: no row
                     ' takes the generate path, one row takes the clear path.
                     alarmRows = currentAlarmsDT.Select("AlarmID = '" & alarm.AlarmID & "'")
+                    Dim statusHeld As Boolean = False
                     Try
                         ' Columns are read by position: 0 loop ID, 1 name, 2 setpoint, 3 value. If
                         ' the loop is missing, rows(0) throws and the catch below releases the
                         ' mutex.
                         moCSMutex.WaitOne()
+                        statusHeld = True
                         Dim rows() As DataRow = currentstatusDT.Select("LoopID = '" & alarm.LoopID & "'")   'select the loop that triggered the interrupt form the datatable that mirrors the values in the scada database
                         Dim rowCount As Integer = rows.Length
                         Dim loopValue As Single = rows(0).Item(3)
@@ -80,6 +81,7 @@ Public Class AlarmCheck
                         Dim loopName As String = rows(0).Item(1)
                         Dim loopID As Single = rows(0).Item(0)
                         moCSMutex.ReleaseMutex()
+                        statusHeld = False
                         ' Nothing is raised unless the loop appears exactly once in the status
                         ' table.
                         If alarmRows.Length = 0 And rowCount = 1 Then
@@ -145,10 +147,10 @@ Public Class AlarmCheck
                                             ' Invoke runs mydelegate on the UI thread and blocks
                                             ' this worker until it returns.
                                             mainFrm.Invoke(mainFrm.mydelegate, messageString, alarm.Audible, dbName, alarmlog)
-                                            ' The e-mail notice is sent only when Priority is set.
-                                            ' Its third argument is the loop value, not the loop
-                                            ' ID.
-                                            If alarm.Priority IsNot Nothing Then
+                                            ' The e-mail notice is sent only when the Send eMail box
+                                            ' (Priority) is ticked. Its third argument is the loop
+                                            ' value, not the loop ID.
+                                            If alarm.Priority = CStr(True) Then
                                                 Dim args2 As New ChildFormEventArgs("EMail Alarm;" & messageString & ";" & alarmlog.Datetime, dbName, loopValue)
                                                 RaiseEvent ParentNotify(Me, args2)
                                             End If
@@ -168,7 +170,7 @@ Public Class AlarmCheck
                                             Dim messageString As String = " Absolute High Alarm Occurred in Batch: " & dbName &
                                                                 ", Loop: " & loopName
                                             mainFrm.Invoke(mainFrm.mydelegate, messageString, alarm.Audible, dbName, alarmlog)
-                                            If alarm.Priority IsNot Nothing Then
+                                            If alarm.Priority = CStr(True) Then
                                                 Dim args2 As New ChildFormEventArgs("EMail Alarm;" & messageString & ";" & alarmlog.Datetime, dbName, loopValue)
                                                 RaiseEvent ParentNotify(Me, args2)
                                             End If
@@ -191,7 +193,7 @@ Public Class AlarmCheck
                                             Dim messageString As String = " SetPoint Deviation Low Alarm Occurred in Batch: " & dbName &
                                                                 ", Loop: " & loopName
                                             mainFrm.Invoke(mainFrm.mydelegate, messageString, alarm.Audible, dbName, alarmlog)
-                                            If alarm.Priority IsNot Nothing Then
+                                            If alarm.Priority = CStr(True) Then
                                                 Dim args2 As New ChildFormEventArgs("EMail Alarm;" & messageString & ";" & alarmlog.Datetime, dbName, loopValue)
                                                 RaiseEvent ParentNotify(Me, args2)
                                             End If
@@ -211,7 +213,7 @@ Public Class AlarmCheck
                                             Dim messageString As String = " SetPoint Deviation High Alarm Occurred in Batch: " & dbName &
                                                                 ", Loop: " & loopName
                                             mainFrm.Invoke(mainFrm.mydelegate, messageString, alarm.Audible, dbName, alarmlog)
-                                            If alarm.Priority IsNot Nothing Then
+                                            If alarm.Priority = CStr(True) Then
                                                 Dim args2 As New ChildFormEventArgs("EMail Alarm;" & messageString & ";" & alarmlog.Datetime, dbName, loopValue)
                                                 RaiseEvent ParentNotify(Me, args2)
                                             End If
@@ -331,7 +333,7 @@ Public Class AlarmCheck
                     Catch ex As Exception
                         ' This release matches the WaitOne above for failures that happen while
                         ' reading the status table.
-                        moCSMutex.ReleaseMutex()
+                        If statusHeld Then moCSMutex.ReleaseMutex()
                         errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ERR, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LOGFILE, "AlarmCheck.AlarmThread.for  -  " & ex.ToString())
                     End Try
 
@@ -443,8 +445,9 @@ Public Class AlarmCheck
             currentAlarmsDT = currentAlarmDT
             errorLogger = errorLog
             gbls = gbl
-            Initialize()
+            db = New DatabaseSetup(errorLogger)
             mainFrm = mFrm
+            Initialize()
 
         Catch ex As Exception
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ERR, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LOGFILE, "AlarmCheck.New -  " & ex.ToString())

@@ -18,7 +18,7 @@ Public Class AlarmOccured
     Private Declare Function GetSystemMenu Lib "user32" (ByVal hWnd As IntPtr, ByVal bRevert As Boolean) As IntPtr
     Private Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As IntPtr) As Integer
     Private Declare Function DrawMenuBar Lib "user32" (ByVal hwnd As IntPtr) As Boolean
-    Dim db As New DatabaseSetup(errorLogger)
+    Dim db As DatabaseSetup
     Dim gbls As GlobalVar
     Dim alrmLog As New AlarmLog
     Dim dbName As String
@@ -30,6 +30,7 @@ Public Class AlarmOccured
             InitializeComponent()
             labelText = displayText
             errorLogger = errorLog
+            db = New DatabaseSetup(errorLogger)
             gbls = gbl
             alrmLog = alarmLog
             dbName = batchName

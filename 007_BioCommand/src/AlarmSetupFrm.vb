@@ -21,7 +21,7 @@ Public Class AlarmSetupFrm
     Private loopsDT As New DataTable
     Private noNoneLoopsDT As New DataTable
     Private culture As CultureInfo
-    Private errorLogger As NBSEventLogger
+    Private errorLogger As NbsEventLogger.NBSEventLogger
     Private _startTime As Date
 
     Public Event ParentNotify(ByVal Sender As Object, ByVal e As ChildFormEventArgs)
@@ -50,7 +50,7 @@ Public Class AlarmSetupFrm
         End Set
     End Property
 
-    Public Sub New(ByVal database As String, ByVal type As String, ByVal errorLog As NBSEventLogger, ByVal cultur As CultureInfo, ByRef gbl As GlobalVariables.GlobalVar)
+    Public Sub New(ByVal database As String, ByVal type As String, ByVal errorLog As NbsEventLogger.NBSEventLogger, ByVal cultur As CultureInfo, ByRef gbl As GlobalVariables.GlobalVar)
         Try
             ' Set before InitializeComponent so ApplyResources loads this culture's layout and
             ' text. It stays set on the thread after the form is built.
@@ -64,7 +64,7 @@ Public Class AlarmSetupFrm
             db = New DbSetup.DatabaseSetup(errorLogger)
             Me.Text = databaseType & LocRM.GetString("StrColon") & " " & databaseName & " " & LocRM.GetString("StrDashes") & " " & LocRM.GetString("StrAlarmsSetup")
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.New - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.New - " & ex.ToString)
         End Try
     End Sub
 
@@ -138,7 +138,7 @@ Public Class AlarmSetupFrm
             End Try
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.AlarmSetupFrm_FormClosing - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.AlarmSetupFrm_FormClosing - " & ex.ToString)
         End Try
         ' The outer Catch only logs and then falls through to here, so an unexpected error still
         ' lets the form close.
@@ -159,7 +159,7 @@ Public Class AlarmSetupFrm
             RaiseEvent ParentNotify(Me, myChildEventArgs)
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.AlarmSetupFrm_FormClosing - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.AlarmSetupFrm_FormClosing - " & ex.ToString)
         End Try
     End Sub
 
@@ -188,7 +188,7 @@ Public Class AlarmSetupFrm
                     End If
                 End If
             Catch ex As Exception
-                errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.ReadOnlyMode - " & ex.ToString)
+                errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.ReadOnlyMode - " & ex.ToString)
             End Try
 
         End Set
@@ -255,7 +255,7 @@ Public Class AlarmSetupFrm
                     loopsDT.Rows.Add(DR)
                 End If
             Catch ex As Exception
-                errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.RefreshAlarmSetup - " & ex.ToString)
+                errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.RefreshAlarmSetup - " & ex.ToString)
             End Try
         End Set
     End Property
@@ -490,7 +490,7 @@ Public Class AlarmSetupFrm
             Me.Invalidate(True)
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.AlarmSetupFrm_Load - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.AlarmSetupFrm_Load - " & ex.ToString)
         End Try
     End Sub
 
@@ -536,7 +536,7 @@ Public Class AlarmSetupFrm
             End If
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.dgvAlarms_CellClick - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.dgvAlarms_CellClick - " & ex.ToString)
         End Try
     End Sub
 
@@ -544,7 +544,7 @@ Public Class AlarmSetupFrm
         Try
             loopsList = e.Text
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.Parentnotify_LoopShutdown -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.Parentnotify_LoopShutdown -  " & ex.ToString)
 
         End Try
     End Sub
@@ -571,7 +571,7 @@ Public Class AlarmSetupFrm
         Try
             dgvAlarms.ClearSelection()
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.dgvAlarms_DataBindingComplete - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.dgvAlarms_DataBindingComplete - " & ex.ToString)
         End Try
     End Sub
 
@@ -602,7 +602,7 @@ Public Class AlarmSetupFrm
             Me.Close()
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.ButtonSaveandclose_Click -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.ButtonSaveandclose_Click -  " & ex.ToString)
 
         End Try
     End Sub
@@ -623,7 +623,7 @@ Public Class AlarmSetupFrm
                 Me.Locked = True
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.ToolStripButtonLockUnLock_Click - " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.ToolStripButtonLockUnLock_Click - " & ex.ToString)
         End Try
     End Sub
 
@@ -639,7 +639,7 @@ Public Class AlarmSetupFrm
                 ToolStripStatusLabelEFT.Visible = False
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.Timer1_Tick -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.Timer1_Tick -  " & ex.ToString)
 
         End Try
     End Sub
@@ -649,7 +649,7 @@ Public Class AlarmSetupFrm
             ' The hidden Type cell is set, so new rows start with the first localized alarm type.
             e.Row.Cells("Type").Value = AlarmType(0)
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.Timer1_Tick -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.Timer1_Tick -  " & ex.ToString)
 
         End Try
     End Sub
@@ -671,7 +671,7 @@ Public Class AlarmSetupFrm
                 End If
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellFormatting -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellFormatting -  " & ex.ToString)
 
         End Try
     End Sub
@@ -692,7 +692,7 @@ Public Class AlarmSetupFrm
                 End If
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellEndEdit -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellEndEdit -  " & ex.ToString)
 
         End Try
     End Sub
@@ -702,7 +702,7 @@ Public Class AlarmSetupFrm
             dgvAlarms.SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
             dgvAlarms.Rows(e.RowIndex).Selected = True
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_RowHeaderMouseClick -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_RowHeaderMouseClick -  " & ex.ToString)
         End Try
     End Sub
 
@@ -714,7 +714,7 @@ Public Class AlarmSetupFrm
                 dgvAlarms.Rows.RemoveAt(selectedRowIndex)
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.DeleteToolStripMenuItemDelete_Click -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.DeleteToolStripMenuItemDelete_Click -  " & ex.ToString)
         End Try
 
     End Sub
@@ -731,7 +731,7 @@ Public Class AlarmSetupFrm
                 End If
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellMouseUp -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellMouseUp -  " & ex.ToString)
 
         End Try
     End Sub
@@ -740,7 +740,7 @@ Public Class AlarmSetupFrm
         Try
             position = e.Location
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_MouseUp -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_MouseUp -  " & ex.ToString)
 
         End Try
     End Sub
@@ -778,7 +778,7 @@ Public Class AlarmSetupFrm
             ButtonEMail.Left = ButtonCopy.Left - ButtonEMail.Width - 10
             Me.Refresh()
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_MouseUp -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_MouseUp -  " & ex.ToString)
         End Try
     End Sub
     Dim memImage As Bitmap
@@ -849,7 +849,7 @@ Public Class AlarmSetupFrm
 
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmSetupFrm.dgvAlarms_CellValidating -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmSetupFrm.dgvAlarms_CellValidating -  " & ex.ToString)
         End Try
     End Sub
 
@@ -885,7 +885,7 @@ Public Class AlarmSetupFrm
             ButtonEMail.Left = ButtonCopy.Left - ButtonEMail.Width - 10
             Me.Refresh()
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.File, "AlarmLogFrm.AlarmSetupFrm_Layout -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.AlarmSetupFrm_Layout -  " & ex.ToString)
         End Try
     End Sub
 End Class

@@ -1,4 +1,4 @@
-Imports System.ComponentModel.INotifyPropertyChanged
+Imports System.ComponentModel
 ''' <summary>
 ''' Holds one run's state and the forms opened for it. Every property is a plain field with no
 ''' change notification, so setting one does not update any open form. Nothing is created here:

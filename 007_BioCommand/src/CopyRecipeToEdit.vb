@@ -1,6 +1,6 @@
 Imports QuavovexEventLogger.QUAVOVEXEventLogger
-Imports QuavovexEventLogger.QUAVOVEXEventLogger.LogType
-Imports QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets
+Imports NbsEventLogger.NBSEventLogger.LogType
+Imports NbsEventLogger.NBSEventLogger.LogTargets
 Imports System.Globalization
 Imports System.Threading
 Imports System.Resources

@@ -9,7 +9,7 @@ Public Class CurrentAlarmsFrm
 
     Private batchName As String
     Private currentAlarmsDT As DataTable
-    Private errorLogger As NBSEventLogger
+    Private errorLogger As NbsEventLogger.NBSEventLogger
     Dim memImage As Bitmap
     Private WithEvents PD As Printing.PrintDocument
     Dim PPD As PrintDialog
@@ -22,7 +22,7 @@ Public Class CurrentAlarmsFrm
 
     Event ParentNotify(ByVal Sender As Object, ByVal e As ChildFormEventArgs)
 
-    Public Sub New(ByVal batch As String, ByRef currentAlarmDT As DataTable, ByVal errorLog As NBSEventLogger, culture As System.Globalization.CultureInfo)
+    Public Sub New(ByVal batch As String, ByRef currentAlarmDT As DataTable, ByVal errorLog As NbsEventLogger.NBSEventLogger, culture As System.Globalization.CultureInfo)
         ' Do this before InitializeComponent()
         Thread.CurrentThread.CurrentUICulture = culture
         ' This call is required by the Windows Form Designer.

@@ -45,11 +45,15 @@ Public Class DatabaseDeleteFrm
             Else
                 Dim FilteredRows() As DataRow = dbinfoDT.Select("Select = True")
                 For Each ROW As DataRow In FilteredRows
-                    ' The backup runs first, so a database is deleted only after its backup call
-                    ' returns. An exception stops the loop, leaves later ticked databases
+                    ' The backup runs first, and a database is deleted only when its backup
+                    ' succeeded. An exception stops the loop, leaves later ticked databases
                     ' untouched and the form open, and is only logged.
-                    db.DatabaseBackup(ROW.Item("DATABASE_NAME"), TextBox1.Text & "\")
-                    db.DatabaseDelete(ROW.Item("DATABASE_NAME"))
+                    Dim backup As SqlInformation = db.DatabaseBackup(ROW.Item("DATABASE_NAME"), TextBox1.Text & "\")
+                    If backup.SqlError = SqlInformation.SqlExceptionType.NoError Then
+                        db.DatabaseDelete(ROW.Item("DATABASE_NAME"))
+                    Else
+                        MsgBox("Database backup was not successful - Database Name: " & ROW.Item("DATABASE_NAME").ToString & ". Error - " & backup.ExceptionMessage, , "Database Backup")
+                    End If
                 Next
                 Me.Close()
             End If

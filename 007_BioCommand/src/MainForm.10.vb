@@ -21,10 +21,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    ' Use API GetLastInputInfo to find out how long since last input
-    <DllImport("User32.dll")> Private Shared Function GetLastInputInfo(ByRef plii As LASTINPUTINFO) As Boolean
-    End Function
-
     ''' <summary>
     ''' Creates the three local groups on this machine through the WinNT provider. Each runs in its
     ''' own Try so a failure on one still attempts the others.
@@ -538,7 +534,7 @@ Partial Public Class MainForm
     ''' Runs every second once enabled. The idle limit is in whole minutes, so the logout fires on
     ''' the first tick after the limit is reached.
     ''' </summary>
-    Private Sub TimerMinute_Tick(sender As Object, e As EventArgs)
+    Private Sub TimerMinute_Tick(sender As Object, e As EventArgs) Handles TimerMinute.Tick
         Try
             ' Checks to see how long the computer has been idle for
             If Globals.GAutoLogOff = LocRM.GetString("StrNever") Then
@@ -569,7 +565,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' The sender's ToString text is what gets added to the recipe explorer.
     ''' </summary>
-    Public Sub ParentNotify_recipewizard(sender As Object, e As System.EventArgs)
+    Public Sub ParentNotify_recipewizard(sender As Object, e As System.EventArgs) Handles recipeWizardEvents.ParentNotify
 
         Try
             RecipeExplorerAdd(sender.ToString)

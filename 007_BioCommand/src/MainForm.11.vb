@@ -311,6 +311,12 @@ Partial Public Class MainForm
 
     Private Sub Parentnotify_alarmCheck(ByVal sender As Object, ByVal e As ChildFormEventArgs)
         Try
+            ' The alarm thread raises these notices. All but the e-mail are handed to the UI thread,
+            ' which owns the windows and tables they change.
+            If InvokeRequired AndAlso Not e.Text.StartsWith("EMail Alarm") Then
+                BeginInvoke(New Action(Of Object, ChildFormEventArgs)(AddressOf Parentnotify_alarmCheck), sender, e)
+                Exit Sub
+            End If
             ' The notice text is "command;data;data". e.Text is overwritten with just the command
             ' so the compares below match. A missing part, such as an EMail Alarm without two
             ' fields, throws here and is logged by the outer Catch.

@@ -64,7 +64,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             ' Errors are written to the log file only and swallowed, so a failed cleanup leaves
             ' the closed view in the dictionary.
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_Trend -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_Trend -  " & ex.ToString)
         End Try
     End Sub
 
@@ -102,7 +102,7 @@ Partial Public Class MainForm
             RenameNode(TreeViewBatch, oldnode, newnode, e.BatchName)
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_Trend -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_Trend -  " & ex.ToString)
         End Try
     End Sub
 
@@ -141,7 +141,7 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeTrend -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeTrend -  " & ex.ToString)
         End Try
 
     End Sub
@@ -156,7 +156,7 @@ Partial Public Class MainForm
 
             Globals.bDict(e.batchName).AlarmLog = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_AlLog -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_AlLog -  " & ex.ToString)
         End Try
     End Sub
     Public Sub ParentNotify_AlSetup(ByVal sender As System.Object, ByVal e As ChildFormEventArgs)
@@ -164,7 +164,7 @@ Partial Public Class MainForm
 
             Globals.bDict(e.batchName).AlarmSetup = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_AlSetup -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_AlSetup -  " & ex.ToString)
         End Try
     End Sub
 
@@ -173,7 +173,7 @@ Partial Public Class MainForm
 
             Globals.bDict(e.batchName).CurrentAlarm = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_CurrentAl -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_CurrentAl -  " & ex.ToString)
         End Try
     End Sub
 
@@ -182,7 +182,7 @@ Partial Public Class MainForm
 
             Globals.bDict(e.BatchName).LoopFrm = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_loops -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_loops -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -208,7 +208,7 @@ Partial Public Class MainForm
                 Globals.bDict(e.BatchName).synopticViewDict.Remove(matchKey)
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_Synoptic -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_Synoptic -  " & ex.ToString)
         End Try
     End Sub
 
@@ -244,7 +244,7 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_Program - " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_Program - " & ex.ToString)
         End Try
     End Sub
 
@@ -253,7 +253,7 @@ Partial Public Class MainForm
 
             Globals.bDict(e.batchName).DataLogFrm = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_DataLog -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_DataLog -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -263,7 +263,7 @@ Partial Public Class MainForm
             Globals.bDict(e.batchName).EventLogs = Nothing
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_EventLog -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_EventLog -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -272,7 +272,7 @@ Partial Public Class MainForm
         Try
             Globals.bDict(e.batchName).UserDefinedEventLogs = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_UserDefinedEventLogs -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_UserDefinedEventLogs -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -282,7 +282,7 @@ Partial Public Class MainForm
             ' The sender's string form is taken as the name to add to the recipe explorer.
             RecipeExplorerAdd(sender.ToString())
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_CopyBatchAsRecipe -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_CopyBatchAsRecipe -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -292,7 +292,7 @@ Partial Public Class MainForm
             ' As with copy batch as recipe, the sender's string form is the recipe name added.
             RecipeExplorerAdd(sender.ToString())
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_CopyRecipeToEdit -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_CopyRecipeToEdit -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -302,7 +302,7 @@ Partial Public Class MainForm
 
             Globals.bDict(e.batchName).EquipControl = Nothing
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_equipControl -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_equipControl -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -336,7 +336,7 @@ Partial Public Class MainForm
             RenameNode(TreeViewBatch, oldnode, newnode, e.BatchName)
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_Trend -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_Trend -  " & ex.ToString)
         End Try
     End Sub
     Public Sub FormRenamed_RecipeSynoptic(ByVal sender As System.Object, ByVal e As SynopticView.ChildFormEventArgs)
@@ -368,7 +368,7 @@ Partial Public Class MainForm
             RenameNode(TreeViewRecipe, oldnode, newnode, e.BatchName)
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeSynoptic -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeSynoptic -  " & ex.ToString)
         End Try
     End Sub
 
@@ -401,7 +401,7 @@ Partial Public Class MainForm
             RenameNode(TreeViewBatch, oldnode, newnode, e.BatchName)
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeSynoptic -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeSynoptic -  " & ex.ToString)
         End Try
     End Sub
     Public Sub FormRenamed_RecipeProgram(ByVal sender As System.Object, ByVal e As ProgramView.ChildFormEventArgs)
@@ -433,7 +433,7 @@ Partial Public Class MainForm
             RenameNode(TreeViewRecipe, oldnode, newnode, e.BatchName)
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeSynoptic -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.FormRenamed_RecipeSynoptic -  " & ex.ToString)
         End Try
     End Sub
 
@@ -446,7 +446,7 @@ Partial Public Class MainForm
             Globals.bDict(e.batchName).AlarmCheck.AlarmsChanged()
 
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.AlarmSetupChanged_AlarmSetup -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.AlarmSetupChanged_AlarmSetup -  " & ex.ToString)
         End Try
     End Sub
     Public Sub ParentNotify_batchSmry(ByVal sender As System.Object, ByVal e As ChildFormEventArgs)
@@ -500,7 +500,7 @@ Partial Public Class MainForm
                 Globals.bDict(e.batchName).BSummaryFrm = Nothing
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_batchSmry -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.ParentNotify_batchSmry -  " & ex.ToString)
         End Try
     End Sub
 #End Region
@@ -531,7 +531,7 @@ Partial Public Class MainForm
                 Globals.bDict(batchName).EventLogs.UpdateTable = True
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.LogEvent - " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.LogEvent - " & ex.ToString)
         End Try
     End Sub
     Public Sub RequestUnlock_Prg(ByVal sender As System.Object, ByVal e As ProgramView.ChildFormEventArgs)
@@ -544,7 +544,7 @@ Partial Public Class MainForm
                 LogEvent(LocRM.GetString("StrUserLoggedinPrograms"), e.BatchName, True)
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.RequestUnlock_Prg - " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.RequestUnlock_Prg - " & ex.ToString)
         End Try
     End Sub
     Public Sub RequestUnlock_Equip(ByVal sender As System.Object, ByVal e As ChildFormEventArgs)
@@ -557,7 +557,7 @@ Partial Public Class MainForm
                 LogEvent(LocRM.GetString("StrUserLockedEquip"), e.batchName, False)
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.RequestUnlock_Equip - " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.RequestUnlock_Equip - " & ex.ToString)
         End Try
     End Sub
     Public Sub RequestUnlock_Alrm(ByVal sender As System.Object, ByVal e As ChildFormEventArgs)
@@ -569,33 +569,33 @@ Partial Public Class MainForm
                 LogEvent(LocRM.GetString("StrUserLockedAlarm"), e.batchName, False)
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.RequestUnlock_Alrm - " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.RequestUnlock_Alrm - " & ex.ToString)
         End Try
     End Sub
 #End Region
 
 #Region "Tab TabPage Click"
-    Private Sub TabPageBatch_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub TabPageBatch_Click(sender As System.Object, e As System.EventArgs) Handles TabPageBatch.Click
         Try
             'Switching to the Batch tab
             TabControlExplorer.SelectedTab = TabControlExplorer.TabPages(0)
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.TabPageBatch_Click -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.TabPageBatch_Click -  " & ex.ToString)
         End Try
     End Sub
-    Private Sub TabPageRecipe_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub TabPageRecipe_Click(sender As System.Object, e As System.EventArgs) Handles TabPageRecipe.Click
         Try
             'Switching to the Recipe tab
             TabControlExplorer.SelectedTab = TabControlExplorer.TabPages(1)
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.TabPageRecipe_Click -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.TabPageRecipe_Click -  " & ex.ToString)
         End Try
     End Sub
 #End Region
 
 #Region "New Recipe click method and NewBatch Class"
     'This submenu is the submenu of recipe tab in explorerview
-    Private Sub NewRecipeToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub NewRecipeToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemNewRecipe.Click
         Try
             ' The wizard is stored in a WithEvents field so its events reach this form's handlers.
             ' Each menu click replaces any earlier instance.
@@ -604,11 +604,11 @@ Partial Public Class MainForm
             ' ShowDialog blocks until the wizard closes.
             recipeWizardEvents.ShowDialog()
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.NewRecipeToolStripMenuItem_Click -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.NewRecipeToolStripMenuItem_Click -  " & ex.ToString)
         End Try
     End Sub
 
-    Private Sub NewBatchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub NewBatchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemNewBatch.Click
         Try
             ' The new batch dialog reports back through ParentNotify_newBatch, so the handler must
             ' be attached before ShowDialog.
@@ -618,7 +618,7 @@ Partial Public Class MainForm
             ' Modal: the handler attached above fires while this call is still waiting.
             dbt.ShowDialog()
         Catch ex As Exception
-            errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.ErrorMsg, QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.NewBatchToolStripMenuItem_Click -  " & ex.ToString)
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.NewBatchToolStripMenuItem_Click -  " & ex.ToString)
         End Try
     End Sub
 

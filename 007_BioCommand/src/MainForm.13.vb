@@ -2,8 +2,8 @@ Imports System.Globalization
 Imports System.Resources
 Imports System.Data.SqlClient
 Imports QuavovexEventLogger.QUAVOVEXEventLogger
-Imports QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets
-Imports QuavovexEventLogger.QUAVOVEXEventLogger.LogType
+Imports NbsEventLogger.NBSEventLogger.LogTargets
+Imports NbsEventLogger.NBSEventLogger.LogType
 Imports System.Data.Common
 Imports BioCommand.ProgramLine
 Imports DbSetup.DatabaseSetup
@@ -30,7 +30,7 @@ Partial Public Class MainForm
 #Region " Events "
 
 
-    Private Sub ToolStripMenuItem12_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem12_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemViewExplorer.Click
         Try
             TabControlExplorer.Visible = True
         Catch ex As Exception
@@ -38,7 +38,7 @@ Partial Public Class MainForm
         End Try
 
     End Sub
-    Private Sub ToolStripMenuItemCopyBatch_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripMenuItemCopyBatch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemCopyBatch.Click
 
         Try
 
@@ -55,7 +55,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub ToolStripMenuItemCopyRecipe_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripMenuItemCopyRecipe_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemCopyRecipe.Click
         Try
 
 
@@ -70,7 +70,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub CreateUserAccountsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CreateUserAccountsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemUserAccounts.Click
 
         Try
 
@@ -84,7 +84,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub ToolStripButtonLogin_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripButtonLogin_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonLogin.Click
         Try
             ' The login dialog is modal, so UserLogin runs only after it closes and can read its
             ' outcome.
@@ -104,7 +104,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub dgvEventLog_DataBindingComplete(sender As Object, e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub dgvEventLog_DataBindingComplete(sender As Object, e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles dgvEventLog.DataBindingComplete
         Try
             ' Clears the row that binding selects by default, so no log entry looks chosen.
             dgvEventLog.ClearSelection()
@@ -117,7 +117,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' When attached, an empty handler keeps the grid from showing its default data error dialog.
     ''' </summary>
-    Private Sub dgvEventLog_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs)
+    Private Sub dgvEventLog_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgvEventLog.DataError
 
 
 
@@ -152,13 +152,13 @@ Partial Public Class MainForm
                     seconds = lDiff Mod 60
                     hours = minutes \ 60
                     minutes = minutes Mod 60
-                    lT = LocRM.GetString("StrEFT") & Format(hours, "###0") & ":" & Format(minutes, "00") & ":" & Format(seconds, "00")
+                    lT = LocRM.GetString("StrEFT") & Strings.Format(hours, "###0") & ":" & Strings.Format(minutes, "00") & ":" & Strings.Format(seconds, "00")
                 Else
                     Dim hour As Single
                     lDiff = DateDiff(DateInterval.Second, startTime, DateTime.Now)
                     ' Example: 5400 s / 3600 = 1.5, shown as "1.500 Hrs".
                     hour = lDiff / 3600
-                    lT = LocRM.GetString("StrEFT") & Format(hour, "###0.000") & " Hrs"
+                    lT = LocRM.GetString("StrEFT") & Strings.Format(hour, "###0.000") & " Hrs"
                 End If
                 Return lT
             Else
@@ -176,11 +176,11 @@ Partial Public Class MainForm
     End Function
 
 
-    Private Sub ToolStripButtonSavebatchasrecipe_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripButtonSavebatchasrecipe_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonSavebatchasrecipe.Click
         ToolStripMenuItemCopyBatch_Click(sender, e)
     End Sub
 
-    Private Sub ToolStripButtonCopyRecipe_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripButtonCopyRecipe_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonCopyRecipe.Click
         ToolStripMenuItemCopyRecipe_Click(sender, e)
     End Sub
 
@@ -278,7 +278,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItemAbout_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripMenuItemAbout_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemAbout.Click
         Try
 
 
@@ -290,7 +290,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ViewBatchReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ViewBatchReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ViewBatchReportToolStripMenuItem.Click
 
         Try
 
@@ -303,7 +303,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripButtonClose_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripButtonClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonClose.Click
         Try
 
 
@@ -314,7 +314,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub ToolStripMenuItemEventLog_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripMenuItemEventLog_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemEventLog.Click
         Try
 
 
@@ -328,7 +328,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub OptionsToolStripMenuItemOptions_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OptionsToolStripMenuItemOptions_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemOptions.Click
         Try
 
 
@@ -340,7 +340,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub TimerDemoMode_Tick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub TimerDemoMode_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles TimerDemoMode.Tick
         Try
 
 
@@ -348,22 +348,22 @@ Partial Public Class MainForm
             ' no row, a "Demo" row with count 1 is created and reloaded.
             If BCVersiondt.Rows.Count = 0 Then
                 BCVersiondt.Clear()
-                db.GetDb(BCVersiondt, "RecipeDatabase", [Enum].Parse(GetType(DatabaseTables), "BCVersion").ToString)
+                db.GetDb(BCVersiondt, "RecipeDatabase", DatabaseTables.BCVersion)
                 If BCVersiondt.Rows.Count = 0 Then
                     Dim dr As DataRow
                     dr = BCVersiondt.NewRow()
                     dr(1) = "Demo"
                     dr(2) = 1
                     BCVersiondt.Rows.Add(dr)
-                    db.UpdateDb(BCVersiondt, "RecipeDatabase", [Enum].Parse(GetType(DatabaseTables), "BCVersion").ToString)
+                    db.UpdateDb(BCVersiondt, "RecipeDatabase", DatabaseTables.BCVersion)
                     BCVersiondt.Clear()
-                    db.GetDb(BCVersiondt, "RecipeDatabase", [Enum].Parse(GetType(DatabaseTables), "BCVersion").ToString)
+                    db.GetDb(BCVersiondt, "RecipeDatabase", DatabaseTables.BCVersion)
                 End If
             Else
                 ' The count is saved to the database on every tick, so it carries over when the
                 ' program restarts.
                 BCVersiondt.Rows(0)(2) = BCVersiondt.Rows(0)(2) + 1
-                db.UpdateDb(BCVersiondt, "RecipeDatabase", [Enum].Parse(GetType(DatabaseTables), "BCVersion").ToString)
+                db.UpdateDb(BCVersiondt, "RecipeDatabase", DatabaseTables.BCVersion)
                 If BCVersiondt.Rows(0)(2) >= DemoModeTime Then
                     ' The timer is stopped before the modal message opens, so no further ticks run
                     ' while it is shown.
@@ -379,7 +379,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ActivateProductToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ActivateProductToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ActivateProductToolStripMenuItem.Click
         Try
             Dim l As New clsLicense
             If l.ActivateLicense() Then
@@ -391,7 +391,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub BackupDatabaseToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BackupDatabaseToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BackupDatabaseToolStripMenuItem.Click
         Try
 
 
@@ -404,7 +404,7 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub ReToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ReToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReToolStripMenuItem.Click
         Try
 
 
@@ -416,7 +416,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ClearSpaceToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ClearSpaceToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ClearSpaceToolStripMenuItem.Click
         Try
 
 
@@ -427,7 +427,7 @@ Partial Public Class MainForm
             errorLogger.LogEvent(Error_LogType, EventLogOnly, "MainForm.ClearSpaceToolStripMenuItem_Click -  " & ex.ToString)
         End Try
     End Sub
-    Private Sub ContentsToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ContentsToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ContentsToolStripMenuItem2.Click
         Try
 
 
@@ -444,7 +444,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub IndexToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub IndexToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles IndexToolStripMenuItem2.Click
         Try
             Help.ShowHelp(Me, "BioCommand.chm", HelpNavigator.KeywordIndex)
         Catch ex As Exception

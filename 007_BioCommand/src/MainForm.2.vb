@@ -17,7 +17,7 @@ Partial Public Class MainForm
     ''' leaf nodes, and their own tree node is added. Clicks on any other node tag, or with another
     ''' mouse button, do nothing except clear the selection.
     ''' </summary>
-    Private Sub TreeViewBatch_NodeMouseClick(sender As Object, e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub TreeViewBatch_NodeMouseClick(sender As Object, e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeViewBatch.NodeMouseClick
         Try
             Dim batchName As String
             ' Slot 0 holds the batch name, slot 1 the category node text and slot 2 the leaf text.

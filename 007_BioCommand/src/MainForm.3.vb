@@ -18,34 +18,34 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub TreeViewBatch_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub TreeViewBatch_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles TreeViewBatch.ItemDrag
         Try
             ' Only Move is offered, and the TreeNode itself is the drag data read back in the
             ' DragDrop handlers.
             TreeViewBatch.DoDragDrop(e.Item, DragDropEffects.Move)
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_ItemDrag -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_ItemDrag -  " + ex.ToString)
         End Try
     End Sub
 
-    Private Sub TreeViewRecipe_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub TreeViewRecipe_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles TreeViewRecipe.ItemDrag
         Try
             TreeViewRecipe.DoDragDrop(e.Item, DragDropEffects.Move)
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewRecipe_ItemDrag -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewRecipe_ItemDrag -  " + ex.ToString)
         End Try
     End Sub
 
-    Private Sub TreeViewBatch_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub TreeViewBatch_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewBatch.DragEnter, TreeViewRecipe.DragEnter
         Try
             ' Every drag over the batch tree is accepted as a move; validation happens on drop.
             e.Effect = DragDropEffects.Move
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_DragEnter -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_DragEnter -  " + ex.ToString)
         End Try
     End Sub
 
-    Private Sub TreeViewBatch_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub TreeViewBatch_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewBatch.DragDrop
         Try
             ' Check for the custom TreeNode format
             If e.Data.GetDataPresent("System.Windows.Forms.TreeNode", True) = False Then Exit Sub
@@ -159,11 +159,11 @@ Partial Public Class MainForm
         Catch ex As Exception
             ' Failures here, including those from the database update after the tree has changed,
             ' are only logged.
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_DragDrop -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_DragDrop -  " + ex.ToString)
         End Try
     End Sub
 
-    Private Sub TreeViewRecipe_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub TreeViewRecipe_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewRecipe.DragDrop
         Try
             ' Check for the custom TreeNode format
             If e.Data.GetDataPresent("System.Windows.Forms.TreeNode", True) = False Then Exit Sub
@@ -258,12 +258,12 @@ Partial Public Class MainForm
 
 
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewRecipe_DragDrop -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewRecipe_DragDrop -  " + ex.ToString)
         End Try
     End Sub
 
 
-    Private Sub TreeViewBatch_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub TreeViewBatch_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TreeViewBatch.MouseUp
         Try
             If e.Button = System.Windows.Forms.MouseButtons.Right Then
                 ' Remembered for the menu click handler; Nothing when the click hits empty space,
@@ -325,11 +325,11 @@ Partial Public Class MainForm
             ' Reached only when the handler did not exit early for an open view.
             If autoHideExplorer Then ExplorerMouseLeave = 0 ' reset counter on mouse up
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_MouseUp -   -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewBatch_MouseUp -   -  " + ex.ToString)
         End Try
     End Sub
 
-    Private Sub TreeViewRecipe_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub TreeViewRecipe_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TreeViewRecipe.MouseUp
         Try
             If e.Button = System.Windows.Forms.MouseButtons.Right Then
 
@@ -384,11 +384,11 @@ Partial Public Class MainForm
 
             If autoHideExplorer Then ExplorerMouseLeave = 0 ' reset counter on mouse up
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewRecipe_MouseUp -   -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.TreeViewRecipe_MouseUp -   -  " + ex.ToString)
         End Try
     End Sub
 
-    Private Sub NewFolderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NewFolderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewFolderToolStripMenuItem.Click
         Try
 
             If newFolderTreeViewName = "Batch" Then
@@ -400,7 +400,7 @@ Partial Public Class MainForm
                 CreateNewFolder(newFolderNode, Nothing)
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.ErrorMessage, NBSEventLogger.LogTargets.AllLogs, "MainForm.NewFolderToolStripMenuItem_Click -   -  " + ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMessage, NbsEventLogger.NBSEventLogger.LogTargets.AllLogs, "MainForm.NewFolderToolStripMenuItem_Click -   -  " + ex.ToString)
         End Try
     End Sub
 

@@ -33,7 +33,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Utility Methods - Batch"
-    Private Sub DeleteToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub DeleteToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles DeleteToolStripMenuItem.Click
         Dim sbatchname As String
         Try
             Dim dtb As New DataTable
@@ -211,7 +211,7 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             ' Every failure in this handler is only logged; the user sees no error message.
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.EventAndDebug, "MainForm.DeleteToolStripMenuItem_Click -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.EventAndDebug, "MainForm.DeleteToolStripMenuItem_Click -  " & ex.ToString)
         End Try
     End Sub
     ''' <summary>
@@ -232,8 +232,31 @@ Partial Public Class MainForm
                 Return True
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(NBSEventLogger.LogType.Error, NBSEventLogger.LogTargets.EventAndDebug, "MainForm.HasAccess_Recipe -  " & ex.ToString)
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.EventAndDebug, "MainForm.HasAccess_Recipe -  " & ex.ToString)
             ' Any failure while checking the group denies access.
+            Return False
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Returns True whenever security is off; with security on, every BioCommand group may work
+    ''' the batch screens (operators run batches), a user in no group may not.
+    ''' </summary>
+    Private Function HasAccess_Batch()
+        Try
+            If gbls.SecurityEnabled Then
+                Select Case gbls.UserGroup
+                    Case LocRM.GetString("StrBioCommandAdministrator"), LocRM.GetString("StrBioCommandSupervisor"), LocRM.GetString("StrBioCommandOperator")
+                        Return True
+                    Case Else
+                        Return False
+                End Select
+            Else
+                Return True
+            End If
+        Catch ex As Exception
+            errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.EventAndDebug, "MainForm.HasAccess_Batch -  " & ex.ToString)
             Return False
         End Try
 

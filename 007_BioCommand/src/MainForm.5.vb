@@ -17,7 +17,7 @@ Partial Public Class MainForm
     ''' Handles left clicks on recipe tree nodes tagged BatchNode, BatchSubNode or BatchSubNodeNew,
     ''' and opens or focuses the matching per-recipe form. Any exception is only logged to file.
     ''' </summary>
-    Private Sub TreeViewRecipe_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub TreeViewRecipe_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeViewRecipe.NodeMouseClick
         'determine the type of node that was clicked
         Dim batchname As String
         ' VB array bounds are inclusive, so this has four slots, 0 to 3. For a BatchNode click
@@ -411,7 +411,7 @@ Partial Public Class MainForm
 
 #Region "Explorer"
 
-    Private Sub ToolStripButtonExplorer_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ToolStripButtonExplorer_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ToolStripButtonExplorer.MouseMove
         Try
             ' Moving over the explorer button shows the explorer and marks the pointer as present.
             ExplorerMouseLeave = 0
@@ -422,7 +422,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripButtonExplorer_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButtonExplorer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripButtonExplorer.Click
         Try
             TabControlExplorer.Visible = True
             TabControlExplorer.Focus()
@@ -431,7 +431,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub TabControlExplorer_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControlExplorer_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControlExplorer.MouseEnter
         Try
             If autoHideExplorer Then
                 TabControlExplorer.Focus()
@@ -441,7 +441,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub TabControlExplorer_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControlExplorer_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControlExplorer.MouseLeave
         Try
             If autoHideExplorer Then
                 ' Leaving the explorer in auto-hide mode moves focus to ToolStrip2, away from the
@@ -453,7 +453,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub TabPageBatch_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabPageBatch_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabPageBatch.MouseHover
         Try
             If autoHideExplorer Then
                 ' Hovering the batch page keeps the explorer marked as in use, but only in
@@ -469,7 +469,7 @@ Partial Public Class MainForm
     ''' The batch and recipe auto-hide buttons share one state, so both images are always switched
     ''' together.
     ''' </summary>
-    Private Sub ToolStripButtonBatchAutoHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButtonBatchAutoHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonBatchAutoHide.Click, ToolStripButtonRecipeAutoHide.Click
         Try
             If autoHideExplorer = False Then
                 ToolStripButtonBatchAutoHide.Image = My.Resources.DockPaneCaption_AutoHideYes
@@ -498,7 +498,7 @@ Partial Public Class MainForm
 
 #Region "Event Log"
 
-    Private Sub ToolStripStatusLabelEventLog_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ToolStripStatusLabelEventLog_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ToolStripStatusLabelEventLog.MouseMove
         Try
             ' Moving over the status label shows the event log and marks the pointer as present.
             EventLogMouseLeave = 0
@@ -509,7 +509,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripStatusLabelEventLog_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripStatusLabelEventLog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabelEventLog.Click
         Try
             PanelEventLog.Visible = True
             PanelEventLog.Focus()
@@ -518,7 +518,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub PanelEventLog_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PanelEventLog_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PanelEventLog.MouseEnter
         Try
             If autoHideEventLog Then
                 PanelEventLog.Focus()
@@ -528,7 +528,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub PanelEventLog_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PanelEventLog_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelEventLog.MouseHover
         Try
             If autoHideEventLog Then
                 ' Hovering resets the counter only in auto-hide mode.
@@ -539,7 +539,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub PanelEventLog_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PanelEventLog_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelEventLog.MouseLeave
         Try
             If autoHideEventLog Then
                 ' Leaving the panel in auto-hide mode moves focus to ToolStrip2, away from the

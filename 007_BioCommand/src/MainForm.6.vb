@@ -16,7 +16,7 @@ Imports System.Threading.Timer
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub ToolStripButtonDock_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButtonDock_Click(sender As Object, e As EventArgs) Handles ToolStripButtonDock.Click
         Try
             If Not autoHideEventLog Then
                 ToolStripButtonDock.Image = My.Resources.DockPaneCaption_AutoHideYes
@@ -48,7 +48,7 @@ Partial Public Class MainForm
     ''' only the exact value 1 hides it. Example: from -1 with the panel unfocused, the ticks give
     ''' 0, then 1, and the next tick hides the panel.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Try
             If autoHideExplorer Then
                 If ExplorerMouseLeave = 1 Then

@@ -468,7 +468,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItemTitleHorizontal_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItemTitleHorizontal_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemTitleHorizontal.Click
         Try
             ' LayoutMdi arranges only MDI child windows, so this has an effect only while this
             ' form is an MDI container.
@@ -478,7 +478,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItemTitleVertical_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItemTitleVertical_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemTitleVertical.Click
         Try
             Me.LayoutMdi(MdiLayout.TileVertical)
         Catch ex As Exception
@@ -486,7 +486,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItemExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItemExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemExit.Click
         Try
             Me.Close()
         Catch ex As Exception
@@ -494,7 +494,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItemCascade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItemCascade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCascade.Click
         Try
             Me.LayoutMdi(MdiLayout.Cascade)
         Catch ex As Exception
@@ -502,7 +502,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripButtonBatchClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButtonBatchClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonBatchClose.Click
         Try
             ' Only hides the explorer tab control. The tree and its nodes are kept.
             TabControlExplorer.Visible = False
@@ -511,7 +511,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripButtonNewBatch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButtonNewBatch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonNewBatch.Click
         Try
             Dim newBatch As New NewBatch("RecipeDatabase", "Batch", errorLogger, culture, gbls)
 

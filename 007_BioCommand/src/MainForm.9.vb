@@ -211,7 +211,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripButtonRecipeWizard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButtonRecipeWizard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonRecipeWizard.Click
         Try
             ' Each click creates a new wizard on the recipe database and shows it modally.
             recipeWizardEvents = New RecipeWizardwithtabcontrol("RecipeDatabase", "Recipe", errorLogger, culture, gbls)
@@ -222,7 +222,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub ToolStripButtonRecipeClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButtonRecipeClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonRecipeClose.Click
         Try
             TabControlExplorer.Visible = False
         Catch ex As Exception
@@ -230,7 +230,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             'Release supervisory control and stop the data loggers of running batches
             If gbls.BioCommandType = GlobalVariables.GlobalVar.Type.demo Then
@@ -288,7 +288,7 @@ Partial Public Class MainForm
             errorLogger.LogEvent(LogType.Errors, LogTargets.File, "MainForm.MainForm_FormClosing -  " & ex.ToString)
         End Try
     End Sub
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
             Dim tmpdb As String
@@ -304,7 +304,7 @@ Partial Public Class MainForm
             boottime = Date.Now
             ToolStripStatusTime.Text = boottime
             'Setup error logger to log program errors and event
-            errorLogger = New NbsEventLogger.NBSEventLogger(LocRM.GetString("StrErrorLogFile"), "Error", True)
+            errorLogger = New QuavovexEventLogger.QUAVOVEXEventLogger(LocRM.GetString("StrErrorLogFile"), "Error", True)
             errorLogger.FilterLevel = LogType.All
 
             'Log start of software
@@ -376,7 +376,8 @@ Partial Public Class MainForm
                     MsgBox("This application has demonstration license only, it will only run for " & (DemoModeTime).ToString & " Minutes. It is not to be used for culturing a batch", MsgBoxStyle.Exclamation, "BioCommand")
 
                     ' On the first demo run a row is stored with 0 minutes used. FormClosing reads
-                    ' Rows(0) of this table, so that row must exist.
+                    ' Rows(0) of this table, so that row must exist. It is read back so that the
+                    ' timer's updates find it by its ID.
                     If BCVersiondt.Rows.Count() = 0 Then
                         Dim newdr As DataRow
                         newdr = BCVersiondt.NewRow
@@ -384,6 +385,8 @@ Partial Public Class MainForm
                         newdr(2) = 0
                         BCVersiondt.Rows.Add(newdr)
                         db.UpdateDb(BCVersiondt, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.BCDemoVersionTable.ToString)
+                        BCVersiondt.Clear()
+                        db.GetDb(BCVersiondt, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.BCDemoVersionTable.ToString)
                     End If
 
                 End If
@@ -413,6 +416,28 @@ Partial Public Class MainForm
             errorLogger.LogEvent(LogType.Errors, LogTargets.File, "MainForm.MainForm_Load -  " & ex.ToString)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Sets the program's language: the UI culture, the string table and the localized node texts
+    ''' that the explorer trees are built from and compared with.
+    ''' </summary>
+    Private Sub LocalizeForm()
+        Thread.CurrentThread.CurrentUICulture = culture
+        LocRM = New System.Resources.ResourceManager("BioCommand.MainStrings", GetType(MainForm).Assembly)
+        childNodesRecipeAll = {LocRM.GetString("StrRecipeInfo"), LocRM.GetString("StrLoops"), LocRM.GetString("StrAlarms"),
+            LocRM.GetString("StrProgram"), LocRM.GetString("StrSynoptic"), LocRM.GetString("StrTrend")}
+        childNodesRecipeSilver = {LocRM.GetString("StrRecipeInfo"), LocRM.GetString("StrLoops"), LocRM.GetString("StrAlarms"),
+            LocRM.GetString("StrSynoptic"), LocRM.GetString("StrTrend")}
+        childNodesBatchAll = {LocRM.GetString("StrBatchControl"), LocRM.GetString("StrEquipmentControl"), LocRM.GetString("StrBatchSummary"),
+            LocRM.GetString("StrLoops"), LocRM.GetString("StrAlarms"), LocRM.GetString("StrProgram"), LocRM.GetString("StrSynoptic"),
+            LocRM.GetString("StrTrend"), LocRM.GetString("StrUserDefinedEventLog"), LocRM.GetString("StrEventLog"), LocRM.GetString("StrDataLog")}
+        childNodesBatchGold = {LocRM.GetString("StrBatchControl"), LocRM.GetString("StrEquipmentControl"), LocRM.GetString("StrBatchSummary"),
+            LocRM.GetString("StrLoops"), LocRM.GetString("StrAlarms"), LocRM.GetString("StrProgram"), LocRM.GetString("StrSynoptic"),
+            LocRM.GetString("StrTrend"), LocRM.GetString("StrUserDefinedEventLog"), LocRM.GetString("StrDataLog")}
+        childNodesBatchSilver = {LocRM.GetString("StrBatchControl"), LocRM.GetString("StrBatchSummary"), LocRM.GetString("StrLoops"),
+            LocRM.GetString("StrAlarms"), LocRM.GetString("StrSynoptic"), LocRM.GetString("StrTrend"), LocRM.GetString("StrDataLog")}
+        childNodesAlarm = {LocRM.GetString("StrAlarmsSetup"), LocRM.GetString("StrCurrentAlarms"), LocRM.GetString("StrAlarmLog")}
     End Sub
 
     Private Sub SetupSecurity()

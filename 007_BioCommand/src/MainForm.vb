@@ -27,8 +27,9 @@ Partial Public Class MainForm
     ''' the alarm thread therefore has to reach this form through a delegate passed to Invoke or
     ''' BeginInvoke, not through direct calls.
     ''' </summary>
-    Public mydelegate As DisplayAlarm 'delegate and its link to the alarm thread
-    Dim culture As CultureInfo
+    Public mydelegate As DisplayAlarm = AddressOf DisplayAlarmMethod 'delegate and its link to the alarm thread
+    Public Delegate Sub DisplayAlarm(ByVal displayText As String, ByVal audible As Boolean, ByVal batchName As String, ByVal alarmLog As DbSetup.AlarmLog)
+    Dim culture As CultureInfo = New CultureInfo("en-US")
     ''' <summary>
     ''' GetString with the culture above falls back to the neutral resources when that culture has
     ''' no entry. It returns Nothing when the name is missing everywhere.
@@ -57,7 +58,7 @@ Partial Public Class MainForm
 
     Private db As DatabaseSetup
     Public gbls As GlobalVar
-    Dim BCVersiondt As DataTable
+    Dim BCVersiondt As New DataTable
 
     'Static method variables to fill the Treeview control with nodes
     Private childNodesRecipeSilver() As String
@@ -260,6 +261,12 @@ Partial Public Class MainForm
     <DllImport("User32.dll", EntryPoint:="GetLastInputInfo")>
     Private Shared Function GetLastInputInfo(ByRef plii As LASTINPUTINFO) As Boolean
     End Function
+
+    <StructLayout(LayoutKind.Sequential)>
+    Private Structure LASTINPUTINFO
+        Public cbsize As UInt32
+        Public dwtime As UInt32
+    End Structure
 #End Region
 
 End Class

@@ -8,7 +8,7 @@ Imports QuavovexEventLogger
 Public Class frmEMailSetup
     Private msDBName As String
     Private msDBType As String
-    Private moErrLog As QUAVOVEXEventLogger = Nothing
+    Private moErrLog As QuavovexEventLogger.QUAVOVEXEventLogger = Nothing
     Private moDB As DatabaseSetup
     Private miRecipeID As Integer
     Private mbReadOnly As Boolean = False
@@ -30,7 +30,7 @@ Public Class frmEMailSetup
     ''' This overload supplies the logger. The other leaves moErrLog Nothing, which is why every
     ''' LogEvent call is guarded.
     ''' </summary>
-    Public Sub New(ByVal DBName As String, ByVal DBType As String, ByVal ErrLogger As QUAVOVEXEventLogger)
+    Public Sub New(ByVal DBName As String, ByVal DBType As String, ByVal ErrLogger As QuavovexEventLogger.QUAVOVEXEventLogger)
 
         ' This call is required by the designer.
         InitializeComponent()
@@ -235,13 +235,13 @@ Public Class frmEMailSetup
             Next
             MsgBox("Could Not find the specified recipe")
             If moErrLog IsNot Nothing Then
-                moErrLog.LogEvent(QUAVOVEXEventLogger.LogType.Error_Notify, QUAVOVEXEventLogger.LogTargets.LogFile, "Could not find specied recipe")
+                moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error_Notify, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LogFile, "Could not find specied recipe")
             End If
             ' Returns 0 both when no recipe matches and when the lookup throws.
             Return 0
         Catch Except As Exception
             If moErrLog IsNot Nothing Then
-                moErrLog.LogEvent(QUAVOVEXEventLogger.LogType.Error_Notify, QUAVOVEXEventLogger.LogTargets.LogFile, "Error in frmSelLoop.GetRecipeID - " & Except.ToString)
+                moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error_Notify, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LogFile, "Error in frmSelLoop.GetRecipeID - " & Except.ToString)
             End If
             Return 0
         End Try
@@ -263,7 +263,7 @@ Public Class frmEMailSetup
             Next
         Catch Except As Exception
             If moErrLog IsNot Nothing Then
-                moErrLog.LogEvent(QUAVOVEXEventLogger.LogType.Error_Notify, QUAVOVEXEventLogger.LogTargets.LogFile, "Error in frmSelLoop.GetRecipeInUse - " & Except.ToString)
+                moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error_Notify, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LogFile, "Error in frmSelLoop.GetRecipeInUse - " & Except.ToString)
             End If
             Return False
         End Try

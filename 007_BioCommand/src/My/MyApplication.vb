@@ -12,7 +12,7 @@ Partial Class MyApplication
     Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
 
         'create a new error logging instance
-        errorLogger = New NbsEventLogger.NBSEventLogger(LocRM.GetString("StrErrorLogFile"), "Error", True)
+        errorLogger = New QuavovexEventLogger.QUAVOVEXEventLogger(LocRM.GetString("StrErrorLogFile"), "Error", True)
         errorLogger.FilterLevel = NbsEventLogger.NBSEventLogger.LogType.All
         'log at startup
         errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Startup, NbsEventLogger.NBSEventLogger.LogTargets.File, "Application started ")
