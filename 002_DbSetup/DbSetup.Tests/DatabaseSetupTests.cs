@@ -119,6 +119,7 @@ namespace DbSetup.Tests
             Assert.True(stored.DisplayDecimalHours);
             Assert.Equal(4m, stored.FolderID);
             Assert.Equal(new DateTime(2013, 11, 6, 13, 5, 0), stored.DateTime);
+            db.DeleteDb(stored, "RecipeDatabase", "Batch");
         }
 
         [Fact]

@@ -42,6 +42,10 @@ namespace BioCommandReports.Tests
 
         public void Dispose()
         {
+            DataTable rows = new DataTable();
+            db.GetDb("SELECT BatchID FROM Batch WHERE BatchName = '" + batch + "'", rows, "RecipeDatabase");
+            foreach (DataRow row in rows.Rows)
+                db.DeleteDb(new Batch { BatchID = (decimal)row[0] }, "RecipeDatabase", "Batch");
             db.DatabaseBatchDelete(batch);
         }
 
