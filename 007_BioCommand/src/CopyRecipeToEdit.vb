@@ -12,11 +12,7 @@ Public Class CopyRecipeToEdit
     Dim LocRM As New System.Resources.ResourceManager("BioCommand.MainStrings", GetType(CopyRecipeToEdit).Assembly)
     Private errorLogger As QuavovexEventLogger.QUAVOVEXEventLogger
     Dim recipe As New Recipe
-    ''' <summary>
-    ''' Field initializers run before the constructor body, so errorLogger is still Nothing when
-    ''' this object is created.
-    ''' </summary>
-    Dim db As New DbSetup.DatabaseSetup(errorLogger)
+    Dim db As DbSetup.DatabaseSetup
     Public Event ParentNotify(ByVal Sender As Object, ByVal e As System.EventArgs)
     Private gbls As GlobalVariables.GlobalVar
     Dim selectedNode As TreeNode
@@ -93,6 +89,7 @@ Public Class CopyRecipeToEdit
 
         ' Add any initialization after the InitializeComponent() call.
         errorLogger = errorLog
+        db = New DbSetup.DatabaseSetup(errorLogger)
         ' This sets the UI culture for the whole thread, not just this form. It decides which
         ' language LocRM returns strings in.
         System.Threading.Thread.CurrentThread.CurrentUICulture = culture

@@ -80,6 +80,10 @@ Partial Public Class MainForm
             ' The same node as DraggedNode, read by type; this copy is the one moved and saved.
             Dim draggedNode1 As TreeNode = CType(e.Data.GetData(GetType(TreeNode)), TreeNode)
             Dim destinationNode As TreeNode = CType(sender, TreeView).GetNodeAt(pt)
+            If destinationNode Is Nothing Then
+                MsgBox("Batch should be dropped into a folder")
+                Exit Sub
+            End If
             ' Batch nodes, their sub-nodes and the BioCommand root are never moved, and nothing is
             ' dropped into a batch or its sub-nodes; such drops fall through without a message.
             If Not (draggedNode1.Tag = "BatchNode" Or _
@@ -110,13 +114,10 @@ Partial Public Class MainForm
                 End If
 
                 ' Insert the dragged node into the new node.
-                If destinationNode Is Nothing Then
-                    MsgBox("Batch should be dropped into a folder")
-                Else
-                    ' The insert position comes from the destination's own index among its
-                    ' siblings plus one, applied to its child list.
-                    destinationNode.Nodes.Insert(destinationNode.Index + 1, draggedNode1)
-                End If
+                ' The insert position comes from the destination's own index among its
+                ' siblings plus one, applied to its child list and kept within it (.NET's Insert
+                ' clamps it; Mono's throws after the node was already removed).
+                destinationNode.Nodes.Insert(Math.Min(destinationNode.Index + 1, destinationNode.Nodes.Count), draggedNode1)
 
                 Dim dt As New DataTable     'open the batch database
                 db.GetDb(dt, "RecipeDatabase", "Batch")
@@ -194,6 +195,10 @@ Partial Public Class MainForm
             Dim pt As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))
             Dim draggedNode1 As TreeNode = CType(e.Data.GetData(GetType(TreeNode)), TreeNode)
             Dim destinationNode As TreeNode = CType(sender, TreeView).GetNodeAt(pt)
+            If destinationNode Is Nothing Then
+                MsgBox("Recipe should be dropped into a folder")
+                Exit Sub
+            End If
             If Not (draggedNode1.Tag = "BatchNode" Or _
                 draggedNode1.Tag = "BatchSubNode" Or _
                 draggedNode1.Text = "BioCommand") And _
@@ -217,11 +222,7 @@ Partial Public Class MainForm
                 End If
 
                 ' Insert the dragged node into the new node.
-                If destinationNode Is Nothing Then
-                    MsgBox("Recipe should be dropped into a folder")
-                Else
-                    destinationNode.Nodes.Insert(destinationNode.Index + 1, draggedNode1)
-                End If
+                destinationNode.Nodes.Insert(Math.Min(destinationNode.Index + 1, destinationNode.Nodes.Count), draggedNode1)
 
 
                 Dim dt As New DataTable     'open the recipe database

@@ -70,7 +70,7 @@ Public Class RecipeWizardwithtabcontrol
                 Exit Sub
             End If
             recipe.RecipeName = TextBoxRecipeName.Text
-            recipe.Description = Replace(TextBoxDescription.Text, "'", "''")
+            recipe.Description = TextBoxDescription.Text
             recipe.DateTime = DateTime.Now
             recipe.Owner = gbls.UserName
             recipe.UsedInBatch = False

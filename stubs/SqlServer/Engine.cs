@@ -68,6 +68,8 @@ namespace SqlServerStandIn
         public static void Batch(Session s, string sql, List<(string, object)> parameters, Tds w, bool inProc)
         {
             SqliteConnection con = null;
+            // A SET inside an RPC (sp_executesql) lasts only for that call, as on SQL Server.
+            bool fmtOnly = s.FmtOnly, browseMode = s.BrowseMode;
             try
             {
                 int at = 0;
@@ -87,7 +89,7 @@ namespace SqlServerStandIn
             }
             catch (SqlError e) { w.Error(e.Number, e.Message, 16); w.Done(inProc ? (byte)0xFF : (byte)0xFD, 0x03, 0, 0); }
             catch (SqliteException e) { w.Error(Number(e), e.Message, 16); w.Done(inProc ? (byte)0xFF : (byte)0xFD, 0x03, 0, 0); }
-            finally { con?.Dispose(); }
+            finally { con?.Dispose(); if (inProc) { s.FmtOnly = fmtOnly; s.BrowseMode = browseMode; } }
             if (!w.HasDone) w.Done(inProc ? (byte)0xFF : (byte)0xFD, 1, 0, 0);
             if (!inProc) w.EndBatch();
         }
