@@ -65,12 +65,6 @@ Public Class AlarmTests
             If bDict(msBatch).DataLogger IsNot Nothing Then bDict(msBatch).DataLogger.Dispose()
             bDict.Remove(msBatch)
         End If
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If TypeOf oForm Is BioCommand.AlarmOccured Or TypeOf oForm Is BioCommand.AlarmLogFrm Then oForm.Dispose()
-        Next
-        Dim oMain As BioCommand.MainForm = Global.BioCommand.My.MyProject.Forms.MainForm
-        If Not oMain.IsDisposed Then oMain.Dispose()
-        Global.BioCommand.My.MyProject.Forms.MainForm = Nothing
         For Each sTable As String In {"RunningBatches", "Batch"}
             Dim dt As New DataTable
             mDb.GetDb(dt, "RecipeDatabase", sTable)
@@ -82,6 +76,12 @@ Public Class AlarmTests
         mDb.DatabaseDelete(msBatch)
         If Not mMail.HasExited Then mMail.Kill()
         mController.Dispose()
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If TypeOf oForm Is BioCommand.AlarmOccured Or TypeOf oForm Is BioCommand.AlarmLogFrm Then oForm.Dispose()
+        Next
+        Dim oMain As BioCommand.MainForm = Global.BioCommand.My.MyProject.Forms.MainForm
+        If Not oMain.IsDisposed Then oMain.Dispose()
+        Global.BioCommand.My.MyProject.Forms.MainForm = Nothing
     End Sub
 
     Private Sub mAnswer_Tick(sender As Object, e As EventArgs) Handles mAnswer.Tick
@@ -108,10 +108,10 @@ Public Class AlarmTests
             .OPCServerTagControlMode = t & "CtrlMode", .OPCServerTagTotalizer = t & "Total", .OPCServerTagSPL = t & "SPLowLim", .OPCServerTagSPH = t & "SPHighLim"}
     End Function
 
-    ''' <summary>An enabled absolute alarm with no delay (Delay Minutes, HiHiLim, 0).</summary>
+    ''' <summary>An enabled, audible absolute alarm with no delay (Delay Minutes, HiHiLim, 0).</summary>
     Private Sub AddAlarm(ByVal LoopID As Integer, ByVal HighLimit As Single, ByVal SendEMail As Boolean, ByVal ShutDownList As String)
         mDb.AddDb(New Alarm With {.LoopID = LoopID, .Type = "ABSOLUTE", .LoLim = 0, .HiLim = HighLimit, .HiHiLim = 0, .Enable = True,
-            .Priority = CStr(SendEMail), .LoShutDownList = ShutDownList}, msBatch, "Alarm")
+            .Audible = True, .Priority = CStr(SendEMail), .LoShutDownList = ShutDownList}, msBatch, "Alarm")
     End Sub
 
     Private Function Activities() As String()
@@ -121,13 +121,17 @@ Public Class AlarmTests
     End Function
 
     Private Function Popups() As BioCommand.AlarmOccured()
-        Return Application.OpenForms.OfType(Of BioCommand.AlarmOccured)().ToArray()
+        Return Application.OpenForms.OfType(Of BioCommand.AlarmOccured)().Where(Function(f) f.LabelAlarm.Text.Contains(msBatch)).ToArray()
+    End Function
+
+    Private Function MailText() As String
+        SyncLock mMailText
+            Return mMailText.ToString()
+        End SyncLock
     End Function
 
     Private Function MailCount() As Integer
-        SyncLock mMailText
-            Return Text.RegularExpressions.Regex.Matches(mMailText.ToString(), "END MESSAGE").Count
-        End SyncLock
+        Return Text.RegularExpressions.Regex.Matches(MailText(), "END MESSAGE").Count
     End Function
 
     Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
@@ -169,8 +173,9 @@ Public Class AlarmTests
         Assert.Equal({"1 Generated", "1 Acknowledge"}, Activities())
 
         mController.Set(0, "PV", 30.0F)
-        WaitFor(Function() oBatch.CurrentAlarmDT.Rows.Count = 0)
+        WaitFor(Function() Activities().Length = 3)
         Assert.Equal({"1 Generated", "1 Acknowledge", "1 Cleared"}, Activities())
+        Assert.Equal(0, oBatch.CurrentAlarmDT.Rows.Count)
         WaitFor(Function() CInt(mController.Get(1, "Shutdown")) = 0)
         WaitFor(Function() oBatch.AlarmLog.dgvAlarmLog.Rows.Count = 3)
         Assert.Equal(0, MailCount())
@@ -183,12 +188,11 @@ Public Class AlarmTests
         mController.Set(0, "PV", 90.0F)
         Dim oBatch As Batches = StartBatch()
 
-        WaitFor(Function() MailCount() = 1)
+        WaitFor(Function() MailText().Contains("Batch: " & msBatch & ", Loop: Temp"))
+        Assert.Equal(1, MailCount())
+        Assert.Contains("Subject: BioCommand EMail Alarm", MailText())
+        Assert.Contains("To: lab@example.com", MailText())
         Assert.Equal(2, oBatch.CurrentAlarmDT.Rows.Count)
         Assert.Equal(2, Popups().Length)
-        SyncLock mMailText
-            Assert.Contains("Subject: BioCommand EMail Alarm", mMailText.ToString())
-            Assert.Contains("lab@example.com", mMailText.ToString())
-        End SyncLock
     End Sub
 End Class

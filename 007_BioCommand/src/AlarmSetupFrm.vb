@@ -352,6 +352,14 @@ Public Class AlarmSetupFrm
                 Dim cmdtext As String = "select [AliasName],[AlarmID],Alarm.LoopID,[Type],[LoLoLim],[LoLim],[HiLim],[HiHiLim],[LoShutdownlist],[HiShutdownlist],[Priority],[Enable],[Audible],Alarm.UserName,[LoopShutdownable] from Alarm,Loops where Loops.LoopID = Alarm.LoopID "
                 db.GetDb(cmdtext, alarmsDT, databaseName)
             End If
+            ' The Send eMail text ("True"/"False") is held as a Boolean in the grid: Mono's check box
+            ' cell shows and unticks only Boolean values. It is written back as the same text.
+            Dim typedDT As DataTable = alarmsDT.Clone()
+            typedDT.Columns("Priority").DataType = GetType(Boolean)
+            For Each r As DataRow In alarmsDT.Rows
+                typedDT.ImportRow(r)
+            Next
+            alarmsDT = typedDT
 
             BindingSource1.DataSource = alarmsDT
             dgvAlarms.DataSource = BindingSource1
@@ -453,10 +461,11 @@ Public Class AlarmSetupFrm
                     .HeaderText = "Send eMail"
                     .Width = 70
                     .Name = "EMail"
+                    ' The Send eMail check box is stored in the Priority field. Set before the
+                    ' column is added: Mono's grid binds a column only as it is added.
+                    .DataPropertyName = "Priority"
                 End With
                 .Columns.Add(EMailColumn)
-                ' The Send eMail check box is stored in the Priority field.
-                .Columns.Item("EMail").DataPropertyName = "Priority"
 
                 ' Update the email checkbox column style after adding it to the datagridview.
                 Dim cellStyle As New DataGridViewCellStyle
@@ -657,10 +666,14 @@ Public Class AlarmSetupFrm
     Private Sub dgvAlarms_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgvAlarms.CellFormatting
         Try
             If TypeOf dgvAlarms.Columns.Item(e.ColumnIndex) Is DataGridViewImageColumn Then
-                If Not Object.ReferenceEquals(e.Value, Nothing) Then
+                If IsDBNull(e.Value) Then
+                    ' A new row before its loop is chosen shows blank (Mono's image cell cannot
+                    ' show DBNull and would end the program while painting).
+                    e.Value = Nothing
+                    e.FormattingApplied = True
+                ElseIf Not Object.ReferenceEquals(e.Value, Nothing) Then
                     Dim valueToFormat As String = e.Value.ToString
-                    ' "True"/"False" strings map to Yes.bmp (1) and Erase.bmp (0). A DBNull value
-                    ' does not convert to Boolean; the error is logged and no image is set.
+                    ' "True"/"False" strings map to Yes.bmp (1) and Erase.bmp (0).
                     If valueToFormat = True Then
                         e.Value = ImageList1.Images.Item(1)
                         e.FormattingApplied = True
@@ -748,7 +761,9 @@ Public Class AlarmSetupFrm
     Private Sub ButtonApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonApply.Click
         AlarmsCheck()
         ' Clear keeps the columns, so the bound grid columns remain. The table is then refilled
-        ' from the database whatever AlarmsCheck returned.
+        ' from the database whatever AlarmsCheck returned. The grid sees only the refilled table
+        ' (Mono's grid, told of each step, keeps none of the new rows).
+        BindingSource1.RaiseListChangedEvents = False
         alarmsDT.Clear()
         If databaseType = "Recipe" Then
             loopsDT.Clear()
@@ -762,7 +777,8 @@ Public Class AlarmSetupFrm
             Dim cmdtext2 As String = "select [AliasName],[AlarmID],Alarm.LoopID,[Type],[LoLoLim],[LoLim],[HiLim],[HiHiLim],[LoShutdownlist],[HiShutdownlist],[Priority],[Enable],[Audible],Alarm.UserName,[LoopShutdownable] from Alarm,Loops where Loops.LoopID = Alarm.LoopID "
             db.GetDb(cmdtext2, Me.alarmsDT, databaseName)
         End If
-
+        BindingSource1.RaiseListChangedEvents = True
+        BindingSource1.ResetBindings(False)
 
     End Sub
     Private Sub AlarmSetupFrm_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize

@@ -93,11 +93,10 @@ Public Class EventLogs
             ' Load header data from main alarm table
             db.GetDb(eventLogDT, databaseName, DatabaseSetup.DatabaseTables.tblEventLogHeader.ToString)
 
-            ' Bind data grid view to data in alarm table
-            dgvEventLogs.DataSource = Me.BindingSource1
-            ' The grid is bound to the BindingSource before the source gets the table, so filling
-            ' the source raises DataBindingComplete and clears the selection.
+            ' Bind data grid view to data in alarm table. The source gets the table before the grid
+            ' is bound to it, so the grid makes its columns from the table's.
             BindingSource1.DataSource = eventLogDT
+            dgvEventLogs.DataSource = Me.BindingSource1
             BindingNavigator1.BindingSource = BindingSource1
 
             With dgvEventLogs
@@ -113,13 +112,13 @@ Public Class EventLogs
                 Next
                 .Columns("EventID").Visible = False
                 .Columns("Value").Visible = False
-                .Columns("DateTime").DefaultCellStyle.Format = "G"
+                .Columns("TimeStamp").DefaultCellStyle.Format = "G"
             End With
 
-            ' Descending DateTime order puts the newest records at the top. Columns are looked up
-            ' by name here and above, so a table without "EventID", "Value" or "DateTime" throws,
+            ' Descending TimeStamp order puts the newest records at the top. Columns are looked up
+            ' by name here and above, so a table without "EventID", "Value" or "TimeStamp" throws,
             ' and the catch logs it and skips the remaining steps.
-            dgvEventLogs.Sort(dgvEventLogs.Columns("DateTime"), System.ComponentModel.ListSortDirection.Descending)
+            dgvEventLogs.Sort(dgvEventLogs.Columns("TimeStamp"), System.ComponentModel.ListSortDirection.Descending)
 
         Catch ex As Exception
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "EventLogs.EventLogs_Load -  " + ex.ToString)

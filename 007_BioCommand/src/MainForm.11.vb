@@ -245,16 +245,16 @@ Partial Public Class MainForm
 
                 LogEvent(evStr, e.batchName, False)
 
-                'remove the just ended batch from the recipe table so that it can be available again
+                'remove the just ended batch from the running batches so that it is not resumed
                 Dim dtbl As New DataTable
-                db.GetDb(dtbl, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.RecipeDatabase.ToString)
+                db.GetDb(dtbl, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.RunningBatches.ToString)
                 ' Single quotes are doubled for the DataTable.Select filter. For example Lot'A
                 ' becomes 'Lot''A', so a quote in a batch name cannot break the expression.
                 Dim drarr As DataRow() = dtbl.Select("BatchName = '" & Replace(e.batchName, "'", "''") & "'")
                 For i = 0 To drarr.Length - 1
                     drarr(i).Delete()
                 Next
-                db.UpdateDb(dtbl, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.RecipeDatabase.ToString)
+                db.UpdateDb(dtbl, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.RunningBatches.ToString)
             ElseIf e.Text = "Reset EFT" Then
                 Dim evStr As String = "EFT Reset"
 
@@ -417,6 +417,7 @@ Partial Public Class MainForm
 
     Private Sub ParentNotify_RecipeLoops(ByVal sender As Object, ByVal e As SelLoops.ChildFormEventArgs)
         Try
+            If e.Text <> "Loops Closing" Then Exit Sub
             rDict(e.BatchName).LoopFrm = Nothing
         Catch ex As Exception
             errorLogger.LogEvent(LogType.Error, LogTargets.Any, "MainForm.ParentNotify_RecipeLoops -  " & ex.ToString)
@@ -447,6 +448,7 @@ Partial Public Class MainForm
 
     Private Sub ParentNotify_RecipeProgram(ByVal sender As Object, ByVal e As ProgramView.ChildFormEventArgs)
         Try
+            If e.Text <> "Program Closing" Then Exit Sub
             Dim progView As ProgramView.frmProgram = sender
             Dim key As String = Nothing
 

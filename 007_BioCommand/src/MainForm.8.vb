@@ -267,9 +267,7 @@ Partial Public Class MainForm
             Dim BatchTable As New DataTable
             Dim RecipeTable As New DataTable
             db.GetDb(BatchTable, batchName, DatabaseTables.EquipmentDatabase.ToString)
-            ' The recipe equipment rows are read without a RecipeID filter, so the count check
-            ' compares against every row this call returns.
-            db.GetDb(RecipeTable, "RecipeDatabase", DatabaseTables.EquipmentDatabase.ToString)
+            db.GetDb(RecipeID, RecipeTable, "RecipeDatabase", DatabaseTables.EquipmentDatabase.ToString)
             ReDim Preserve OldEquipmentIDList(RecipeTable.Rows.Count - 1)
             ReDim Preserve NewEquipmentIDList(RecipeTable.Rows.Count - 1)
             Dim count As Integer = 0

@@ -28,10 +28,9 @@ Partial Public Class MainForm
             Dim tmpdt As New DataTable
             Dim objectList As New ArrayList
             Dim tmpObjectList As New ArrayList
-            db.GetDb(objectList, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.Equipment.ToString)
+            db.GetDb(objectList, recipeID, "RecipeDatabase", DbSetup.DatabaseSetup.DatabaseTables.Equipment.ToString)
             ' Equipment goes in first because the loop rows copied next must point at the
-            ' equipment IDs given in the batch database. This call passes no recipeID, so unlike
-            ' the later tables it is not read per recipe.
+            ' equipment IDs given in the batch database.
             db.AddRecipeToBatchDb(objectList, databaseName, DbSetup.DatabaseSetup.DatabaseTables.Equipment.ToString)
 
             ' From here the Old and New ID arrays are parallel: entry i of an Old list maps to

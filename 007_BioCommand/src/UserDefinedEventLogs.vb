@@ -104,11 +104,11 @@ Public Class UserDefinedEventLogs
         Try
 
             ' The table must be filled and bound before the column loop, since the grid generates
-            ' its columns from it. If EventID, DateTime or UserName is missing, the catch skips
+            ' its columns from it. If EventID, TimeStamp or UserName is missing, the catch skips
             ' the rest of the setup, including the sort.
             db.GetDb(eventLogDT, databaseName, DbSetup.DatabaseSetup.DatabaseTables.UserDefinedEventLog.ToString)
-            dgvEventLogs.DataSource = BindingSource1
             BindingSource1.DataSource = eventLogDT
+            dgvEventLogs.DataSource = BindingSource1
             BindingNavigator1.BindingSource = BindingSource1
             With dgvEventLogs
                 .ReadOnly = True
@@ -120,7 +120,7 @@ Public Class UserDefinedEventLogs
                 Next
                 .Columns("EventID").Visible = False
                 ' "G" gives the short date and long time of the current culture.
-                .Columns("DateTime").DefaultCellStyle.Format = "G"
+                .Columns("TimeStamp").DefaultCellStyle.Format = "G"
                 If Gbls.BioCommandType <> GlobalVariables.GlobalVar.Type.Corporate Then
                     .Columns("UserName").Visible = False
 
@@ -128,7 +128,7 @@ Public Class UserDefinedEventLogs
 
             End With
             ' Newest events first.
-            dgvEventLogs.Sort(dgvEventLogs.Columns("DateTime"), System.ComponentModel.ListSortDirection.Descending)
+            dgvEventLogs.Sort(dgvEventLogs.Columns("TimeStamp"), System.ComponentModel.ListSortDirection.Descending)
 
         Catch ex As System.Exception
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.FAILURE_AUDIT, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FILE, "EventLogs.EventLogs_Load -  " & ex.ToString)
