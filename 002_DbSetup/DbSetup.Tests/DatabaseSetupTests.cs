@@ -134,6 +134,7 @@ namespace DbSetup.Tests
             db.AddDb(new RunningBatches { BatchID = key, BatchName = batch, Running = true }, "RecipeDatabase", "RunningBatches");
             Assert.Equal(1, db.UpdateDb(new RunningBatches { BatchID = key, BatchName = batch, Running = false }, "RecipeDatabase", "RunningBatches").NumberofRowsEffected);
             Assert.False(Read("RecipeDatabase", "RunningBatches").Cast<RunningBatches>().Single(r => r.BatchID == key).Running);
+            db.DeleteDb(new RunningBatches { BatchID = key }, "RecipeDatabase", "RunningBatches");
         }
 
         [Fact]
