@@ -134,15 +134,6 @@ Public Class AlarmTests
         Return Text.RegularExpressions.Regex.Matches(MailText(), "END MESSAGE").Count
     End Function
 
-    Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
-        Dim dEnd As Date = Date.Now.AddSeconds(30)
-        Do Until Condition() Or Date.Now > dEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Assert.True(Condition())
-    End Sub
-
     Private Function StartBatch() As Batches
         Dim oMain As BioCommand.MainForm = Global.BioCommand.My.MyProject.Forms.MainForm
         oMain.Show()

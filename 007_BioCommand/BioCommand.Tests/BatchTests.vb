@@ -123,15 +123,6 @@ Public Class BatchTests
         oCtrl.GetType().GetMethod(sEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCtrl, New Object() {oArgs})
     End Sub
 
-    Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
-        Dim dEnd As Date = Date.Now.AddSeconds(30)
-        Do Until Condition() Or Date.Now > dEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Assert.True(Condition())
-    End Sub
-
     Private Function RecipeID(ByVal Name As String) As Decimal
         Dim dt As New DataTable
         mDb.GetDb(dt, "RecipeDatabase", "Recipe")

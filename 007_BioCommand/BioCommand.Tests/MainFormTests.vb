@@ -64,15 +64,6 @@ Public Class MainFormTests
         Return dt.Rows(0)(2)
     End Function
 
-    Private Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
-        Dim dEnd As Date = Date.Now.AddSeconds(20)
-        Do Until Condition() Or Date.Now > dEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Assert.True(Condition())
-    End Sub
-
     ''' <summary>Starts the main window with its demo timer ticking every quarter second.</summary>
     Private Function Start() As BioCommand.MainForm
         Dim oMain As BioCommand.MainForm = Global.BioCommand.My.MyProject.Forms.MainForm
@@ -89,7 +80,7 @@ Public Class MainFormTests
         Assert.Equal(GlobalVariables.GlobalVar.Type.demo, oMain.gbls.BioCommandType)
         Assert.Equal("BioCommand", oMain.TreeViewRecipe.Nodes(0).Text)
         Assert.Equal("BioCommand", oMain.TreeViewBatch.Nodes(0).Text)
-        WaitFor(Function() DemoMinutes() >= 2)
+        WaitFor(Function() DemoMinutes() >= 2, 20)
     End Sub
 
     <Fact>
@@ -104,7 +95,7 @@ Public Class MainFormTests
     Public Sub UsedUpDemoClosesTheProgram()
         SetDemoMinutes(179)
         Dim oMain As BioCommand.MainForm = Start()
-        WaitFor(Function() oMain.IsDisposed OrElse Not oMain.Visible)
+        WaitFor(Function() oMain.IsDisposed OrElse Not oMain.Visible, 20)
         Assert.Equal(180, DemoMinutes())
     End Sub
 End Class
