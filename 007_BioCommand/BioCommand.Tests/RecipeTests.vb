@@ -250,4 +250,46 @@ Public Class RecipeTests
         Assert.Single(dt.Select("Description = 'Recipe Deleted' AND Owner = 'tester'"))   ' the row is kept, renamed
         Assert.DoesNotContain(mMain.TreeViewRecipe.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) All(n)), Function(n) n.Text = msRecipe)
     End Sub
+
+    <Fact>
+    Public Sub AlarmRowEnteredInTheGridIsSavedAndAChangeToItToo()
+        Dim dRecipe As Decimal = RecipeID(msRecipe)
+        mDb.AddDb(New Equipment With {.EquipmentName = "Bioreactor_1", .OPCServerName = "NBS.R320TCPModbus.1", .RecipeID = dRecipe}, "RecipeDatabase", "Equipment")
+        For Each sLoop As String In {"Temp", "pH"}
+            mDb.AddDb(New Loops With {.LoopName = sLoop, .AliasName = sLoop, .EquipmentID = Rows(msRecipe, "Equipment")(0)("EquipmentID"), .RecipeID = dRecipe}, "RecipeDatabase", "Loops")
+        Next
+        mMain.RecipeExplorerAdd()
+        Click(Node(msRecipe, "Alarms", "Alarms Setup"))
+        Dim oSetup As BioCommand.AlarmSetupFrm = mMain.MdiChildren.Single()
+        EditCell(oSetup.dgvAlarms, oSetup.dgvAlarms.NewRowIndex, "Loopname", "pH")
+        For Each oCell As String() In {({"NewType", "ABSOLUTE"}), ({"LoLim", "1"}), ({"HiLim", "9"})}
+            EditCell(oSetup.dgvAlarms, oSetup.dgvAlarms.CurrentCell.RowIndex, oCell(0), oCell(1))
+        Next
+        oSetup.ButtonSaveandclose.PerformClick()
+        Dim oAlarm As DataRow = Rows(msRecipe, "Alarm").Single()
+        Assert.Equal({"pH", "ABSOLUTE", "1", "9"}, {Rows(msRecipe, "Loops").Single(Function(r) r("LoopID") = oAlarm("LoopID"))("AliasName"), oAlarm("Type"), oAlarm("LoLim").ToString, oAlarm("HiLim").ToString})
+
+        Click(Node(msRecipe, "Alarms", "Alarms Setup"))
+        oSetup = mMain.MdiChildren.Single()
+        EditCell(oSetup.dgvAlarms, 0, "HiLim", "8")
+        oSetup.ButtonSaveandclose.PerformClick()
+        Assert.Equal(8.0, CDbl(Rows(msRecipe, "Alarm").Single()("HiLim")))
+    End Sub
+
+    ''' <summary>Clicks a grid cell as the mouse does, then picks the item of its drop-down or types the text into its editor.</summary>
+    Private Shared Sub EditCell(ByVal Grid As DataGridView, ByVal Row As Integer, ByVal Column As String, ByVal Text As String)
+        Dim oRect As Rectangle = Grid.GetCellDisplayRectangle(Grid.Columns(Column).Index, Row, False)
+        Dim oAt As New MouseEventArgs(MouseButtons.Left, 1, oRect.X + oRect.Width \ 2, oRect.Y + oRect.Height \ 2, 0)
+        For Each sEvent As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            Raise(Grid, sEvent, oAt)
+        Next
+        If TypeOf Grid.EditingControl Is ComboBox Then
+            Dim oCombo As ComboBox = Grid.EditingControl
+            oCombo.SelectedIndex = oCombo.FindStringExact(Text)
+        Else
+            Grid.BeginEdit(True)
+            Grid.EditingControl.Text = Text
+        End If
+        Application.DoEvents()
+    End Sub
 End Class

@@ -70,6 +70,15 @@ Public Class AlarmSetupFrm
 
     Private Function AlarmsCheck()
         Try
+            ' The pending edit reaches alarmsDT first, as when a button takes the focus on Windows
+            ' (Mono's grid keeps it until the row is left). A row that the grid added and nobody
+            ' filled in is dropped: Windows' grid never adds one, Mono's adds one as the new row is
+            ' entered.
+            dgvAlarms.EndEdit()
+            BindingSource1.EndEdit()
+            For Each r As DataRow In alarmsDT.Select("LoopID IS NULL AND LoLim IS NULL AND HiLim IS NULL", "", DataViewRowState.Added)
+                alarmsDT.Rows.Remove(r)
+            Next
             Dim rowNum As Integer
             ' rowNum also counts rows deleted in the grid, so the reported row number can be
             ' higher than the row's position on screen.
@@ -407,6 +416,7 @@ Public Class AlarmSetupFrm
                 noNoneLoopsDT = loopsDT.Copy
                 Dim LoopnameColumn As New DataGridViewComboBoxColumn
                 With LoopnameColumn
+                    .CellTemplate = New LoopNameCell
                     .DataSource = noNoneLoopsDT
                     .ValueMember = "LoopID"
                     .DisplayMember = "AliasName"
@@ -563,8 +573,11 @@ Public Class AlarmSetupFrm
 
         ' Row numberOfRows is the new-row placeholder. It shows initialValue (-1) while a cell is
         ' being edited and blank otherwise. Other rows show their own index unless store holds a
-        ' value.
-        If store.ContainsKey(e.RowIndex) Then
+        ' value. Bound cells are the data's own, and are left alone as on Windows (Mono asks for
+        ' them too in a row that has no data row yet).
+        If dgvAlarms.Columns(e.ColumnIndex).IsDataBound Then
+            Return
+        ElseIf store.ContainsKey(e.RowIndex) Then
             e.Value = store(e.RowIndex)
         ElseIf Me.newRowNeeded AndAlso e.RowIndex = Me.numberOfRows Then
             If Me.dgvAlarms.IsCurrentCellInEditMode Then
@@ -904,4 +917,18 @@ Public Class AlarmSetupFrm
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.AlarmSetupFrm_Layout -  " & ex.ToString)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The Loop Name cell stores the LoopID of the name picked, as Windows' combo cell does; Mono's
+    ''' would parse the name itself into the Decimal LoopID.
+    ''' </summary>
+    Private Class LoopNameCell
+        Inherits DataGridViewComboBoxCell
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            For Each r As DataRow In CType(DataSource, DataTable).Rows
+                If r(DisplayMember).ToString = formattedValue Then Return r(ValueMember)
+            Next
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+    End Class
 End Class
