@@ -260,7 +260,7 @@ Public Class RecipeTests
         Next
         mMain.RecipeExplorerAdd()
         Click(Node(msRecipe, "Alarms", "Alarms Setup"))
-        Dim oSetup As BioCommand.AlarmSetupFrm = mMain.MdiChildren.Single()
+        Dim oSetup As BioCommand.AlarmSetupFrm = mMain.MdiChildren.OfType(Of BioCommand.AlarmSetupFrm)().Single()
         EditCell(oSetup.dgvAlarms, oSetup.dgvAlarms.NewRowIndex, "Loopname", "pH")
         For Each oCell As String() In {({"NewType", "ABSOLUTE"}), ({"LoLim", "1"}), ({"HiLim", "9"})}
             EditCell(oSetup.dgvAlarms, oSetup.dgvAlarms.CurrentCell.RowIndex, oCell(0), oCell(1))
@@ -270,7 +270,7 @@ Public Class RecipeTests
         Assert.Equal({"pH", "ABSOLUTE", "1", "9"}, {Rows(msRecipe, "Loops").Single(Function(r) r("LoopID") = oAlarm("LoopID"))("AliasName"), oAlarm("Type"), oAlarm("LoLim").ToString, oAlarm("HiLim").ToString})
 
         Click(Node(msRecipe, "Alarms", "Alarms Setup"))
-        oSetup = mMain.MdiChildren.Single()
+        oSetup = mMain.MdiChildren.OfType(Of BioCommand.AlarmSetupFrm)().Single()
         EditCell(oSetup.dgvAlarms, 0, "HiLim", "8")
         oSetup.ButtonSaveandclose.PerformClick()
         Assert.Equal(8.0, CDbl(Rows(msRecipe, "Alarm").Single()("HiLim")))
