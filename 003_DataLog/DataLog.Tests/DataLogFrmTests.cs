@@ -3,6 +3,7 @@ using System.Data;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using DbSetup;
@@ -102,6 +103,20 @@ namespace DataLog.Tests
                 DataGridView pv = Grid(form, "dgvDisplayPV");
                 Assert.Equal(new[] { "DateTime", "pH" }, pv.Columns.Cast<DataGridViewColumn>().Select(c => c.Name));
                 Assert.Equal(T0.AddMinutes(20), pv.Rows.Cast<DataGridViewRow>().Single().Cells[0].Value);
+            }
+        }
+
+        [Fact]
+        public void TheWindowOfARunningBatchShowsRowsAsTheyAreWritten()
+        {
+            using (DataLogFrm form = Open())
+            {
+                // The window's own timer, its minute shortened.
+                ((System.Windows.Forms.Timer)typeof(DataLogFrm).GetField("Timer1", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form)).Interval = 100;
+                db.AddDb(new DbSetup.DataLog { LoopID = 1, Datetime = T0.AddMinutes(40), SP = 37, PV = 34, Mode = "Auto", Units = "C" }, batch, "DataLog");
+                for (DateTime end = DateTime.Now.AddSeconds(10); Grid(form, "dgvDataLog").Rows.Count < 7 && DateTime.Now < end; Thread.Sleep(20))
+                    Application.DoEvents();
+                Assert.Equal(T0.AddMinutes(40), Grid(form, "dgvDataLog").Rows[0].Cells["DateTime"].Value);
             }
         }
 

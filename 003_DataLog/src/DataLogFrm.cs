@@ -286,6 +286,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
 
     private void Timer1_Tick(object sender, EventArgs e)
     {
+        toolStripButtonRefresh_Click(sender, e);
     }
 
     private void dgvDataLog_DataError(object sender, DataGridViewDataErrorEventArgs e)

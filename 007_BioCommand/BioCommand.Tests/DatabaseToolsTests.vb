@@ -52,8 +52,13 @@ Public Class DatabaseToolsTests
             ElseIf TypeOf oForm Is BioCommand.DatabaseDeleteFrm Then
                 Dim oDelete As BioCommand.DatabaseDeleteFrm = oForm
                 oDelete.TextBox1.Text = msFolder
+                ' Ticked as a click leaves a box: the cell in edit and dirty, the last one not committed.
                 For Each oRow As DataGridViewRow In oDelete.dgvDatabasename.Rows
-                    If mTicks.Contains(oRow.Cells("DATABASE_NAME").Value.ToString) Then oRow.Cells("Select").Value = True
+                    If Not mTicks.Contains(oRow.Cells("DATABASE_NAME").Value.ToString) Then Continue For
+                    oDelete.dgvDatabasename.CurrentCell = oRow.Cells("Select")
+                    oDelete.dgvDatabasename.BeginEdit(False)
+                    DirectCast(oDelete.dgvDatabasename.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = True
+                    oDelete.dgvDatabasename.NotifyCurrentCellDirty(True)
                 Next
                 oButton = oDelete.ButtonbackupandDelete
             ElseIf TypeOf oForm IsNot BioCommand.MainForm AndAlso oForm.Modal Then

@@ -43,6 +43,7 @@ Public Class DatabaseDeleteFrm
             If TextBox1.Text = Nothing Then
                 MsgBox("Please select the location for backup", , "Database Backup")
             Else
+                dgvDatabasename.EndEdit()
                 Dim FilteredRows() As DataRow = dbinfoDT.Select("Select = True")
                 For Each ROW As DataRow In FilteredRows
                     ' The backup runs first, and a database is deleted only when its backup
