@@ -919,11 +919,17 @@ Public Class AlarmSetupFrm
     End Sub
 
     ''' <summary>
-    ''' The Loop Name cell stores the LoopID of the name picked, as Windows' combo cell does; Mono's
-    ''' would parse the name itself into the Decimal LoopID.
+    ''' The Loop Name cell shows the loop's name and stores the LoopID of the name picked, as Windows'
+    ''' combo cell does; Mono's would show the LoopID and parse the name itself into the LoopID.
     ''' </summary>
     Private Class LoopNameCell
         Inherits DataGridViewComboBoxCell
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            For Each r As DataRow In CType(DataSource, DataTable).Rows
+                If r(ValueMember).Equals(value) Then Return r(DisplayMember)
+            Next
+            Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+        End Function
         Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
             For Each r As DataRow In CType(DataSource, DataTable).Rows
                 If r(DisplayMember).ToString = formattedValue Then Return r(ValueMember)
