@@ -259,6 +259,62 @@ Public Class SelLoopsTests
     End Sub
 
     <Fact>
+    Public Sub ReturnAfterEditingTheLastRowsSetpointSavesItAndKeepsTheGrid()
+        Dim sBatch As String = mo.NewBatch()
+        Dim oForm As frmSelLoops = Open(sBatch, "Batch")
+        AddLoop(oForm, "TEMP")
+
+        oForm.dgvLoops.CurrentCell = oForm.dgvLoops.Rows(0).Cells("InitialSetpoint")
+        oForm.dgvLoops.BeginEdit(True)
+        oForm.dgvLoops.EditingControl.Text = "37.5"
+        ' Return in the cell's editor goes up to the grid, as the key does in the program.
+        GetType(Control).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm.dgvLoops.EditingControl, New Object() {Keys.Enter})
+        Application.DoEvents()
+        oForm.dgvLoops.DrawToBitmap(New Bitmap(oForm.dgvLoops.Width, oForm.dgvLoops.Height), oForm.dgvLoops.ClientRectangle)
+
+        Assert.Equal("TEMP_1 37.5", oForm.dgvLoops.Rows(0).Cells("AliasName").Value & " " & oForm.dgvLoops.Rows(0).Cells("InitialSetpoint").Value)
+        oForm.Close()
+        Assert.Equal(37.5, CDbl(LoopRows(sBatch).Rows(0)("InitialSetpoint")), 3)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingTheNewRowLineKeepsTheLoopsAndTheGrid()
+        Dim dID As Decimal = mo.NewRecipe(False)
+        Dim oForm As frmSelLoops = Open(mo.RecipeName(dID), "Recipe")
+        Dim oTimer As New Timer With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "BioCommand")
+                                    If oBox Is Nothing Then Exit Sub
+                                    oTimer.Stop()
+                                    oBox.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                                End Sub
+        oTimer.Start()
+
+        ' A click on the empty last line, then "< Remove" answered Yes.
+        Dim oCell As Rectangle = oForm.dgvLoops.GetCellDisplayRectangle(oForm.dgvLoops.Columns("AliasName").Index, 2, False)
+        Raise(oForm.dgvLoops, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, oCell.X + 2, oCell.Y + 2, 0))
+        oForm.btnRemove.PerformClick()
+        oForm.dgvLoops.DrawToBitmap(New Bitmap(oForm.dgvLoops.Width, oForm.dgvLoops.Height), oForm.dgvLoops.ClientRectangle)
+
+        Assert.Equal({"TEMP_9", "pH_9", ""}, oForm.dgvLoops.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("AliasName").FormattedValue)).ToArray())
+        oForm.Close()
+        Dim dtLoops As New DataTable
+        mo.Db.GetDb(dID, dtLoops, "RecipeDatabase", "Loops")
+        Assert.Equal(2, dtLoops.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AssignEquipmentsSaveAndCloseShowsInsideTheDialogAsItOpens()
+        Dim oDlg As New frmAsgnEq(mo.RecipeName(mo.NewRecipe(False)), "Recipe", mo.Log)
+        oDlg.Show()
+        Dim oAt As New Point(oDlg.Width - 150, oDlg.Height - 55), oBounds As Rectangle = oDlg.btnClose.Bounds, oClient As Size = oDlg.ClientSize
+        oDlg.Close()
+
+        Assert.Equal(oAt, oBounds.Location)
+        Assert.True(New Rectangle(Point.Empty, oClient).Contains(oBounds))
+    End Sub
+
+    <Fact>
     Public Sub RecipeUsedInABatchCannotBeUnlocked()
         Dim oForm As frmSelLoops = Open(mo.RecipeName(mo.NewRecipe(True)), "Recipe")
         oForm.ReadOnlyMode = False

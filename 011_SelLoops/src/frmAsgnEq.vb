@@ -141,6 +141,8 @@ Public Class frmAsgnEq
 
         Call FillLoopsGrid()
         BrowseServers()
+        ' The form's auto-scaling can move the button again after Resize has placed it.
+        frmAsgnEq_Resize(Me, e)
         Me.Refresh()
     End Sub
 

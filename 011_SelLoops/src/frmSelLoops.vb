@@ -718,6 +718,13 @@ Public Class frmSelLoops
             mbRefLpsBusy = True
             With dgvLoops
                 Try
+                    ' Under Mono a new-row line the user has entered stays half added through an
+                    ' unbind and breaks the rebuilt grid. With the current cell on that line (the
+                    ' second step reaches it when the first starts adding it), a new binding
+                    ' context lets the grid drop it.
+                    If .NewRowIndex >= 0 Then .CurrentCell = .Rows(.NewRowIndex).Cells("AliasName")
+                    If .NewRowIndex >= 0 Then .CurrentCell = .Rows(.NewRowIndex).Cells("AliasName")
+                    .BindingContext = New BindingContext
                     ' Unbinding and clearing also remove the two unbound columns added at the end
                     ' of the previous refresh, so they are not duplicated.
                     .DataSource = Nothing
@@ -1650,8 +1657,8 @@ Public Class frmSelLoops
             "Error in frmSelLoop.UpdateEditRow - " & excp.ToString)
         End Try
         ' The reload runs even after a failed write, so the grid always shows what the database
-        ' holds.
-        RefreshloopsGrid()
+        ' holds. It is posted, so that the grid first finishes the key (Return) that ended the edit.
+        BeginInvoke(New MethodInvoker(AddressOf RefreshloopsGrid))
     End Sub
     ''' <summary>
     ''' The loop-name box takes the node's own text rather than its full path. It accepts any text
