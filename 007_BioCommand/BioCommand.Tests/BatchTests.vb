@@ -119,10 +119,6 @@ Public Class BatchTests
         Return Nothing
     End Function
 
-    Private Shared Sub Raise(ByVal oCtrl As Control, ByVal sEvent As String, ByVal oArgs As EventArgs)
-        oCtrl.GetType().GetMethod(sEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oCtrl, New Object() {oArgs})
-    End Sub
-
     Private Function RecipeID(ByVal Name As String) As Decimal
         Dim dt As New DataTable
         mDb.GetDb(dt, "RecipeDatabase", "Recipe")

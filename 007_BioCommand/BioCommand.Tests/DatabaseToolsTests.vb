@@ -14,7 +14,8 @@ Public Class DatabaseToolsTests
     Private WithEvents mAnswer As New System.Windows.Forms.Timer With {.Interval = 200}
     Private ReadOnly msFolder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "dbtools" & Guid.NewGuid().ToString("N"))).FullName
     Private ReadOnly msKeep As String = "DbToolsA" & Guid.NewGuid().ToString("N").Substring(0, 8)
-    Private ReadOnly msFree As String = "DbToolsB" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    ' Sorts before every other database, so its row is the one current when Clear Space opens.
+    Private ReadOnly msFree As String = "0DbToolsB" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly mTicks As New List(Of String)
     Private ReadOnly mDone As New HashSet(Of Form)
     Private mMain As BioCommand.MainForm
@@ -52,13 +53,14 @@ Public Class DatabaseToolsTests
             ElseIf TypeOf oForm Is BioCommand.DatabaseDeleteFrm Then
                 Dim oDelete As BioCommand.DatabaseDeleteFrm = oForm
                 oDelete.TextBox1.Text = msFolder
-                ' Ticked as a click leaves a box: the cell in edit and dirty, the last one not committed.
-                For Each oRow As DataGridViewRow In oDelete.dgvDatabasename.Rows
-                    If Not mTicks.Contains(oRow.Cells("DATABASE_NAME").Value.ToString) Then Continue For
-                    oDelete.dgvDatabasename.CurrentCell = oRow.Cells("Select")
-                    oDelete.dgvDatabasename.BeginEdit(False)
-                    DirectCast(oDelete.dgvDatabasename.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = True
-                    oDelete.dgvDatabasename.NotifyCurrentCellDirty(True)
+                ' Ticked by the grid's own mouse events, as a click on the box does.
+                For Each sTick As String In mTicks
+                    Dim oRow As DataGridViewRow = oDelete.dgvDatabasename.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells("DATABASE_NAME").Value.ToString = sTick)
+                    Dim oRect As Rectangle = oDelete.dgvDatabasename.GetCellDisplayRectangle(oRow.Cells("Select").ColumnIndex, oRow.Index, False)
+                    Dim oAt As New MouseEventArgs(MouseButtons.Left, 1, oRect.X + oRect.Width \ 2, oRect.Y + oRect.Height \ 2, 0)
+                    For Each sEvent As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+                        Raise(oDelete.dgvDatabasename, sEvent, oAt)
+                    Next
                 Next
                 oButton = oDelete.ButtonbackupandDelete
             ElseIf TypeOf oForm IsNot BioCommand.MainForm AndAlso oForm.Modal Then
@@ -111,6 +113,14 @@ Public Class DatabaseToolsTests
         Assert.True(IO.File.Exists(IO.Path.Combine(msFolder, msFree & ".bak")))
         Assert.DoesNotContain(msFree, Databases())
         Assert.Contains(msKeep, Databases())
+    End Sub
+
+    <Fact>
+    Public Sub ClearSpaceDropsTheOneDatabaseTickedOnTheRowCurrentAtOpening()
+        mTicks.Add(msFree)
+        mMain.ClearSpaceToolStripMenuItem.PerformClick()
+        Assert.True(IO.File.Exists(IO.Path.Combine(msFolder, msFree & ".bak")))
+        Assert.DoesNotContain(msFree, Databases())
     End Sub
 
     <Fact>

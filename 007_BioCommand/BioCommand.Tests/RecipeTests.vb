@@ -110,11 +110,6 @@ Public Class RecipeTests
     End Function
 
     ''' <summary>Raises a control's own event through its On... method.</summary>
-    Private Shared Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
-        Target.GetType().GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {Args.GetType()}, Nothing).Invoke(Target, {Args})
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>Raises the tree's own mouse events, as a click on the node does.</summary>
     Private Sub Click(ByVal Target As TreeNode, Optional ByVal Button As MouseButtons = MouseButtons.Left)
         Target.EnsureVisible()

@@ -44,6 +44,7 @@ Public Class DatabaseDeleteFrm
                 MsgBox("Please select the location for backup", , "Database Backup")
             Else
                 dgvDatabasename.EndEdit()
+                BindingContext(dbinfoDT).EndCurrentEdit()
                 Dim FilteredRows() As DataRow = dbinfoDT.Select("Select = True")
                 For Each ROW As DataRow In FilteredRows
                     ' The backup runs first, and a database is deleted only when its backup
