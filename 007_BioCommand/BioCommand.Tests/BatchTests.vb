@@ -182,6 +182,25 @@ Public Class BatchTests
     End Sub
 
     <Fact>
+    Public Sub AlarmRowsEnteredInTheBatchAroundApplyAreSavedAndOneLeftInaudibleRaisesItsAlarm()
+        mController.Set(1, "Mode", 0)   ' pH holds the PV the test gives it
+        mController.Set(1, "PV", 12.0F)
+        Dim oMain As BioCommand.MainForm = Start()
+        NewBatch(oMain)
+        ClickNode(oMain, "Alarms Setup")
+        Dim oSetup As BioCommand.AlarmSetupFrm = bDict(msBatch).AlarmSetup
+        EnterAlarm(oSetup, "pH")
+        ClickCell(oSetup.dgvAlarms, 1, "Enable")
+        oSetup.ButtonApply.PerformClick()
+        EnterAlarm(oSetup, "Temp", "SP DEVIATION")
+        oSetup.ButtonSaveandclose.PerformClick()
+        Assert.Equal({"ABSOLUTE", "ABSOLUTE", "SP DEVIATION"}, Table(msBatch, "Alarm").Rows.Cast(Of DataRow)().Select(Function(r) r("Type").ToString()))
+        Dim oPopups = Function() Application.OpenForms.OfType(Of BioCommand.AlarmOccured)().Where(Function(f) f.LabelAlarm.Text.Contains("Batch: " & msBatch & ", Loop: pH")).ToArray()
+        WaitFor(Function() oPopups().Length = 1)
+        oPopups()(0).Dispose()
+    End Sub
+
+    <Fact>
     Public Sub SetpointChangedInTheSummaryReachesTheController()
         Dim oBatch As Batches = NewBatch(Start())
         Raise(oBatch.BSummaryFrm.dgvSummary, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(2, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))

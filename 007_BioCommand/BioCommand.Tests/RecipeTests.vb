@@ -109,7 +109,6 @@ Public Class RecipeTests
         Next
     End Function
 
-    ''' <summary>Raises a control's own event through its On... method.</summary>
     ''' <summary>Raises the tree's own mouse events, as a click on the node does.</summary>
     Private Sub Click(ByVal Target As TreeNode, Optional ByVal Button As MouseButtons = MouseButtons.Left)
         Target.EnsureVisible()
@@ -246,45 +245,77 @@ Public Class RecipeTests
         Assert.DoesNotContain(mMain.TreeViewRecipe.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) All(n)), Function(n) n.Text = msRecipe)
     End Sub
 
-    <Fact>
-    Public Sub AlarmRowEnteredInTheGridIsSavedAndAChangeToItToo()
+    ''' <summary>Gives the recipe a controller with the loops Temp, pH and DO, and opens its Alarms Setup from the tree.</summary>
+    Private Function OpenAlarmSetup() As BioCommand.AlarmSetupFrm
         Dim dRecipe As Decimal = RecipeID(msRecipe)
         mDb.AddDb(New Equipment With {.EquipmentName = "Bioreactor_1", .OPCServerName = "NBS.R320TCPModbus.1", .RecipeID = dRecipe}, "RecipeDatabase", "Equipment")
-        For Each sLoop As String In {"Temp", "pH"}
+        For Each sLoop As String In {"Temp", "pH", "DO"}
             mDb.AddDb(New Loops With {.LoopName = sLoop, .AliasName = sLoop, .EquipmentID = Rows(msRecipe, "Equipment")(0)("EquipmentID"), .RecipeID = dRecipe}, "RecipeDatabase", "Loops")
         Next
         mMain.RecipeExplorerAdd()
         Click(Node(msRecipe, "Alarms", "Alarms Setup"))
-        Dim oSetup As BioCommand.AlarmSetupFrm = mMain.MdiChildren.OfType(Of BioCommand.AlarmSetupFrm)().Single()
-        EditCell(oSetup.dgvAlarms, oSetup.dgvAlarms.NewRowIndex, "Loopname", "pH")
-        For Each oCell As String() In {({"NewType", "ABSOLUTE"}), ({"LoLim", "1"}), ({"HiLim", "9"})}
-            EditCell(oSetup.dgvAlarms, oSetup.dgvAlarms.CurrentCell.RowIndex, oCell(0), oCell(1))
-        Next
+        Return mMain.MdiChildren.OfType(Of BioCommand.AlarmSetupFrm)().Single()
+    End Function
+
+    Private Function AlarmLoops() As String()
+        Dim oLoops() As DataRow = Rows(msRecipe, "Loops")
+        Return Rows(msRecipe, "Alarm").Select(Function(a) oLoops.Single(Function(r) r("LoopID") = a("LoopID"))("AliasName").ToString).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub AlarmRowsEnteredInTheGridAreSavedAndChangesAndMoreRowsToo()
+        Dim oSetup As BioCommand.AlarmSetupFrm = OpenAlarmSetup()
+        EnterAlarm(oSetup, "pH")
+        EnterAlarm(oSetup, "Temp")
         oSetup.ButtonSaveandclose.PerformClick()
-        Dim oAlarm As DataRow = Rows(msRecipe, "Alarm").Single()
-        Assert.Equal({"pH", "ABSOLUTE", "1", "9"}, {Rows(msRecipe, "Loops").Single(Function(r) r("LoopID") = oAlarm("LoopID"))("AliasName"), oAlarm("Type"), oAlarm("LoLim").ToString, oAlarm("HiLim").ToString})
+        Assert.Equal({"pH", "Temp"}, AlarmLoops())
+        Dim oAlarm As DataRow = Rows(msRecipe, "Alarm")(0)
+        Assert.Equal({"ABSOLUTE", "1", "9"}, {oAlarm("Type"), oAlarm("LoLim").ToString, oAlarm("HiLim").ToString})
 
         Click(Node(msRecipe, "Alarms", "Alarms Setup"))
         oSetup = mMain.MdiChildren.OfType(Of BioCommand.AlarmSetupFrm)().Single()
         EditCell(oSetup.dgvAlarms, 0, "HiLim", "8")
+        EnterAlarm(oSetup, "DO")
         oSetup.ButtonSaveandclose.PerformClick()
-        Assert.Equal(8.0, CDbl(Rows(msRecipe, "Alarm").Single()("HiLim")))
+        Assert.Equal({"pH", "Temp", "DO"}, AlarmLoops())
+        Assert.Equal(8.0, CDbl(Rows(msRecipe, "Alarm")(0)("HiLim")))
     End Sub
 
-    ''' <summary>Clicks a grid cell as the mouse does, then picks the item of its drop-down or types the text into its editor.</summary>
-    Private Shared Sub EditCell(ByVal Grid As DataGridView, ByVal Row As Integer, ByVal Column As String, ByVal Text As String)
-        Dim oRect As Rectangle = Grid.GetCellDisplayRectangle(Grid.Columns(Column).Index, Row, False)
-        Dim oAt As New MouseEventArgs(MouseButtons.Left, 1, oRect.X + oRect.Width \ 2, oRect.Y + oRect.Height \ 2, 0)
-        For Each sEvent As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
-            Raise(Grid, sEvent, oAt)
+    <Fact>
+    Public Sub NewAlarmRowLeftWithoutTypeAndTicksGetsTheFirstTypeAndUntickedBoxesThatTheBatchCopyReads()
+        Dim oSetup As BioCommand.AlarmSetupFrm = OpenAlarmSetup()
+        EnterAlarm(oSetup, "pH", Nothing)
+        oSetup.ButtonSaveandclose.PerformClick()
+        Dim oAlarms As New ArrayList
+        mDb.GetDb(oAlarms, RecipeID(msRecipe), "RecipeDatabase", "Alarm")   ' as the recipe is copied to a new batch
+        Dim oAlarm As Alarm = oAlarms.Cast(Of Alarm)().Single()
+        Assert.Equal({"ABSOLUTE", "False", "False", "False"}, {oAlarm.Type, oAlarm.Enable.ToString, oAlarm.Audible.ToString, oAlarm.Priority})
+    End Sub
+
+    <Fact>
+    Public Sub AlarmRowDeletedFromItsRowHeaderMenuStaysDeleted()
+        Dim oSetup As BioCommand.AlarmSetupFrm = OpenAlarmSetup()
+        EnterAlarm(oSetup, "pH")
+        EnterAlarm(oSetup, "Temp")
+        DeleteRow(oSetup, 0)
+        oSetup.ButtonSaveandclose.PerformClick()
+        Assert.Equal({"Temp"}, AlarmLoops())
+
+        Click(Node(msRecipe, "Alarms", "Alarms Setup"))
+        oSetup = mMain.MdiChildren.OfType(Of BioCommand.AlarmSetupFrm)().Single()
+        DeleteRow(oSetup, 0)
+        oSetup.ButtonSaveandclose.PerformClick()
+        Assert.Empty(AlarmLoops())
+    End Sub
+
+    ''' <summary>Right-clicks the row's header as the mouse does, and picks Delete from the menu that opens.</summary>
+    Private Shared Sub DeleteRow(ByVal Setup As BioCommand.AlarmSetupFrm, ByVal Row As Integer)
+        Dim oRect As Rectangle = Setup.dgvAlarms.GetCellDisplayRectangle(-1, Row, False)
+        Dim oAt As New MouseEventArgs(MouseButtons.Right, 1, oRect.X + oRect.Width \ 2, oRect.Y + oRect.Height \ 2, 0)
+        For Each sEvent As String In {"OnMouseMove", "OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            Raise(Setup.dgvAlarms, sEvent, oAt)
         Next
-        If TypeOf Grid.EditingControl Is ComboBox Then
-            Dim oCombo As ComboBox = Grid.EditingControl
-            oCombo.SelectedIndex = oCombo.FindStringExact(Text)
-        Else
-            Grid.BeginEdit(True)
-            Grid.EditingControl.Text = Text
-        End If
-        Application.DoEvents()
+        Assert.True(Setup.ContextMenuStripDelete.Visible)
+        Setup.DeleteToolStripMenuItemDelete.PerformClick()
     End Sub
 End Class

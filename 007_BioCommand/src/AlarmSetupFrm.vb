@@ -71,9 +71,8 @@ Public Class AlarmSetupFrm
     Private Function AlarmsCheck()
         Try
             ' The pending edit reaches alarmsDT first, as when a button takes the focus on Windows
-            ' (Mono's grid keeps it until the row is left). A row that the grid added and nobody
-            ' filled in is dropped: Windows' grid never adds one, Mono's adds one as the new row is
-            ' entered.
+            ' (Mono's grid keeps it until the row is left). The empty row kept at the end for a new
+            ' alarm, and any other new row that nobody filled in, is dropped.
             dgvAlarms.EndEdit()
             BindingSource1.EndEdit()
             For Each r As DataRow In alarmsDT.Select("LoopID IS NULL AND LoLim IS NULL AND HiLim IS NULL", "", DataViewRowState.Added)
@@ -123,7 +122,8 @@ Public Class AlarmSetupFrm
             Try
                 If databaseType = "Recipe" Then
                     For Each r As System.Data.DataRow In DTNEW.Rows
-                        r("RecipeID") = recipeID
+                        ' A deleted row's fields can't be set, and it needs none to be deleted.
+                        If r.RowState <> DataRowState.Deleted Then r("RecipeID") = recipeID
                     Next
                     sqlinfo = db.UpdateDb(recipeID, DTNEW, "RecipeDatabase", "Alarm")
                 Else
@@ -161,6 +161,8 @@ Public Class AlarmSetupFrm
             ' raised only after a save succeeds.
             If AlarmsCheck() = False Then
                 e.Cancel = True
+                ' The empty row for a new alarm, which AlarmsCheck dropped, is back for the user.
+                alarmsDT.Rows.Add(alarmsDT.NewRow())
                 Return
             End If
 
@@ -369,6 +371,16 @@ Public Class AlarmSetupFrm
                 typedDT.ImportRow(r)
             Next
             alarmsDT = typedDT
+            ' What DefaultValuesNeeded gives a new row on Windows (Mono never raises it): the first
+            ' type, and boxes that are unticked, not empty.
+            alarmsDT.Columns("Type").DefaultValue = AlarmType(0)
+            For Each sBox As String In {"Priority", "Enable", "Audible"}
+                alarmsDT.Columns(sBox).DefaultValue = False
+            Next
+            ' Mono's grid loses rows entered on its new-row line after the first, so the form keeps
+            ' an empty row at the end for a new alarm instead (see CellValueChanged).
+            alarmsDT.Rows.Add(alarmsDT.NewRow())
+            dgvAlarms.AllowUserToAddRows = False
 
             BindingSource1.DataSource = alarmsDT
             dgvAlarms.DataSource = BindingSource1
@@ -703,6 +715,10 @@ Public Class AlarmSetupFrm
     End Sub
     Private Sub dgvAlarms_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvAlarms.CellValueChanged
         Try
+            ' A value in the empty last row makes it a new alarm, and a new empty row follows it.
+            If e.RowIndex = dgvAlarms.RowCount - 1 Then
+                alarmsDT.Rows.Add(alarmsDT.NewRow())
+            End If
             If e.ColumnIndex > -1 Then
                 If dgvAlarms.Columns.Item(e.ColumnIndex).HeaderText = LocRM.GetString("StrLoopName") Then
 
@@ -734,10 +750,11 @@ Public Class AlarmSetupFrm
 
     Private Sub DeleteToolStripMenuItemDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteToolStripMenuItemDelete.Click
         Try
-            ' The last grid row is the new-row placeholder, so it is never removed. Removing a
-            ' bound row marks its DataRow Deleted, which AlarmsCheck skips.
+            ' The last grid row is the empty row for a new alarm, so it is never removed. The row
+            ' is removed through the binding, as Windows' grid does (Mono's grid only drops its
+            ' line): its DataRow is marked Deleted, which AlarmsCheck skips.
             If selectedRowIndex < dgvAlarms.RowCount - 1 Then
-                dgvAlarms.Rows.RemoveAt(selectedRowIndex)
+                BindingSource1.RemoveAt(selectedRowIndex)
             End If
         Catch ex As Exception
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.DeleteToolStripMenuItemDelete_Click -  " & ex.ToString)
@@ -760,6 +777,14 @@ Public Class AlarmSetupFrm
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "AlarmLogFrm.dgvAlarms_CellMouseUp -  " & ex.ToString)
 
         End Try
+    End Sub
+
+    Private Sub dgvAlarms_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgvAlarms.MouseUp
+        ' Mono's grid raises CellMouseUp for cells only: a click on a row header is passed on here.
+        Dim hit As DataGridView.HitTestInfo = dgvAlarms.HitTest(e.X, e.Y)
+        If hit.Type = DataGridViewHitTestType.RowHeader Then
+            dgvAlarms_CellMouseUp(sender, New DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X, e.Y, e))
+        End If
     End Sub
 
     Private Sub dgvAlarms_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgvAlarms.MouseMove
@@ -790,6 +815,7 @@ Public Class AlarmSetupFrm
             Dim cmdtext2 As String = "select [AliasName],[AlarmID],Alarm.LoopID,[Type],[LoLoLim],[LoLim],[HiLim],[HiHiLim],[LoShutdownlist],[HiShutdownlist],[Priority],[Enable],[Audible],Alarm.UserName,[LoopShutdownable] from Alarm,Loops where Loops.LoopID = Alarm.LoopID "
             db.GetDb(cmdtext2, Me.alarmsDT, databaseName)
         End If
+        alarmsDT.Rows.Add(alarmsDT.NewRow())
         BindingSource1.RaiseListChangedEvents = True
         BindingSource1.ResetBindings(False)
 
