@@ -290,10 +290,15 @@ Public Class SelLoopsTests
                                 End Sub
         oTimer.Start()
 
-        ' A click on the empty last line, then "< Remove" answered Yes.
-        Dim oCell As Rectangle = oForm.dgvLoops.GetCellDisplayRectangle(oForm.dgvLoops.Columns("AliasName").Index, 2, False)
-        Raise(oForm.dgvLoops, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, oCell.X + 2, oCell.Y + 2, 0))
+        ' A click on the empty last line's Loop Name, then "< Remove" answered Yes.
+        Dim oCell As Rectangle = oForm.dgvLoops.GetCellDisplayRectangle(oForm.dgvLoops.Columns("LoopName").Index, 2, False)
+        oForm.dgvLoops.Focus()
+        For Each sEvent As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            Raise(oForm.dgvLoops, sEvent, New MouseEventArgs(MouseButtons.Left, 1, oCell.X + 2, oCell.Y + 2, 0))
+        Next
+        oForm.btnRemove.Focus()
         oForm.btnRemove.PerformClick()
+        Application.DoEvents()
         oForm.dgvLoops.DrawToBitmap(New Bitmap(oForm.dgvLoops.Width, oForm.dgvLoops.Height), oForm.dgvLoops.ClientRectangle)
 
         Assert.Equal({"TEMP_9", "pH_9", ""}, oForm.dgvLoops.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("AliasName").FormattedValue)).ToArray())

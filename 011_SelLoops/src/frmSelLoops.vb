@@ -721,9 +721,10 @@ Public Class frmSelLoops
                     ' Under Mono a new-row line the user has entered stays half added through an
                     ' unbind and breaks the rebuilt grid. With the current cell on that line (the
                     ' second step reaches it when the first starts adding it), a new binding
-                    ' context lets the grid drop it.
-                    If .NewRowIndex >= 0 Then .CurrentCell = .Rows(.NewRowIndex).Cells("AliasName")
-                    If .NewRowIndex >= 0 Then .CurrentCell = .Rows(.NewRowIndex).Cells("AliasName")
+                    ' context lets the grid drop it. A current cell the user put on that line stays
+                    ' there: moved along the line, it makes Mono cancel the row and add it again.
+                    If .NewRowIndex >= 0 And .CurrentCellAddress.Y <> .NewRowIndex Then .CurrentCell = .Rows(.NewRowIndex).Cells("AliasName")
+                    If .NewRowIndex >= 0 And .CurrentCellAddress.Y <> .NewRowIndex Then .CurrentCell = .Rows(.NewRowIndex).Cells("AliasName")
                     .BindingContext = New BindingContext
                     ' Unbinding and clearing also remove the two unbound columns added at the end
                     ' of the previous refresh, so they are not duplicated.
