@@ -692,8 +692,9 @@ Public Class AlarmSetupFrm
         Try
             If TypeOf dgvAlarms.Columns.Item(e.ColumnIndex) Is DataGridViewImageColumn Then
                 If IsDBNull(e.Value) Then
-                    ' A new row before its loop is chosen shows blank (Mono's image cell cannot
-                    ' show DBNull and would end the program while painting).
+                    ' A new row before its loop is chosen shows no image (Mono's image cell cannot
+                    ' show DBNull and would end the program while painting; it paints Nothing as
+                    ' its missing-image cross).
                     e.Value = Nothing
                     e.FormattingApplied = True
                 ElseIf Not Object.ReferenceEquals(e.Value, Nothing) Then
