@@ -56,11 +56,7 @@ Public Class DatabaseToolsTests
                 ' Ticked by the grid's own mouse events, as a click on the box does.
                 For Each sTick As String In mTicks
                     Dim oRow As DataGridViewRow = oDelete.dgvDatabasename.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells("DATABASE_NAME").Value.ToString = sTick)
-                    Dim oRect As Rectangle = oDelete.dgvDatabasename.GetCellDisplayRectangle(oRow.Cells("Select").ColumnIndex, oRow.Index, False)
-                    Dim oAt As New MouseEventArgs(MouseButtons.Left, 1, oRect.X + oRect.Width \ 2, oRect.Y + oRect.Height \ 2, 0)
-                    For Each sEvent As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
-                        Raise(oDelete.dgvDatabasename, sEvent, oAt)
-                    Next
+                    ClickCell(oDelete.dgvDatabasename, oRow.Index, "Select")
                 Next
                 oButton = oDelete.ButtonbackupandDelete
             ElseIf TypeOf oForm IsNot BioCommand.MainForm AndAlso oForm.Modal Then
