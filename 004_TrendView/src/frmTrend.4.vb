@@ -69,7 +69,7 @@ Partial Public Class frmTrend
                     tlines = tlines + 1
                 End If
             Next
-            sSQL = sSQL & ")"
+            sSQL = sSQL & ") order by DataLog.Datetime"
 
             'read the data from the database
             moDB.GetDb(sSQL, trendtable1, msDBName)
@@ -668,8 +668,8 @@ Partial Public Class frmTrend
         Try
             'Set the status to unknown for loops  which are not to be read from db
             For i = 0 To 7
-                ' Only negative IDs are cleared. A zero ID keeps its last values and text.
-                If miLoopID(i) < 0 Then
+                ' Zero and negative IDs are cleared.
+                If miLoopID(i) <= 0 Then
                     mfCurVal(i) = 0.0
                     mfSP(i) = 0.0
                     mfOU(i) = 0.0
