@@ -62,9 +62,9 @@ Partial Public Class frmTrend
                     picWidth = picGraph.ClientSize.Width - 1
 
                     ' X = 0 maps to miViewStart and X = picWidth maps to miViewEnd. With a 3600 s
-                    ' window, picWidth 599 and X = 300: 3600*300/599 = 1803.0, plus 0.5, gives
+                    ' window, picWidth 599 and X = 300: 3600*300/599 = 1803.0, rounded, gives
                     ' 1803 s after miViewStart.
-                    ipointX = CInt(iWinWidth * X / picWidth + 0.5) + miViewStart
+                    ipointX = CInt(iWinWidth * X / picWidth) + miViewStart
                     If miTimeMode = 0 Then
                         txtEFT.Text = SecondsToHHMM(ipointX)
                     Else
@@ -397,6 +397,7 @@ Partial Public Class frmTrend
         If frmEnterEv.DialogResult <> DialogResult.Cancel Then
             UserEv = New DbSetup.UserDefinedEventLog()
             UserEv.Comments = frmEnterEv.EventDescription
+            frmEnterEv.Dispose()
             frmEnterEv = Nothing
             ' The timestamp is taken after the dialog closes, not when it opened.
             UserEv.TimeStamp = Now
@@ -413,6 +414,8 @@ Partial Public Class frmTrend
             AddEventDataLog(UserEv.TimeStamp)               'Draw vertical line on graph at User Event TimeStamp
 
             ReadUserEvents()
+        Else
+            frmEnterEv.Dispose()
         End If
     End Sub
 
@@ -432,10 +435,14 @@ Partial Public Class frmTrend
         memtop = Me.PointToScreen(memtop)
         memgrahics = Me.CreateGraphics()
         memsize = New Size(ClientSize.Width, memwidth - memHeight + 1)
+        If Not memImage Is Nothing Then memImage.Dispose()
         memImage = New Bitmap(ClientSize.Width, memwidth - memHeight + 1, memgrahics)
+        memgrahics.Dispose()
         ' CopyFromScreen copies screen pixels, so anything lying over the form at that spot ends
         ' up in the image.
-        Graphics.FromImage(memImage).CopyFromScreen(memtop.X, memtop.Y, 0, 0, memsize)
+        Using imgGraphics As Graphics = Graphics.FromImage(memImage)
+            imgGraphics.CopyFromScreen(memtop.X, memtop.Y, 0, 0, memsize)
+        End Using
         My.Computer.Clipboard.SetImage(memImage)
     End Sub
 
@@ -454,7 +461,10 @@ Partial Public Class frmTrend
         memsize = New Size(ClientSize.Width, memwidth - memHeight + 1)
         ' memImage is kept in a field because PD_PrintPage reads it while printing.
         memImage = New Bitmap(ClientSize.Width, memwidth - memHeight + 1, memgrahics)
-        Graphics.FromImage(memImage).CopyFromScreen(memtop.X, memtop.Y, 0, 0, memsize)
+        memgrahics.Dispose()
+        Using imgGraphics As Graphics = Graphics.FromImage(memImage)
+            imgGraphics.CopyFromScreen(memtop.X, memtop.Y, 0, 0, memsize)
+        End Using
 
         PD = New System.Drawing.Printing.PrintDocument()
         PPD = New PrintDialog()
@@ -466,6 +476,7 @@ Partial Public Class frmTrend
         End If
         ' PD is disposed whether or not the user printed, and a new one is made on each click.
         PD.Dispose()
+        memImage.Dispose()
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
