@@ -300,9 +300,10 @@ Public Class SynElement
             If e.X < iMouseX And e.Y < iMouseY Then
                 ' Scale from the stretched picture box to bitmap pixels, e.g. a 53x80 box showing
                 ' a 106x160 bitmap maps a click at (10, 20) to pixel (20, 40).
-                iMouseX = e.X * oBmp.Width / iMouseX
-                iMouseY = e.Y * oBmp.Height / iMouseY
+                iMouseX = e.X * oBmp.Width \ iMouseX
+                iMouseY = e.Y * oBmp.Height \ iMouseY
                 oPt = oBmp.GetPixel(iMouseX, iMouseY)
+                oBmp.Dispose()
                 ' Capture is set so the matching moves and release also go to the host.
                 If oPt.Equals(moBkClr) Then
                     ' Adding Left and Top turns element coordinates into coordinates of this
@@ -312,6 +313,8 @@ Public Class SynElement
                     mbMouseCapture = True
                     Exit Sub
                 End If
+            Else
+                oBmp.Dispose()
             End If
         End If
 
