@@ -145,6 +145,7 @@ Public Class clsLine
         End Get
         Set(ByVal moForm As Form)
             moHost = moForm
+            If moSizer IsNot Nothing Then moSizer.Dispose()
             ' Each time Host is set, a new set of sizer boxes is created on that form. Until Host
             ' is set, ShowSizers and HideSizers do nothing.
             moSizer = New clsSizerControl(moHost)
@@ -458,6 +459,7 @@ Public Class clsLine
             Dim SolidBrush As New SolidBrush(miColor)
             G.FillPath(SolidBrush, MyPath)
             SolidBrush.Dispose()
+            MyPath.Dispose()
         End If
         If Style = LineEndStyle.Dot Then
             ' get a ball drawn in at end
