@@ -278,6 +278,7 @@ Public Class clsSizerControl
                 pbox = CType(Me(0), PictureBox)
                 HostForm.Controls.Remove(pbox)
                 List.Remove(pbox)
+                pbox.Dispose()
                 pbox = Nothing
             Next
 
