@@ -205,6 +205,7 @@ Partial Public Class frmSynoptic
                 thisLine.DrawNoDiag(g)
             End If
         Next
+        g.Dispose()
         Me.Refresh()
     End Sub
 
@@ -219,6 +220,7 @@ Partial Public Class frmSynoptic
                 thisLine.DrawNoDiag(g)
             End If
         Next
+        g.Dispose()
         Me.Refresh()
     End Sub
 
@@ -233,6 +235,7 @@ Partial Public Class frmSynoptic
                 thisLine.DrawNoDiag(g)
             End If
         Next
+        g.Dispose()
         Me.Refresh()
     End Sub
 
