@@ -208,10 +208,10 @@ Partial Public Class frmSynoptic
             If InpStr <> "" Then
                 iPos = InStr(InpStr, CharSeparator)
                 ' A field must be followed by "|". A last field with no trailing "|" returns "".
-                ' An empty field (iPos = 1) also returns "" and is not consumed, so every later
-                ' call on the same string returns "" too. Example: "A|B|" yields "A", "B", then
+                ' An empty field (iPos = 1) also returns "" and is consumed, so later calls read
+                ' the fields after it. Example: "A|B|" yields "A", "B", then
                 ' "".
-                If iPos > 1 Then  'There's a segment (and therefore a separator) remaining.
+                If iPos > 0 Then  'There's a segment (and therefore a separator) remaining.
                     strSeg = Microsoft.VisualBasic.Left(InpStr, iPos - 1)
                     InpStr = Microsoft.VisualBasic.Right(InpStr, Len(InpStr) - iPos)
                 End If
@@ -433,6 +433,10 @@ Partial Public Class frmSynoptic
         Catch ex As Exception
             If Not moErrLog Is Nothing Then
                 moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.EventError, NbsEventLogger.NBSEventLogger.LogTargets.File, "Error in frmSynoptic - SynElement Properties - " & ex.ToString)
+            End If
+        Finally
+            If Not fSet Is Nothing Then
+                fSet.Dispose()
             End If
         End Try
     End Sub
@@ -669,9 +673,11 @@ Partial Public Class frmSynoptic
         Dim ScrnSize As Size = New Drawing.Size(Me.ClientSize.Width, Me.ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height)
 
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height, g)
+        g.Dispose()
 
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         memGraphics.CopyFromScreen(ptScreen.X, ptScreen.Y, 0, 0, ScrnSize)
+        memGraphics.Dispose()
 
         PD = New System.Drawing.Printing.PrintDocument
         PPD = New PrintDialog
@@ -682,6 +688,7 @@ Partial Public Class frmSynoptic
             PD.Print()
         End If
         PD.Dispose()
+        memImage.Dispose()
     End Sub
 
     Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
@@ -695,10 +702,15 @@ Partial Public Class frmSynoptic
 
         g = Me.CreateGraphics()
 
+        If Not memImage Is Nothing Then
+            memImage.Dispose()
+        End If
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height, g)
+        g.Dispose()
 
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         memGraphics.CopyFromScreen(ptScreen.X, ptScreen.Y, 0, 0, ScrnSize)
+        memGraphics.Dispose()
         ' Copies the same screen region as printing, but puts it on the clipboard as an image.
         My.Computer.Clipboard.SetImage(memImage)
 
