@@ -43,8 +43,9 @@ Public Class synLabel
     End Property
 
     Public Overrides Sub DoCustomPropertyDialog()
-        ' InputBox returns an empty string on Cancel, and that becomes the label text.
-        msLblText = InputBox("Enter label text.", "Synoptic Label", msLblText)
+        ' InputBox returns an empty string on Cancel, so an empty result keeps the current label text.
+        Dim sText As String = InputBox("Enter label text.", "Synoptic Label", msLblText)
+        If sText <> "" Then msLblText = sText
         Me.Refresh()
     End Sub
 
