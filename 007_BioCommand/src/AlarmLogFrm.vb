@@ -227,9 +227,12 @@ Public Class AlarmLogFrm
         Dim formSize As Size = New Size(Me.ClientSize.Width, Me.ClientSize.Height)
         ' The bitmap takes the client size. CopyFromScreen copies screen pixels, so any window
         ' covering the form ends up in the image.
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, g)
+        g.Dispose()
         Dim mg As Graphics = Graphics.FromImage(memImage)
         mg.CopyFromScreen(loc.X, loc.Y, 0, 0, formSize)
+        mg.Dispose()
         My.Computer.Clipboard.SetImage(memImage)
 
     End Sub
@@ -247,8 +250,10 @@ Public Class AlarmLogFrm
         g = Me.CreateGraphics()
         Dim formSize As Size = New Size(Me.ClientSize.Width, Me.ClientSize.Height)
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, g)
+        g.Dispose()
         Dim mg As Graphics = Graphics.FromImage(memImage)
         mg.CopyFromScreen(loc.X, loc.Y, 0, 0, formSize)
+        mg.Dispose()
 
         PD = New System.Drawing.Printing.PrintDocument
         PPD = New PrintDialog
@@ -262,6 +267,7 @@ Public Class AlarmLogFrm
 
         ' The print document is disposed whether or not the dialog returned OK.
         PD.Dispose()
+        memImage.Dispose()
 
     End Sub
 
