@@ -17,7 +17,7 @@ Public Class BatchSummary
 
     Public Event ParentNotify(ByVal Sender As Object, ByVal e As ChildFormEventArgs)
 
-    Dim database As New DatabaseSetup(errorLogger)
+    Dim database As DatabaseSetup
     Dim _startTime As Date
     Dim memImage As Bitmap
 
@@ -201,6 +201,7 @@ Public Class BatchSummary
             runningBatch = True
             dataLogger = datalog
             errorLogger = errorLog
+            Me.database = New DatabaseSetup(errorLogger)
             ' The title is built from resource strings around the batch name, and ReadOnlyMode
             ' rebuilds it the same way. Printing uses Me.Text as its heading.
             formText = LocRM.GetString("StrBatch") + LocRM.GetString("StrColon") + " " + db + "  " + LocRM.GetString("StrDashes") + " " + LocRM.GetString("StrBatchSummary")
@@ -221,71 +222,82 @@ Public Class BatchSummary
             If e.ColumnIndex = 2 Then
                 ' A header click gives RowIndex -1.
                 If e.RowIndex >= 0 Then
-                    Dim chngSetpt As New ChangeSetpoint(LocRM.GetString("StrChangeSetpoint"), CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(2)), db, errorLogger, culture, gbls, False)
+                    Using chngSetpt As New ChangeSetpoint(LocRM.GetString("StrChangeSetpoint"), CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(2)), db, errorLogger, culture, gbls, False)
                     chngSetpt.StartPosition = FormStartPosition.CenterParent
                     chngSetpt.ShowDialog()
                     Dim f As Single
                     ' In VB, a String compared with Nothing is treated as empty, so an empty box
                     ' raises no event.
                     If chngSetpt.TextBoxSP.Text <> Nothing Then
-                        ' If the text is not numeric, f stays 0 and the event below is still
-                        ' raised.
+                        ' If the text is not numeric, no event is raised.
                         If IsNumeric(chngSetpt.TextBoxSP.Text) Then
                             f = CSng(chngSetpt.TextBoxSP.Text)
+                        Else
+                            Exit Sub
                         End If
                         Dim evnt As New ChildFormEventArgs("Setpoint Changed", db, f)
                         ' The sender is the loop's DataRow, not this form.
                         RaiseEvent ParentNotify(CurrentStatusdt.Rows(e.RowIndex), evnt)
                     End If
+                    End Using
                 End If
 
             ElseIf e.ColumnIndex = 12 Then
                 If e.RowIndex >= 0 Then
-                    Dim chngSetpt As New ChangeSetpoint("Change Proportional Gain of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(12)), db, errorLogger, culture, gbls, False)
+                    Using chngSetpt As New ChangeSetpoint("Change Proportional Gain of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(12)), db, errorLogger, culture, gbls, False)
                     chngSetpt.StartPosition = FormStartPosition.CenterParent
                     chngSetpt.ShowDialog()
                     Dim f As Single
                     If chngSetpt.TextBoxSP.Text <> Nothing Then
                         If IsNumeric(chngSetpt.TextBoxSP.Text) Then
                             f = CSng(chngSetpt.TextBoxSP.Text)
+                        Else
+                            Exit Sub
                         End If
                         Dim evnt As New ChildFormEventArgs("PGain Changed", db, f)
                         RaiseEvent ParentNotify(CurrentStatusdt.Rows(e.RowIndex), evnt)
                     End If
+                    End Using
                 End If
 
             ElseIf e.ColumnIndex = 13 Then
                 If e.RowIndex >= 0 Then
-                    Dim chngSetpt As New ChangeSetpoint("Change Integral Gain of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(13)), db, errorLogger, culture, gbls, False)
+                    Using chngSetpt As New ChangeSetpoint("Change Integral Gain of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(13)), db, errorLogger, culture, gbls, False)
                     chngSetpt.StartPosition = FormStartPosition.CenterParent
                     chngSetpt.ShowDialog()
                     Dim f As Single
                     If chngSetpt.TextBoxSP.Text <> Nothing Then
                         If IsNumeric(chngSetpt.TextBoxSP.Text) Then
                             f = CSng(chngSetpt.TextBoxSP.Text)
+                        Else
+                            Exit Sub
                         End If
                         Dim evnt As New ChildFormEventArgs("IGain Changed", db, f)
                         RaiseEvent ParentNotify(CurrentStatusdt.Rows(e.RowIndex), evnt)
                     End If
+                    End Using
                 End If
 
             ElseIf e.ColumnIndex = 14 Then
                 If e.RowIndex >= 0 Then
-                    Dim chngSetpt As New ChangeSetpoint("Change Derivative Gain of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(14)), db, errorLogger, culture, gbls, False)
+                    Using chngSetpt As New ChangeSetpoint("Change Derivative Gain of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(14)), db, errorLogger, culture, gbls, False)
                     chngSetpt.StartPosition = FormStartPosition.CenterParent
                     chngSetpt.ShowDialog()
                     Dim f As Single
                     If chngSetpt.TextBoxSP.Text <> Nothing Then
                         If IsNumeric(chngSetpt.TextBoxSP.Text) Then
                             f = CSng(chngSetpt.TextBoxSP.Text)
+                        Else
+                            Exit Sub
                         End If
                         Dim evnt As New ChildFormEventArgs("DGain Changed", db, f)
                         RaiseEvent ParentNotify(CurrentStatusdt.Rows(e.RowIndex), evnt)
                     End If
+                    End Using
                 End If
             ElseIf e.ColumnIndex = 11 Then
                 If e.RowIndex >= 0 Then
-                    Dim chngSetpt As New ChangeSetpoint("Change Dead Band of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(11)), db, errorLogger, culture, gbls, False)
+                    Using chngSetpt As New ChangeSetpoint("Change Dead Band of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(11)), db, errorLogger, culture, gbls, False)
                     chngSetpt.StartPosition = FormStartPosition.CenterParent
                     chngSetpt.ShowDialog()
 
@@ -294,7 +306,7 @@ Public Class BatchSummary
                         If IsNumeric(chngSetpt.TextBoxSP.Text) Then
                             f = CSng(chngSetpt.TextBoxSP.Text)
                         Else
-                            ' Unlike the SP and gain branches, non-numeric text here raises no
+                            ' As in the SP and gain branches, non-numeric text here raises no
                             ' event.
                             Exit Sub
                         End If
@@ -303,6 +315,7 @@ Public Class BatchSummary
                         Dim evnt As New ChildFormEventArgs("DBGain Changed", db, f)
                         RaiseEvent ParentNotify(CurrentStatusdt.Rows(e.RowIndex), evnt)
                     End If
+                    End Using
 
 
                 End If
@@ -312,7 +325,7 @@ Public Class BatchSummary
                     If e.RowIndex >= 0 Then
                         ' The current value shown is item 9, not the clicked column 5, and the
                         ' last argument is True only for this mode dialog.
-                        Dim chngSetpt As New ChangeSetpoint("Change Control Mode of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(9)), db, errorLogger, culture, gbls, True)
+                        Using chngSetpt As New ChangeSetpoint("Change Control Mode of Loop : ", CurrentStatusdt.Rows(e.RowIndex).Item(1).ToString, CSng(CurrentStatusdt.Rows(e.RowIndex).Item(9)), db, errorLogger, culture, gbls, True)
                         chngSetpt.StartPosition = FormStartPosition.CenterParent
                         chngSetpt.ShowDialog()
                         Dim f As Single
@@ -325,6 +338,7 @@ Public Class BatchSummary
                             Dim evnt As New ChildFormEventArgs("CntrlMode Changed", db, f)
                             RaiseEvent ParentNotify(CurrentStatusdt.Rows(e.RowIndex), evnt)
                         End If
+                        End Using
                     End If
                 End If
             End If
@@ -440,8 +454,12 @@ Public Class BatchSummary
         Dim size As Size = New Size(ClientSize.Width, ClientSize.Height)
         ' memImage is a field because PD_PrintPage draws it after this method has started the
         ' print.
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(ClientSize.Width, ClientSize.Height, grafix)
-        Graphics.FromImage(memImage).CopyFromScreen(surface.X, surface.Y, 0, 0, size)
+        grafix.Dispose()
+        Using g As Graphics = Graphics.FromImage(memImage)
+            g.CopyFromScreen(surface.X, surface.Y, 0, 0, size)
+        End Using
         My.Computer.Clipboard.SetImage(memImage)
     End Sub
 
@@ -451,9 +469,12 @@ Public Class BatchSummary
         Dim grafix As Graphics = CreateGraphics()
         Dim size As Size = New Size(ClientSize.Width, ClientSize.Height)
         memImage = New Bitmap(ClientSize.Width, ClientSize.Height, grafix)
+        grafix.Dispose()
         ' The screen is grabbed before the print dialog opens, so the dialog itself is not in the
         ' image.
-        Graphics.FromImage(memImage).CopyFromScreen(surface.X, surface.Y, 0, 0, size)
+        Using g As Graphics = Graphics.FromImage(memImage)
+            g.CopyFromScreen(surface.X, surface.Y, 0, 0, size)
+        End Using
 
         ' PD is declared WithEvents, so assigning a new PrintDocument hooks PD_PrintPage to it.
         PD = New PrintDocument()
@@ -467,6 +488,8 @@ Public Class BatchSummary
         End If
 
         PD.Dispose()
+        memImage.Dispose()
+        PPD.Dispose()
     End Sub
 
     Private Sub PD_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PD.PrintPage
