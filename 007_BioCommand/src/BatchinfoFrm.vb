@@ -435,10 +435,11 @@ Public Class BatchinfoFrm
             Dim childevent As New ChildFormEventArgs("Datalog Interval Changed", batchName, value)
             RaiseEvent ParentNotify("Datalog Interval Changed", childevent)
             MsgBox("Data Log interval changed to " & ComboBoxDataLogInterval.SelectedValue & " Minutes")
-            Me.Cursor = Cursors.Default
         Catch ex As Exception
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Errors, NbsEventLogger.NBSEventLogger.LogTargets.Database, "BatchInfoFrm.ComboBoxDataLogInterval_SelectedIndexChanged -  " + ex.ToString)
-
+            MsgBox("Data Log interval could not be changed")
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
 
     End Sub
