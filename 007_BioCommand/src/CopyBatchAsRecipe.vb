@@ -6,7 +6,7 @@ Public Class CopyBatchAsRecipe
     Private errorLogger As NbsEventLogger.NBSEventLogger
 
     Private recipe As New DbSetup.Recipe
-    Dim db As New DbSetup.DatabaseSetup(errorLogger)
+    Dim db As DbSetup.DatabaseSetup
     Public Event ParentNotify(ByVal Sender As Object, ByVal e As EventArgs)
     Private gbls As GlobalVariables.GlobalVar
     Dim selectedNode As TreeNode
@@ -396,6 +396,7 @@ Public Class CopyBatchAsRecipe
 
         Catch ex As Exception
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.System, "CopyBatchAsRecipe.copyBatchToRecipe -  " & ex.ToString)
+            MsgBox("The batch could not be copied as a recipe", , "Copy Batch")
         End Try
     End Sub
 
@@ -425,6 +426,7 @@ Public Class CopyBatchAsRecipe
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         errorLogger = errorLog
+        db = New DbSetup.DatabaseSetup(errorLogger)
         ' Add any initialization after the InitializeComponent() call.
         Threading.Thread.CurrentThread.CurrentUICulture = culture
         gbls = gbl
@@ -440,7 +442,7 @@ Public Class CopyBatchAsRecipe
     End Property
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        MainForm.CreateNewFolder(selectedNode, TreeViewFolder)
+        MainForm.CreateNewFolder(TreeViewFolder.SelectedNode, TreeViewFolder)
     End Sub
 
 
@@ -465,8 +467,8 @@ Public Class CopyBatchAsRecipe
             ElseIf e.Button = System.Windows.Forms.MouseButtons.Left = True Then
                 Dim tn As System.Windows.Forms.TreeNode = TreeViewFolder.GetNodeAt(e.X, e.Y)
                 If Not tn Is Nothing Then
-                    ' Both the New Folder button and the menu use selectedNode, which is set only
-                    ' by mouse clicks, not by keyboard selection.
+                    ' The menu uses selectedNode, which is set only by mouse clicks, not by
+                    ' keyboard selection.
                     selectedNode = tn
                 End If
             End If
