@@ -146,10 +146,13 @@ Public Class CurrentAlarmsFrm
         Dim g As Graphics
         g = Me.CreateGraphics
         Dim sz As New Size(Me.ClientSize.Width, Me.ClientSize.Height)
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, g)
+        g.Dispose()
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         ' This copies screen pixels, so any window covering this form is captured too.
         memGraphics.CopyFromScreen(p.X, p.Y, 0, 0, sz)
+        memGraphics.Dispose()
         My.Computer.Clipboard.SetImage(memImage)
     End Sub
 
@@ -161,8 +164,10 @@ Public Class CurrentAlarmsFrm
         Dim sz As New Size(Me.ClientSize.Width, Me.ClientSize.Height)
         ' The bitmap is kept in a field because PD_PrintPage draws it later, during Print.
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, g)
+        g.Dispose()
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         memGraphics.CopyFromScreen(p.X, p.Y, 0, 0, sz)
+        memGraphics.Dispose()
         PD = New Printing.PrintDocument
         PPD = New PrintDialog
         PPD.Document = PD
@@ -171,6 +176,7 @@ Public Class CurrentAlarmsFrm
             PD.Print()
         End If
         PD.Dispose()
+        memImage.Dispose()
     End Sub
 
     Private Sub PD_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PD.PrintPage
