@@ -25,7 +25,8 @@ Public Class DatabaseBackupFrm
     Private Sub DatabaseBackupFrm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             db = New DatabaseSetup(errorLogger)
-            db.GetDatabaseInfo(dbinfoDT)
+            Dim SqlInformation As SqlInformation = db.GetDatabaseInfo(dbinfoDT)
+            If SqlInformation.SqlError <> SqlInformation.SqlExceptionType.NoError Then Throw New Exception(SqlInformation.ExceptionMessage)
             For Each rw As DataRow In dbinfoDT.Rows()
                 ' The SQL Server system databases are dropped so only user databases get backed
                 ' up.
@@ -38,6 +39,8 @@ Public Class DatabaseBackupFrm
             dbinfoDT.AcceptChanges()
         Catch ex As Exception
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.PrintDebug, NbsEventLogger.NBSEventLogger.LogTargets.File, "DatabaseBackupFrm.DatabaseBackupFrm_Load -  " & ex.ToString)
+            MsgBox("The list of databases could not be read. Error - " & ex.Message, , "Database Backup")
+            Buttonbackup.Enabled = False
         End Try
     End Sub
 
