@@ -7,7 +7,7 @@ Public Class EquipmentControl
     Private errorLogger As QuavovexEventLogger.QUAVOVEXEventLogger
     Public Event ParentNotify(ByVal Sender As Object, ByVal e As ChildFormEventArgs) ' raises notification events
     Public Event RequestUnlock(ByVal Sender As Object, ByVal e As ChildFormEventArgs)
-    Private db As New DbSetup.DatabaseSetup(errorLogger)
+    Private db As DbSetup.DatabaseSetup
     Private dtEquip As New DataTable
     Private Lock As New DataGridViewButtonColumn
     Private gbls As GlobalVariables.GlobalVar
@@ -196,6 +196,7 @@ Public Class EquipmentControl
             runningBatch = True
             dataLogger = datalog
             errorLogger = errorLog
+            db = New DbSetup.DatabaseSetup(errorLogger)
             gbls = gbl
             Me.Text = LocRM.GetString("StrBatch") & LocRM.GetString("StrColon") & " " & database & "  " & LocRM.GetString("StrDashes") & " " & LocRM.GetString("StrEquipmentControl")
 
@@ -369,6 +370,7 @@ Public Class EquipmentControl
         Dim sz As New Size(Me.ClientSize.Width, Me.ClientSize.Height)
 
         ' Kept in a field because PD_PrintPage draws it after this method returns.
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, gfx)
 
         ' create a Graphics instance from the picturebox
@@ -376,6 +378,8 @@ Public Class EquipmentControl
 
         ' copy the screen image to the bitmap
         picbitmap.CopyFromScreen(pnt.X, pnt.Y, 0, 0, sz)
+        picbitmap.Dispose()
+        gfx.Dispose()
 
         ' copy the bitmap to the clipboard
         My.Computer.Clipboard.SetImage(memImage)
@@ -401,6 +405,8 @@ Public Class EquipmentControl
 
         ' copy the screen image to the bitmap
         picbitmap.CopyFromScreen(pnt.X, pnt.Y, 0, 0, sz)
+        picbitmap.Dispose()
+        gfx.Dispose()
         ' print the document
         PD = New Printing.PrintDocument
         PPD = New PrintDialog
@@ -410,6 +416,8 @@ Public Class EquipmentControl
             PD.Print()
         End If
         PD.Dispose()
+        memImage.Dispose()
+        PPD.Dispose()
 
     End Sub
 
