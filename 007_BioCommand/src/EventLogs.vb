@@ -9,7 +9,7 @@ Public Class EventLogs
     Private databaseName As String
     Private databaseType As String
     Private recipeID As Decimal
-    Private db As New DatabaseSetup(errorLogger)
+    Private db As DatabaseSetup
     Private eventLogDT As New DataTable
     Private errorLogger As NbsEventLogger.NBSEventLogger
     ''' <summary>
@@ -45,6 +45,7 @@ Public Class EventLogs
             databaseType = type
 
             errorLogger = errorLog
+            db = New DatabaseSetup(errorLogger)
             Me.Text = LocRM.GetString("StrBatch") & LocRM.GetString("StrColon") & " " & databaseName & "  " & LocRM.GetString("StrDashes") & " " & LocRM.GetString("StrEventLog")
         Catch ex As Exception
             errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Error, NbsEventLogger.NBSEventLogger.LogTargets.File, "EventLogs.new -  " + ex.ToString())
@@ -184,10 +185,13 @@ Public Class EventLogs
         Dim bounds As New Size(ClientSize.Width, ClientSize.Height)
         ' CopyFromScreen takes the pixels currently on screen at the client area, so any window
         ' covering this one at that moment is captured too.
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(ClientSize.Width, ClientSize.Height, graphicsSource)
+        graphicsSource.Dispose()
         Dim graphicsDest As Graphics = Graphics.FromImage(memImage)
         graphicsDest.CopyFromScreen(upperLeftDestination.X, upperLeftDestination.Y, _
                         0, 0, bounds)
+        graphicsDest.Dispose()
 
         ' memImage stays in the field after copying. Print takes a fresh capture before use.
         My.Computer.Clipboard.SetImage(memImage)
@@ -204,9 +208,11 @@ Public Class EventLogs
         Dim graphicsSource As Graphics = CreateGraphics()
         Dim bounds As New Size(ClientSize.Width, ClientSize.Height)
         memImage = New Bitmap(ClientSize.Width, ClientSize.Height, graphicsSource)
+        graphicsSource.Dispose()
         Dim graphicsDest As Graphics = Graphics.FromImage(memImage)
         graphicsDest.CopyFromScreen(upperLeftDestination.X, upperLeftDestination.Y, _
                         0, 0, bounds)
+        graphicsDest.Dispose()
 
         ' You can print to the default printer without the printdialog.
         PD = New Drawing.Printing.PrintDocument
@@ -231,6 +237,8 @@ Public Class EventLogs
         ' The document is disposed whether or not the dialog was confirmed. The next click makes a
         ' new one.
         PD.Dispose()
+        memImage.Dispose()
+        PPD.Dispose()
     End Sub
     ''' <summary>
     ''' HasMorePages is never set, so exactly one page prints. The title is drawn at (75,75) and the
