@@ -103,7 +103,7 @@ Public Class Impersonator
                 Throw New Win32Exception(Marshal.GetLastWin32Error())
             End If
             ' This runs while impersonating. A user with no group still gets CheckSecurity, and
-            ' errors here are logged, not rethrown, so the logon counts as done.
+            ' errors here are logged and rethrown, so the logon fails.
             Try
                 MainForm.GetCurrentUser()
                 If MainForm.gbls.UserGroup = Nothing Then
@@ -113,6 +113,7 @@ Public Class Impersonator
                 MainForm.CheckSecurity()
             Catch ex As Exception
                 errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Warning, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Impersonator.ImpersonateValidUser -  " & ex.ToString)
+                Throw
             End Try
 
         Catch ex As Exception
@@ -120,6 +121,7 @@ Public Class Impersonator
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Warning, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Impersonator.ImpersonateValidUser -  " & ex.ToString)
             ' Rethrowing out of the constructor skips Me.Close in OK_Click, so a failed logon
             ' leaves the dialog open.
+            UndoImpersonation()
             Throw
         Finally
             ' Both raw handles are closed on every path, including success.
@@ -128,6 +130,9 @@ Public Class Impersonator
             End If
             If tokenDuplicate <> IntPtr.Zero Then
                 CloseHandle(tokenDuplicate)
+            End If
+            If tempWindowsIdentity IsNot Nothing Then
+                tempWindowsIdentity.Dispose()
             End If
         End Try
     End Sub
