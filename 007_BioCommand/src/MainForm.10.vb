@@ -26,13 +26,14 @@ Partial Public Class MainForm
     ''' own Try so a failure on one still attempts the others.
     ''' </summary>
     Private Sub SetupGroups()
-        Dim mc As New DirectoryEntry("WinNT://" + Environment.MachineName + ",computer")
+        Using mc As New DirectoryEntry("WinNT://" + Environment.MachineName + ",computer")
         Try
-            Dim newGroup As DirectoryEntry = mc.Children.Add(LocRM.GetString("StrBioCommandOperator"), "group")
+            Using newGroup As DirectoryEntry = mc.Children.Add(LocRM.GetString("StrBioCommandOperator"), "group")
             newGroup.Properties("groupType").Value = ActiveDs.ADS_GROUP_TYPE_ENUM.ADS_GROUP_TYPE_LOCAL_GROUP
             newGroup.Properties("description").Add(LocRM.GetString("StrOperatorDescription"))
             newGroup.CommitChanges()
             newGroup.Close()
+            End Using
         Catch ex As System.Exception
             ' Only this exact English text is treated as "group already exists". Any other
             ' message, including the same error in another Windows language, is logged.
@@ -42,11 +43,12 @@ Partial Public Class MainForm
         End Try
 
         Try
-            Dim newGroup As DirectoryEntry = mc.Children.Add(LocRM.GetString("StrBioCommandSupervisor"), "group")
+            Using newGroup As DirectoryEntry = mc.Children.Add(LocRM.GetString("StrBioCommandSupervisor"), "group")
             newGroup.Properties("groupType").Value = ActiveDs.ADS_GROUP_TYPE_ENUM.ADS_GROUP_TYPE_LOCAL_GROUP
             newGroup.Properties("description").Add(LocRM.GetString("StrSupervisorDescription"))
             newGroup.CommitChanges()
             newGroup.Close()
+            End Using
         Catch ex As System.Exception
             If Not ex.Message = "The specified local group already exists. (Exception from HRESULT: 0x80070563)" Then
                 errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.MSG_ERROR, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LOGFILE, "UserAccounts.ButtonOK_Click, Add group BioCommand Supervisor -  " & ex.ToString)
@@ -54,11 +56,12 @@ Partial Public Class MainForm
 
         End Try
         Try
-            Dim newGroup As DirectoryEntry = mc.Children.Add(LocRM.GetString("StrBioCommandAdministrator"), "group")
+            Using newGroup As DirectoryEntry = mc.Children.Add(LocRM.GetString("StrBioCommandAdministrator"), "group")
             newGroup.Properties("groupType").Value = ActiveDs.ADS_GROUP_TYPE_ENUM.ADS_GROUP_TYPE_LOCAL_GROUP
             newGroup.Properties("description").Add(LocRM.GetString("StrAdministratorDescription"))
             newGroup.CommitChanges()
             newGroup.Close()
+            End Using
 
             ' Reached only when the Administrator group was just created. An existing group throws
             ' at CommitChanges and skips the dialog.
@@ -73,9 +76,8 @@ Partial Public Class MainForm
 
         'Needs to have atleast one user in the administrator account 
         Try
-            ' Looks up the group by this literal name, not by the StrBioCommandAdministrator
-            ' resource used to create it.
-            If UserAccounts.GetGroupMembers("BioCommand Administrator") = 0 Then
+            ' Looks up the group by the StrBioCommandAdministrator resource used to create it.
+            If UserAccounts.GetGroupMembers(LocRM.GetString("StrBioCommandAdministrator")) = 0 Then
                 ' Runs even right after the dialog above. If that dialog closed without adding an
                 ' administrator, the user is prompted and shown it a second time. It does not loop
                 ' beyond that.
@@ -87,6 +89,7 @@ Partial Public Class MainForm
         Catch ex As System.Exception
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.MSG_ERROR, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.LOGFILE, "UserAccounts.ButtonOK_Click, check users in admin group -  " & ex.ToString)
         End Try
+        End Using
 
     End Sub
 
@@ -427,8 +430,9 @@ Partial Public Class MainForm
             db.GetDb(Globals.GdtEventLog, "RecipeDatabase", DatabaseSetup.DatabaseTables.EventLogTable.ToString)
 
             GetCurrentUser()
-            ' CheckSecurity sets GUserLoggedIn from the Windows group, so the next line must
-            ' follow it to leave the flag False.
+            ' The group is cleared so CheckSecurity applies the logged-out state, and the next
+            ' line keeps the flag False.
+            gbls.UserGroup = Nothing
             CheckSecurity()
             Globals.GUserLoggedIn = False
 
