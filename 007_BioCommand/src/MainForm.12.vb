@@ -516,9 +516,10 @@ Partial Public Class MainForm
             If Unlock = True Then
                 ' The login dialog is modal. The entry below is written only after it closes, and
                 ' it takes gbls.UserName as it stands at that point.
-                Dim lfLogin As New LoginForm1(errorLogger, culture, True)
-                lfLogin.StartPosition = FormStartPosition.CenterParent
-                lfLogin.ShowDialog()
+                Using lfLogin As New LoginForm1(errorLogger, culture, True)
+                    lfLogin.StartPosition = FormStartPosition.CenterParent
+                    lfLogin.ShowDialog()
+                End Using
             End If
             logEntry = New DbSetup.EventLog
             logEntry.TimeStamp = DateTime.Now
@@ -612,11 +613,12 @@ Partial Public Class MainForm
         Try
             ' The new batch dialog reports back through ParentNotify_newBatch, so the handler must
             ' be attached before ShowDialog.
-            Dim dbt As New NewBatch("RecipeDatabase", "Batch", errorLogger, culture, gbls)
-            AddHandler dbt.ParentNotify, AddressOf ParentNotify_newBatch
-            dbt.StartPosition = FormStartPosition.CenterParent
-            ' Modal: the handler attached above fires while this call is still waiting.
-            dbt.ShowDialog()
+            Using dbt As New NewBatch("RecipeDatabase", "Batch", errorLogger, culture, gbls)
+                AddHandler dbt.ParentNotify, AddressOf ParentNotify_newBatch
+                dbt.StartPosition = FormStartPosition.CenterParent
+                ' Modal: the handler attached above fires while this call is still waiting.
+                dbt.ShowDialog()
+            End Using
         Catch ex As Exception
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.ErrorMsg, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.FileOnly, "MainForm.NewBatchToolStripMenuItem_Click -  " & ex.ToString)
         End Try
