@@ -132,9 +132,9 @@ Partial Public Class MainForm
         Try
             Dim lT As String
 
-            ' A default DateTime means no start time is known yet. It is recognised here by its
-            ' string form.
-            If (Not startTime.Date.ToString = "1/1/0001 12:00:00 AM") And (Not startTime.Date.ToString = Nothing) Then
+            ' A default DateTime means no start time is known yet. It is recognised here by
+            ' comparing with DateTime.MinValue.
+            If (Not startTime.Date = DateTime.MinValue) And (Not startTime.Date.ToString = Nothing) Then
                 ' A stopped batch shows "Batch Ended" instead of a running time.
                 If Not bDict(batchName).BatchRunning Then
                     Return LocRM.GetString("StrEFT") & "Batch Ended"
@@ -435,9 +435,9 @@ Partial Public Class MainForm
             p.StartInfo.FileName = "BioCommand.pdf"
             p.Start()
         Catch ex As Exception
-            ' A missing PDF viewer is detected by the exception message text. Every failure is
+            ' A missing PDF viewer is detected by the Win32 error code. Every failure is
             ' still logged.
-            If ex.Message = "No application is associated with the specified file for this operation" Then
+            If TypeOf ex Is Win32Exception AndAlso CType(ex, Win32Exception).NativeErrorCode = 1155 Then
                 MsgBox("Please install adobe reader, help is a pdf file", vbCritical, "BioCommand")
             End If
             errorLogger.LogEvent(Error_LogType, EventLogOnly, "MainForm.ContentsToolStripMenuItem2_Click -  " & ex.ToString)
@@ -455,6 +455,8 @@ Partial Public Class MainForm
     Private Sub HandleEMailAlarm(BatchName As String, AlarmDesc As String, AlarmDate As String, Value As Single)
         Dim bSSL As Boolean = False
         Dim eM As DbSetup.Email
+        Dim myMail As MailMessage = Nothing
+        Dim SmtpMail As SmtpClient = Nothing
         Try
 
             Dim al As New ArrayList()
@@ -479,7 +481,7 @@ Partial Public Class MainForm
             str = str & vbCrLf & "Loop Value: " & Value
             str = str & vbCrLf & "Time of alarm: " & AlarmDate
             str = str & vbCrLf & vbCrLf & "Do not respond to this message."
-            Dim myMail As New MailMessage()
+            myMail = New MailMessage()
             Dim maile As New MailAddress(eM.EmailFrom, "BioCommand EMail Alarm")
             myMail.From = maile
             ' Recipients are separated by ";". Empty entries, for example from a trailing ";", are
@@ -501,7 +503,6 @@ Partial Public Class MainForm
                 bSSL = True
             End If
 
-            Dim SmtpMail As SmtpClient
             ' A non-numeric port leaves SmtpClient on its default port.
             If IsNumeric(eM.PortNumber) Then
                 SmtpMail = New SmtpClient(SMTPServer, CInt(eM.PortNumber))
@@ -518,6 +519,9 @@ Partial Public Class MainForm
         Catch ex As Exception
             errorLogger.LogEvent(Error_LogType, EventLogOnly, "HandleEMailAlarm - " & ex.ToString)
 
+        Finally
+            If SmtpMail IsNot Nothing Then SmtpMail.Dispose()
+            If myMail IsNot Nothing Then myMail.Dispose()
         End Try
 
 
