@@ -119,10 +119,9 @@ Partial Public Class MainForm
                                             Dim synopticViewName As String = LocRM.GetString("StrSynoptic") & maxVal
                                             incr = 0
                                             ' The loop stops at the first suffix with no matching
-                                            ' SynopticViewName row. Only names in the database
-                                            ' table are checked, not forms already open in
-                                            ' synopticViewDict.
-                                            Do While tempDt.Select("SynopticViewName = '" & synopticViewName & "'").Length > 0
+                                            ' SynopticViewName row and no form already open in
+                                            ' synopticViewDict under that name.
+                                            Do While tempDt.Select("SynopticViewName = '" & synopticViewName & "'").Length > 0 OrElse (rDict(batchname).synopticViewDict IsNot Nothing AndAlso rDict(batchname).synopticViewDict.ContainsKey(synopticViewName))
                                                 incr = incr + 1
                                                 synopticViewName = LocRM.GetString("StrSynoptic") & (maxVal + incr)
                                             Loop
@@ -236,8 +235,8 @@ Partial Public Class MainForm
                                             Dim TrendViewName As String = LocRM.GetString("StrTrend") & maxVal
                                             incr = 0
                                             ' The loop ends at the first TrendViewName not already
-                                            ' in the Trend table. Open forms are not checked.
-                                            Do While tempDt.Select("TrendViewName = '" & TrendViewName & "'").Length > 0
+                                            ' in the Trend table nor used by an open trend form.
+                                            Do While tempDt.Select("TrendViewName = '" & TrendViewName & "'").Length > 0 OrElse (rDict(batchname).trendViewDict IsNot Nothing AndAlso rDict(batchname).trendViewDict.ContainsKey(TrendViewName))
                                                 incr = incr + 1
                                                 TrendViewName = LocRM.GetString("StrTrend") & (maxVal + incr)
                                             Loop
@@ -315,8 +314,9 @@ Partial Public Class MainForm
                                             Dim ProgramViewName As String = LocRM.GetString("StrProgram") & maxVal
                                             incr = 0
                                             ' The loop ends at the first ProgramViewName not
-                                            ' already in the Program table.
-                                            Do While tempDt.Select("ProgramViewName = '" & ProgramViewName & "'").Length > 0
+                                            ' already in the Program table nor used by an open
+                                            ' program form.
+                                            Do While tempDt.Select("ProgramViewName = '" & ProgramViewName & "'").Length > 0 OrElse (rDict(batchname).ProgramViewDict IsNot Nothing AndAlso rDict(batchname).ProgramViewDict.ContainsKey(ProgramViewName))
                                                 incr = incr + 1
                                                 ProgramViewName = LocRM.GetString("StrProgram") & (maxVal + incr)
                                             Loop
