@@ -237,9 +237,9 @@ Partial Public Class MainForm
                     Dim strTrendOrderBy As String = "TrendID ASC"
                     Dim strTrend As String = "Select Distinct TrendID,TrendViewName,RecipeID from Trend Where RecipeID = " & childID
                     db.GetDb(strTrend, dtTview, "RecipeDatabase")
-                    dtTview.Select("RecipeID = " & childID, strTrendOrderBy)
+                    Dim drTrendRows() As DataRow = dtTview.Select("RecipeID = " & childID, strTrendOrderBy)
                     Dim drTrend As DataRow
-                    For Each drTrend In dtTview.Rows
+                    For Each drTrend In drTrendRows
                         Dim nodeTViewChild As New TreeNode()
                         nodeTViewChild.Text = drTrend.Item(1)
                         nodeTViewChild.Tag = "BatchSubNode"
@@ -259,9 +259,9 @@ Partial Public Class MainForm
                     Dim strSynopOrderBy As String = "SynopticID ASC"
                     Dim strSynop As String = "Select Distinct SynopticID,SynopticViewName,RecipeID from Synoptic Where RecipeID = " & childID
                     db.GetDb(strSynop, dtSview, "RecipeDatabase")
-                    dtSview.Select("RecipeID = " & childID, strSynopOrderBy)
+                    Dim drSynopRows() As DataRow = dtSview.Select("RecipeID = " & childID, strSynopOrderBy)
                     Dim drSynop As DataRow
-                    For Each drSynop In dtSview.Rows
+                    For Each drSynop In drSynopRows
                         Dim nodeSynoChild As New TreeNode()
                         nodeSynoChild.Text = drSynop.Item(1)
                         nodeSynoChild.Tag = "BatchSubNode"
@@ -282,9 +282,9 @@ Partial Public Class MainForm
                     Dim strProgOrderBy As String = "ProgramID ASC"
                     Dim strProg As String = "Select Distinct ProgramID,ProgramViewName,RecipeID from Program Where RecipeID = " & childID
                     db.GetDb(strProg, dtProg, "RecipeDatabase")
-                    dtProg.Select("RecipeID = " & childID, strProgOrderBy)
+                    Dim drProgRows() As DataRow = dtProg.Select("RecipeID = " & childID, strProgOrderBy)
                     Dim drProg As DataRow
-                    For Each drProg In dtProg.Rows
+                    For Each drProg In drProgRows
                         Dim nodeProgChild As New TreeNode()
                         nodeProgChild.Text = drProg.Item(1)
                         nodeProgChild.Tag = "BatchSubNode"
