@@ -112,22 +112,23 @@ Partial Public Class MainForm
                     Dim dt As New DataTable
                     Dim pk As String = "TrendID ASC"
                     Dim strSelect As String
+                    Dim rows As DataRow()
 
                     ' Without a recipe, the views come from the batch's own database, named by
                     ' dr.Item(1). With a recipe, they come from RecipeDatabase, filtered by recID.
                     If getfromRecipe = False Then
                         strSelect = "Select Distinct TrendID,TrendViewName from Trend"
                         db.GetDb(strSelect, dt, dr.Item(1))
-                        dt.Select("TrendID > 0", pk)
+                        rows = dt.Select("TrendID > 0", pk)
                     Else
                         strSelect = "Select Distinct TrendID,TrendViewName,RecipeID from Trend Where RecipeID = " & recID
                         db.GetDb(strSelect, dt, "RecipeDatabase")
-                        dt.Select("RecipeID = " & recID, pk)
+                        rows = dt.Select("RecipeID = " & recID, pk)
                     End If
 
                     ' Each stored view becomes a child node after the fixed "new" entry, so the
                     ' "new" entry always comes first.
-                    For Each row As DataRow In dt.Rows
+                    For Each row As DataRow In rows
                         Dim newNodeSub As New TreeNode
                         newNodeSub.Text = row.Item(1)
                         newNodeSub.Tag = "BatchSubNode"
@@ -151,18 +152,19 @@ Partial Public Class MainForm
                     Dim dt As New DataTable
                     Dim pk As String = "SynopticID ASC"
                     Dim strSelect As String
+                    Dim rows As DataRow()
 
                     If getfromRecipe = False Then
                         strSelect = "Select Distinct SynopticID,SynopticViewName from Synoptic"
                         db.GetDb(strSelect, dt, dr.Item(1))
-                        dt.Select("SynopticID > 0", pk)
+                        rows = dt.Select("SynopticID > 0", pk)
                     Else
                         strSelect = "Select Distinct SynopticID,SynopticViewName,RecipeID from Synoptic Where RecipeID = " & recID
                         db.GetDb(strSelect, dt, "RecipeDatabase")
-                        dt.Select("RecipeID = " & recID, pk)
+                        rows = dt.Select("RecipeID = " & recID, pk)
                     End If
 
-                    For Each row As DataRow In dt.Rows
+                    For Each row As DataRow In rows
                         Dim newNodeSub As New TreeNode
                         newNodeSub.Text = row.Item(1)
                         newNodeSub.Tag = "BatchSubNode"
@@ -186,18 +188,19 @@ Partial Public Class MainForm
                     Dim dt As New DataTable
                     Dim pk As String = "ProgramID ASC"
                     Dim strSelect As String
+                    Dim rows As DataRow()
 
                     If getfromRecipe = False Then
                         strSelect = "Select Distinct ProgramID,ProgramViewName from Program"
                         db.GetDb(strSelect, dt, dr.Item(1))
-                        dt.Select("ProgramID > 0", pk)
+                        rows = dt.Select("ProgramID > 0", pk)
                     Else
                         strSelect = "Select Distinct ProgramID,ProgramViewName,RecipeID from Program Where RecipeID = " & recID
                         db.GetDb(strSelect, dt, "RecipeDatabase")
-                        dt.Select("RecipeID = " & recID, pk)
+                        rows = dt.Select("RecipeID = " & recID, pk)
                     End If
 
-                    For Each row As DataRow In dt.Rows
+                    For Each row As DataRow In rows
                         Dim newNodeSub As New TreeNode
                         newNodeSub.Text = row.Item(1)
                         newNodeSub.Tag = "BatchSubNode"
@@ -300,21 +303,31 @@ Partial Public Class MainForm
                 End If
             Next tr
 
-            ' The second pass resolves deferred folders only once. Each one's parent must already
-            ' have been placed by the first pass or earlier in this list.
-            For Each tr As DataRow In stList
-                Dim trNodeChild As New TreeNode
-                trNodeChild.Text = tr(1).ToString
-                trNodeChild.Tag = tr(0).ToString
-                trNodeChild.Name = tr(1).ToString
-                If tr(3) = 0 Then
-                    treeviewName.Nodes.Add(trNodeChild)
-                Else
-                    Dim xrow As DataRow() = gdtFolder.Select("FolderID = " & tr(3))
-                    Dim parentNode As TreeNode = CType(FindParent(treeviewName, xrow(0)(1), CInt(tr(3))), TreeNode)
-                    parentNode.Nodes.Add(trNodeChild)
-                End If
-            Next tr
+            ' Deferred folders are retried in repeated passes while any of them gets placed, so a
+            ' parent deferred later in this list is placed before its children.
+            Dim placed As Boolean = True
+            While placed AndAlso stList.Count > 0
+                placed = False
+                For Each tr As DataRow In stList.ToArray()
+                    Dim trNodeChild As New TreeNode
+                    trNodeChild.Text = tr(1).ToString
+                    trNodeChild.Tag = tr(0).ToString
+                    trNodeChild.Name = tr(1).ToString
+                    If tr(3) = 0 Then
+                        treeviewName.Nodes.Add(trNodeChild)
+                        stList.Remove(tr)
+                        placed = True
+                    Else
+                        Dim xrow As DataRow() = gdtFolder.Select("FolderID = " & tr(3))
+                        Dim parentNode As TreeNode = CType(FindParent(treeviewName, xrow(0)(1), CInt(tr(3))), TreeNode)
+                        If Not Object.ReferenceEquals(parentNode, Nothing) Then
+                            parentNode.Nodes.Add(trNodeChild)
+                            stList.Remove(tr)
+                            placed = True
+                        End If
+                    End If
+                Next tr
+            End While
 
         Catch ex As Exception
             errorLogger.LogEvent(LogFiles, EventViewer, "MainForm.BatchExpFolderAdd -  " + ex.ToString)
@@ -520,6 +533,8 @@ Partial Public Class MainForm
             AddHandler newBatch.ParentNotify, AddressOf Me.ParentNotify_newBatch
             newBatch.StartPosition = FormStartPosition.CenterParent
             newBatch.ShowDialog()
+            RemoveHandler newBatch.ParentNotify, AddressOf Me.ParentNotify_newBatch
+            newBatch.Dispose()
 
         Catch ex As Exception
             errorLogger.LogEvent(LogFiles, EventViewer, "MainForm.ToolStripButtonNewBatch_Click -   -  " + ex.ToString)
