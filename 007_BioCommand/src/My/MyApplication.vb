@@ -29,7 +29,7 @@ Partial Class MyApplication
         ' which the previous entry already records.
         errorLogger.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Errors, NbsEventLogger.NBSEventLogger.LogTargets.File, "Application shutdown - crashed- " & Environment.StackTrace & "")
 
-        MessageBox.Show(Environment.StackTrace)
+        MessageBox.Show(e.Exception.ToString())
     End Sub
 
     Private Sub MyApplication_Shutdown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shutdown
