@@ -108,6 +108,7 @@ Public Class NewBatch
 
         Catch ex As Exception
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.Logfile, "NewBatch.AddToDb -  " & ex.ToString)
+            Throw
         End Try
     End Sub
 
@@ -160,7 +161,12 @@ Public Class NewBatch
             ' nothing repaints until it returns.
             messagebox1.Update()
 
-            AddToDb()
+            Try
+                AddToDb()
+            Catch
+                messagebox1.Close()
+                Throw
+            End Try
 
             ' The saved batch object goes out as Sender and "Start" as the type, so listeners read
             ' the new batch from Sender.
