@@ -23,7 +23,7 @@ Public Class Security_Options
             errorLogger = errorLog
             glbs = gbl
         Catch ex As Exception
-            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer And QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.New -  " & ex.ToString())
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer Or QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.New -  " & ex.ToString())
         End Try
 
     End Sub
@@ -88,13 +88,15 @@ Public Class Security_Options
                 End If
 
             Catch ex As Exception
-                errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer And QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.ButtonOK_Click -  " & ex.ToString())
+                errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer Or QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.ButtonOK_Click -  " & ex.ToString())
+                MsgBox(ex.Message)
+                Exit Sub
             End Try
 
-            ' Also runs after a logged save error, so the dialog closes either way.
+            ' Runs only when the save did not raise an error, so the dialog stays open otherwise.
             Me.Close()
         Catch ex As Exception
-            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer And QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.ButtonOK_Click -  " & ex.ToString())
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer Or QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.ButtonOK_Click -  " & ex.ToString())
             MsgBox(ex.Message)
         End Try
 
@@ -119,7 +121,7 @@ Public Class Security_Options
                 ComboBoxLogOff.Enabled = False
             End If
         Catch ex As Exception
-            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer And QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.Security_Options_load -  " & ex.ToString())
+            errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.[Error], QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.EventViewer Or QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Security_Options.Security_Options_load -  " & ex.ToString())
 
         End Try
 
