@@ -31,6 +31,7 @@ Public Class UserAccounts
             ' Set before InitializeComponent so the designer resources load in the requested
             ' culture.
             Thread.CurrentThread.CurrentUICulture = culture
+            accessLevels = New String() {LocRM.GetString("StrBioCommandAdministrator"), LocRM.GetString("StrBioCommandSupervisor"), LocRM.GetString("StrBioCommandOperator")}
 
             ' Initialize all the controls on the form
             ' This call is required by the Windows Form Designer.
@@ -88,7 +89,7 @@ Public Class UserAccounts
     Private Sub ButtonCreateUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCreateUser.Click
         Try ' Creating machine object
             ' The WinNT provider binds to the local machine's account database.
-            Dim dirEntry As DirectoryEntry = New DirectoryEntry("WinNT://" + System.Environment.MachineName + ",computer")
+            Using dirEntry As DirectoryEntry = New DirectoryEntry("WinNT://" + System.Environment.MachineName + ",computer")
 
             ' Check if mandatory fields are empty
             If TextBoxUserName.Text = Nothing Then
@@ -114,23 +115,32 @@ Public Class UserAccounts
             Else
                 ' adding  the user
                 Dim dirEntryUser As DirectoryEntry = dirEntry.Children.Add(TextBoxUserName.Text, "user")
-                ' setting the password
-                dirEntryUser.Invoke("SetPassword", New Object() {TextBoxPasword.Text})
-                ' The account is committed before the group lookup, so its Path refers to a saved
-                ' account.
-                dirEntryUser.CommitChanges()
+                Dim dirEntryDevGroup As DirectoryEntry = Nothing
+                Try
+                    ' setting the password
+                    dirEntryUser.Invoke("SetPassword", New Object() {TextBoxPasword.Text})
+                    ' The account is committed before the group lookup, so its Path refers to a saved
+                    ' account.
+                    dirEntryUser.CommitChanges()
 
-                ' Retrieve innformation about the group
-                Dim dirEntryDevGroup As DirectoryEntry = dirEntry.Children.Find(ComboBoxGroup.SelectedValue, "group")
-                ' Any error after the commit leaves the new account in place, because nothing here
-                ' removes it.
-                If Not dirEntryDevGroup Is Nothing Then
-                    ' add user to the required group
-                    dirEntryDevGroup.Invoke("Add", New Object() {dirEntryUser.Path.ToString()})
-                End If
-
-                dirEntryUser.Close()
-                dirEntryDevGroup.Close()
+                    Try
+                        ' Retrieve innformation about the group
+                        dirEntryDevGroup = dirEntry.Children.Find(ComboBoxGroup.SelectedValue, "group")
+                        ' Any error after the commit removes the new account again.
+                        If Not dirEntryDevGroup Is Nothing Then
+                            ' add user to the required group
+                            dirEntryDevGroup.Invoke("Add", New Object() {dirEntryUser.Path.ToString()})
+                        Else
+                            Throw New InvalidOperationException("Group not found: " & ComboBoxGroup.SelectedValue)
+                        End If
+                    Catch
+                        dirEntry.Children.Remove(dirEntryUser)
+                        Throw
+                    End Try
+                Finally
+                    dirEntryUser.Close()
+                    If Not dirEntryDevGroup Is Nothing Then dirEntryDevGroup.Close()
+                End Try
 
                 MsgBox("User Account Created Successfully", , "BioCommand")
 
@@ -156,6 +166,7 @@ Public Class UserAccounts
                 ComboBoxGroup.SelectedItem = Nothing
 
             End If
+            End Using
         Catch ex As Exception
             errorLogger.LogEvent(LogType.ERROR_MESSAGE, LogTargets.LOG_BOTH, "UserAccounts.ButtonCreateUser_Click -  " + ex.ToString)
             ' The user sees the raw exception message, while the full trace goes to the log.
@@ -188,19 +199,22 @@ Public Class UserAccounts
         Dim memberCount As Integer = 0
         Try
             ' get the machine information
-            Dim dirEntry As DirectoryEntry = New DirectoryEntry("WinNT://" + System.Environment.MachineName + ",computer")
+            Using dirEntry As DirectoryEntry = New DirectoryEntry("WinNT://" + System.Environment.MachineName + ",computer")
             ' find the group
-            Dim grpEntry As DirectoryEntry = dirEntry.Children.Find(strGroup, "group")
+            Using grpEntry As DirectoryEntry = dirEntry.Children.Find(strGroup, "group")
             If Not grpEntry Is Nothing Then
                 ' groups have members, so get the members using Invoke
                 Dim objMembers As Object = grpEntry.Invoke("members")
                 ' enumerate though the objects returned
                 For Each objMember As Object In CType(objMembers, IEnumerable)
                     ' create a DirectoryEntry from each member object
-                    Dim userEntry As New DirectoryEntry(objMember)
-                    memberCount = memberCount + 1
+                    Using userEntry As New DirectoryEntry(objMember)
+                        memberCount = memberCount + 1
+                    End Using
                 Next
             End If
+            End Using
+            End Using
         Catch ex As Exception
             errorLogger.LogEvent(LogType.ERROR_MESSAGE, LogTargets.LOG_BOTH, "UserAccounts.GetGroupMembers -  " & ex.ToString)
         End Try
