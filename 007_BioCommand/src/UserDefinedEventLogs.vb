@@ -22,7 +22,7 @@ Public Class UserDefinedEventLogs
     Private databaseName As String
     Private databaseType As String
     Private recipeID As Decimal
-    Private db As New DbSetup.DatabaseSetup(errorLogger)
+    Private db As DbSetup.DatabaseSetup
     Private eventLogDT As New DataTable
     Private Gbls As New GlobalVar
     Private errorLogger As QuavovexEventLogger.QUAVOVEXEventLogger
@@ -42,6 +42,7 @@ Public Class UserDefinedEventLogs
 
 
     Public Sub New(ByVal database As String, ByVal type As String, ByVal errorLog As QuavovexEventLogger.QUAVOVEXEventLogger, ByVal culture As System.Globalization.CultureInfo, ByRef gbl As GlobalVar)
+        db = New DbSetup.DatabaseSetup(errorLog)
         Try
             ' Set before InitializeComponent so that ApplyResources and LocRM pick the localized
             ' strings. This changes the UI culture for the whole calling thread, not just this
@@ -197,10 +198,13 @@ Public Class UserDefinedEventLogs
         Dim myGraphics As Graphics = Me.CreateGraphics()
         Dim s As Size = New Size(Me.ClientSize.Width, Me.ClientSize.Height)
 
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, myGraphics)
+        myGraphics.Dispose()
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
 
         memGraphics.CopyFromScreen(screenPos.X, screenPos.Y, 0, 0, s)
+        memGraphics.Dispose()
         My.Computer.Clipboard.SetImage(memImage)
     End Sub
 
@@ -215,8 +219,10 @@ Public Class UserDefinedEventLogs
 
 
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, myGraphics)
+        myGraphics.Dispose()
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         memGraphics.CopyFromScreen(screenPos.X, screenPos.Y, 0, 0, s)
+        memGraphics.Dispose()
 
         PD = New PrintDocument
         PPD = New PrintDialog
@@ -227,6 +233,8 @@ Public Class UserDefinedEventLogs
             PD.Print()
         End If
         PD.Dispose()
+        memImage.Dispose()
+        PPD.Dispose()
 
     End Sub
 
