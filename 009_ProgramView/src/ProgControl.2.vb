@@ -393,11 +393,11 @@ Public Class ProgControl
                         cmb.Items.Add(r.Item("AliasName"))
                     End If
                 End If
-                ' The current loop is pre-selected by taking the last item added. That item is the
-                ' current loop only when it was added on this pass.
+                ' The current loop is pre-selected only when it was added to the list on this
+                ' pass.
                 If moLoopID1 Is Nothing = False Then
-                    If iLpID = moLoopID1 Then
-                        cmb.SelectedIndex = cmb.Items.Count - 1
+                    If iLpID = moLoopID1 AndAlso cmb.Items.IndexOf(r.Item("AliasName")) >= 0 Then
+                        cmb.SelectedIndex = cmb.Items.IndexOf(r.Item("AliasName"))
                     End If
                 End If
             Next
@@ -1065,7 +1065,7 @@ Public Class ProgControl
         rect = Me.ClientRectangle
         Dim pen As New Pen(Color.Black, 2)
         brush = New SolidBrush(Color.Gainsboro)
-        Dim path As System.Drawing.Drawing2D.GraphicsPath
+        Dim path As System.Drawing.Drawing2D.GraphicsPath = Nothing
         Select Case msElement
 
             Case "Input"    'ProgElementType.IsInput
@@ -1516,6 +1516,7 @@ Public Class ProgControl
         End Select
         ' font is still Nothing for the Case Else shape, which draws no text.
         If font Is Nothing = False Then font.Dispose()
+        If path Is Nothing = False Then path.Dispose()
         pen.Dispose()
         brush.Dispose()
     End Sub
