@@ -497,8 +497,8 @@ Public Class ProgControl
                 If moLoopID1 IsNot Nothing Then
                     'Is this the Setpoint being controlled?
                     If LoopID = moLoopID1 Then
-                        'Select the last added item
-                        cmb.SelectedIndex = cmb.Items.Count - 1
+                        'Select the item for this loop, if it was added
+                        cmb.SelectedIndex = cmb.Items.IndexOf(Row("AliasName"))
                     End If
                 End If
             Next Row
@@ -1253,6 +1253,7 @@ Public Class ProgControl
         mFont = Nothing
         mPen = Nothing
         mBrush = Nothing
+        Path = Nothing
 
         ' All shapes are drawn relative to the client rectangle, whose origin is (0, 0).
         Rect = Me.ClientRectangle
@@ -1889,6 +1890,7 @@ Public Class ProgControl
         ' mFont can still be Nothing for types that draw no text, such as Case Else, hence the
         ' guard.
         If Not mFont Is Nothing Then mFont.Dispose()
+        If Not Path Is Nothing Then Path.Dispose()
         mPen.Dispose()
         mBrush.Dispose()
     End Sub
