@@ -128,6 +128,7 @@ Partial Public Class frmProgram
                 End If
 
                 X.ShowDialog()
+                X.Dispose()
             ElseIf sender.Element = "VB" Then
                 VBScript = New VBScriptEngine.clsScriptEng
                 VBScript.ScriptCode = sender.ProgramText
@@ -237,10 +238,10 @@ Partial Public Class frmProgram
             End If
             'Show the error message
             If lsMsg <> "" Then
-                ' The earlier error window is hidden before a new one is built, so two never
+                ' The earlier error window is closed before a new one is built, so two never
                 ' stack.
                 If (moErrForm IsNot Nothing) Then
-                    moErrForm.Hide()
+                    moErrForm.Close()
                     moErrForm = Nothing
                 End If
                 moErrForm = New frmErrorMsg
@@ -260,7 +261,7 @@ Partial Public Class frmProgram
 
     Private Sub colProgCtrl_Control_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles colProgCtrl.Control_MouseLeave
         If moErrForm IsNot Nothing Then
-            moErrForm.Hide()
+            moErrForm.Close()
             moErrForm = Nothing
         End If
     End Sub
@@ -340,6 +341,7 @@ Partial Public Class frmProgram
                 P3.Y = moLinkStart.Y - Me.VScrollBar1.Value
                 P4.X = moLinkStop.X - Me.HScrollBar1.Value
                 P4.Y = moLinkStop.Y - Me.VScrollBar1.Value
+                pn.Dispose()
                 pn = New Pen(Me.BackColor)
                 grfx.DrawLine(pn, P3, P4)
                 pn.Dispose()
@@ -436,6 +438,7 @@ Partial Public Class frmProgram
                                 lTempPnt = New Point(iX, iY)
                                 lLoop.PStop = lTempPnt
                                 SaveProgramLinkToDB(lLoop)
+                                Exit For
                             End If
                         End If
                     End If
