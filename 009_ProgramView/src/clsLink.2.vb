@@ -262,7 +262,7 @@ Public Class clsLink
         Cir = Math.Sqrt((CSng(tmpX * tmpX)) + (CSng(tmpY * tmpY)))
 
         'Draw line
-        If mbSelected And Not miColor = moHost.BackColor Then
+        If mbSelected AndAlso (moHost Is Nothing OrElse Not miColor = moHost.BackColor) Then
             ' A selected link is drawn red, except when its color equals the host background, in
             ' which case it keeps its own color.
             Pen1 = New Pen(Color.Red, CSng(miWidth))
@@ -353,6 +353,7 @@ Public Class clsLink
             Brush1 = New SolidBrush(miColor)
             G.FillPath(Brush1, Path1)
             Brush1.Dispose()
+            Path1.Dispose()
         End If
 
         Pen1.Dispose()
