@@ -251,7 +251,7 @@ Public Class clsLink
         Dim objPen As Pen
         ' A link whose colour equals the host background is drawn in that colour even when
         ' selected, so selection never makes it visible against the form.
-        If mbSelected And miColor <> moHost.BackColor Then
+        If mbSelected AndAlso (moHost Is Nothing OrElse miColor <> moHost.BackColor) Then
             objPen = New Pen(Color.Red, miWidth)
         Else
             objPen = New Pen(miColor, miWidth)
@@ -345,6 +345,7 @@ Public Class clsLink
             BR = New SolidBrush(miColor)
             G.FillPath(BR, oPath2)
             BR.Dispose()
+            oPath2.Dispose()
         End If
         objPen.Dispose()
 
