@@ -29,9 +29,8 @@ Public Class clsPBlkCollection
     Public Sub AddNewElement(ctrl As ProgControl)
 
 
-        ctrl.Host = HostForm
-
         If ctrl IsNot Nothing Then
+            ctrl.Host = HostForm
             AddHandler ctrl.MouseUp, AddressOf MouseUpHandler
             AddHandler ctrl.MouseDown, AddressOf MouseDownHandler
             AddHandler ctrl.MouseMove, AddressOf MouseMoveHandler
