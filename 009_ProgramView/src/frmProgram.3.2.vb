@@ -131,6 +131,9 @@ Partial Public Class frmProgram
 
         Catch ex As Exception
             If moErrLog IsNot Nothing Then moErrLog.LogEvent(LogType.ErrorOccurred, LogTargets.Database, "Error in frmProgram.InitializeProgFormControls - " & ex.ToString())
+            If colProgCtrl Is Nothing Then colProgCtrl = New clsPBlkCollection(Me)
+            If colLinks Is Nothing Then colLinks = New clsLinkCollection(Me)
+            If colButtons Is Nothing Then colButtons = New Collection
         End Try
 
     End Sub
