@@ -60,7 +60,7 @@ Partial Public Class frmProgram
                             Exit For
                         End If
                     Next
-                    If recProgString Is Nothing Then
+                    If ctrl.RecordID = 0 Then
                         MsgBox("Add new program record failed")
                         Exit Sub
                     End If
@@ -138,7 +138,7 @@ Partial Public Class frmProgram
                             Exit For
                         End If
                     Next
-                    If recProgString Is Nothing Then
+                    If link.RecordID = 0 Then
                         MsgBox("Add new synoptic line record failed")
                         Exit Sub
                     End If
@@ -272,6 +272,8 @@ Partial Public Class frmProgram
                 moTopLeftPt.X = moPlaceTool.Left
                 moTopLeftPt.Y = moPlaceTool.Top
             End If
+            miCtrlWidth = 0
+            miCtrlHeight = 0
             mbDragging = True
         End If
     End Sub
@@ -567,6 +569,7 @@ Partial Public Class frmProgram
             t.Viewname = msViewName
             t.ShowDialog()
             newName = t.Viewname
+            t.Dispose()
             If Not IsViewnameUsed(newName) Then Exit While
             MsgBox(newName & " is already used as a program view name in this " & msDBType & ".  Please enter a unique name.", , "BioCommand Program View")
         End While
