@@ -318,6 +318,8 @@ Partial Public Class frmProgram
 					moTopLeftPt.X = moPlaceTool.Left
 					moTopLeftPt.Y = moPlaceTool.Top
 				End If
+				miCtrlWidth = 0
+				miCtrlHeight = 0
 				mbDragging = True
 			End If
 		End If
@@ -654,6 +656,7 @@ Partial Public Class frmProgram
 			fViewRename.ShowDialog()
 
 			viewname = fViewRename.Viewname
+			fViewRename.Dispose()
 			If IsViewnameUsed(viewname) Then
 				MsgBox(viewname & " is already used as a program view name in this " & msDBType & ".  Please enter a unique name.", _
 						MsgBoxStyle.OkOnly, "BioCommand Program View")
