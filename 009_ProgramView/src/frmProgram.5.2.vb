@@ -137,6 +137,7 @@ Partial Public Class frmProgram
                     frmT.ShowEFT = False
                 End If
                 frmT.ShowDialog()
+                frmT.Dispose()
 
             ElseIf sender.Element = "VB" Then
 
@@ -268,6 +269,7 @@ Partial Public Class frmProgram
                 ' one is made.
                 If Not moErrForm Is Nothing Then
                     moErrForm.Hide()
+                    moErrForm.Dispose()
                     moErrForm = Nothing
                 End If
                 moErrForm = New frmErrorMsg
@@ -289,6 +291,7 @@ Partial Public Class frmProgram
 
         If Not moErrForm Is Nothing Then
             moErrForm.Hide()
+            moErrForm.Dispose()
             moErrForm = Nothing
         End If
 
@@ -380,6 +383,7 @@ Partial Public Class frmProgram
                 ptStart.Y = moLinkStart.Y - VScrollBar1.Value
                 ptStop.X = moLinkStop.X - HScrollBar1.Value
                 ptStop.Y = moLinkStop.Y - VScrollBar1.Value
+                pn.Dispose()
                 pn = New Pen(BackColor)
                 g.DrawLine(pn, ptStart, ptStop)
                 pn.Dispose()
@@ -478,6 +482,7 @@ Partial Public Class frmProgram
                                     P = New Point(X, Y)
                                     lnk.PStop = P
                                     SaveProgramLinkToDB(lnk)
+                                    Exit For
                                 End If
                             End If
                         End If
