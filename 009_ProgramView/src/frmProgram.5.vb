@@ -281,6 +281,7 @@ Partial Public Class frmProgram
                 If Save Then SaveProgramLinkToDB(Link)
             End If
         Next
+        g.Dispose()
     End Sub
     Private Sub SaveAttachedLinksToDB(ByVal ctrl As ProgControl)
         MoveAttachedLinks(ctrl, True)
