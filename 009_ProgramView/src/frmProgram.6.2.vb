@@ -660,9 +660,9 @@ Partial Public Class frmProgram
             For i = 0 To 3
                 If PDest.InLink(i) <> 0 Then Continue For
                 If PDest.InX(i) Is Nothing Then Continue For
-                X2 = CInt(PDest.InX(i)) + PDest.Left
+                X2 = CInt(PDest.InX(i)) + PDest.Left + HScrollBar1.Value
                 If PDest.InY(i) Is Nothing Then Continue For
-                Y2 = PDest.InY(i) + PDest.Top
+                Y2 = PDest.InY(i) + PDest.Top + VScrollBar1.Value
                 If (sender.PStop.X - X2) * (sender.PStop.X - X2) + (sender.PStop.Y - Y2) * (sender.PStop.Y - Y2) < 13 * 13 Then
                     'Now see if we are creating a circular reference.
                     If IsCircularReference(PDest, sender.InputID) Then
