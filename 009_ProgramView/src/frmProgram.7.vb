@@ -14,6 +14,7 @@ Partial Public Class frmProgram
 #Region " Program Members"
 
   Private _globalVariables As GlobalVar
+  Private _copySucceeded As Boolean
 
 
   ' Print Members
@@ -121,6 +122,7 @@ Partial Public Class frmProgram
           SaveProgramElementToDB(_selectedControl)
 
         End If
+        frm.Dispose()
       ElseIf _selectedControl.Element = "VB" Then
         Dim myScript As New clsScriptEng
 
@@ -174,11 +176,11 @@ Partial Public Class frmProgram
     Try
       Dim ctrl As ProgControl
       Dim link As clsLink
-      Dim intXAdj As Integer = Me.Width
-      Dim intYAdj As Integer = Me.Height
+      Dim intXAdj As Integer = Integer.MaxValue
+      Dim intYAdj As Integer = Integer.MaxValue
       Dim delim As String = Chr(174)
       Dim str As String
-      ' The offsets start at the form size and shrink to the top-left-most selected block or link
+      ' The offsets start at the largest integer and shrink to the top-left-most selected block or link
       ' end, so stored positions are relative to the selection. For example, blocks at XPos 300
       ' and 450 are stored as X 0 and 150.
       For Each ctrl In colProgCtrl.Items.Values
@@ -206,7 +208,9 @@ Partial Public Class frmProgram
         If link.Selected Then str &= SerializeLink(link, intXAdj, intYAdj) & delim
       Next
       Clipboard.SetText(str)
+      _copySucceeded = True
     Catch ex As Exception
+      _copySucceeded = False
       ' Copy errors are only logged, while paste errors are shown to the user.
       If moErrLog IsNot Nothing Then moErrLog.LogEvent(LogType.Errors, LogTargets.Database, "Error in frmProgram.CopyToClipBoard - " & ex.ToString)
     End Try
@@ -214,8 +218,9 @@ Partial Public Class frmProgram
 
   Private Sub CutToClipboard()
     ' The selection is copied before it is deleted. If copying fails, the error is only logged and
-    ' the selection is still deleted.
+    ' the selection is kept.
     CopyToClipboard()
+    If Not _copySucceeded Then Exit Sub
     DeleteSelectedControls()
     DeleteSelectedLinks()
   End Sub
