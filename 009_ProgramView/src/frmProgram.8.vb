@@ -66,6 +66,7 @@ Partial Public Class frmProgram
         Dim myImageSize As Size = New Size(ClientSize.Width - VScrollBar1.Width, ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height - HScrollBar1.Height)
 
 
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(ClientSize.Width - VScrollBar1.Width, ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height - HScrollBar1.Height, OffScreenGraphics)
 
         Dim memGraph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(memImage)
@@ -73,6 +74,8 @@ Partial Public Class frmProgram
         ' Copies the pixels currently on screen, so any window overlapping the form appears in the
         ' snapshot.
         memGraph.CopyFromScreen(targetPoint.X, targetPoint.Y, 0, 0, myImageSize)
+        memGraph.Dispose()
+        OffScreenGraphics.Dispose()
 
         My.Computer.Clipboard.SetImage(memImage)
     End Sub
@@ -93,6 +96,8 @@ Partial Public Class frmProgram
         Dim memGraph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(memImage)
 
         memGraph.CopyFromScreen(targetPoint.X, targetPoint.Y, 0, 0, myImageSize)
+        memGraph.Dispose()
+        OffScreenGraphics.Dispose()
         ' Printing happens only when the user confirms the dialog; the document is disposed either
         ' way.
         PrintDocument = New System.Drawing.Printing.PrintDocument
@@ -103,6 +108,8 @@ Partial Public Class frmProgram
             PrintDocument.Print()
         End If
         PrintDocument.Dispose()
+        PPD.Dispose()
+        memImage.Dispose()
     End Sub
 
 
