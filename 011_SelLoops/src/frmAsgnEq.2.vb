@@ -27,7 +27,6 @@ Public Class frmAsgnEq
         ' Only the Recipe type is supported.
         If Not msDBType = "Recipe" Then
             MsgBox("Assign equipment services are only available for recipes")
-            Me.Close()
             Exit Sub
         End If
 
@@ -58,6 +57,10 @@ Public Class frmAsgnEq
     End Sub
 
     Private Sub frmAsgnEq_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Not msDBType = "Recipe" Then
+            Me.Close()
+            Exit Sub
+        End If
         GroupBox1.Text = msBrowsing
         moDB = New DbSetup.DatabaseSetup(moErrLog)
         If moDB Is Nothing Then
@@ -68,6 +71,7 @@ Public Class frmAsgnEq
             If GetRecipeInUse() Then
                 MsgBox("Equipment cannot be re-assigned for a recipe that is in use.")
                 Me.Close()
+                Exit Sub
             End If
         End If
         FillLoopsGrid()
@@ -240,9 +244,9 @@ Public Class frmAsgnEq
                         If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.RefreshloopsGrid set columns - " & _
                                ex.ToString)
                     End Try
-                    Try
-                        Dim oGridRow As DataGridViewRow
-                        For Each oGridRow In .Rows
+                    Dim oGridRow As DataGridViewRow
+                    For Each oGridRow In .Rows
+                        Try
                             If oGridRow.Cells("LoopName").Value <> "" Then
                                 Dim LoopVal As String = oGridRow.Cells("LoopName").Value
                                 ' An alias containing "<LoopName>_" is cut back to that prefix,
@@ -258,11 +262,11 @@ Public Class frmAsgnEq
                                 oGridRow.Cells("OPCServer").Style.BackColor = Color.Pink
                                 oGridRow.Cells("AliasName").Style.BackColor = Color.Pink
                             End If
-                        Next
-
-                    Catch ex As System.Exception
-
-                    End Try
+                        Catch ex As System.Exception
+                            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.RefreshloopsGrid mark rows - " & _
+                               ex.ToString)
+                        End Try
+                    Next
                 End With
             End If
         End If
@@ -337,7 +341,7 @@ Public Class frmAsgnEq
             moOPC = New OPCDA.NET.OpcServer
             ' moOPC holds one connection at a time. Each browse disconnects the previous server
             ' first, so moOPC refers to the last server browsed, or is Nothing after a failure.
-            moOPC.Connect(arServers(0))
+            If arServers.Length > 0 Then moOPC.Connect(arServers(0))
 
             'Browse the local OPC server
             moItemTree = New OPCDA.NET.BrowseTree(moOPC)
@@ -360,7 +364,7 @@ Public Class frmAsgnEq
                ex.ToString)
         End Try
         Me.Cursor = Cursors.Arrow
-        tvOPC.Nodes(0).Expand()
+        If tvOPC.Nodes.Count > 0 Then tvOPC.Nodes(0).Expand()
 
         GroupBox1.Text = msOPCServers
 
@@ -396,6 +400,8 @@ Public Class frmAsgnEq
                         oNode.Nodes.Add(msNoItems)
                     Next i
                 Catch Excep As System.Exception
+                    If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.tvOPC_AfterExpand network servers - " & _
+                       Excep.ToString)
                 End Try
 
             ElseIf Microsoft.VisualBasic.Left(e.Node.FullPath, 16) = "Network Servers\" Then
@@ -487,6 +493,7 @@ Public Class frmAsgnEq
             Dim sr As New IO.StreamReader(nsApp & "\QUAVOVEXServerList.txt")
             Dim sBuf As String
             sBuf = sr.ReadToEnd
+            sr.Close()
             ' This is a case-insensitive substring search over the whole file, so a name that
             ' appears inside any listed text counts as a match. A missing or unreadable file logs
             ' the error and returns False.
@@ -550,6 +557,10 @@ Public Class frmAsgnEq
             MsgBox("Error " & ValResult.ToString & " at GetStatus.", , "QUAVOVEX OPC Browser")
             If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer get status - " & _
                ValResult.ToString)
+            Try
+                moOPC.Disconnect()
+            Catch ex As Exception
+            End Try
             moOPC = Nothing
             Exit Sub
         End If
@@ -837,8 +848,7 @@ Public Class frmAsgnEq
     ''' Fills the first row whose LoopName equals LpName and whose Equipment cell is still empty,
     ''' then stops, so a second drop of the same loop fills the next such row. Tags take the form
     ''' Equipment.Loop.Suffix: Ctrl1 and TIC1 give Ctrl1.TIC1.PV and Ctrl1.TIC1.SPLowLim. The
-    ''' extended tag columns are written without checking mbHasNewColumns, so the loops table must
-    ''' include them.
+    ''' extended tag columns are written only when mbHasNewColumns is set.
     ''' </summary>
     Private Sub ChangeQUAVOVEXEquipment(ByVal Server As String, ByVal LpName As String, ByVal Equipment As String, ByVal EqID As Integer)
         Dim i As Integer
@@ -854,14 +864,16 @@ Public Class frmAsgnEq
                     .Rows(i).Cells("OPCServerTagIDMODE").Value = Equipment & "." & LpName & ".Mode"
                     .Rows(i).Cells("OPCServerTagIDUNITS").Value = Equipment & "." & LpName & ".Units"
                     'Additional tags
-                    .Rows(i).Cells("OPCServerTagIDP").Value = Equipment & "." & LpName & ".PGain"
-                    .Rows(i).Cells("OPCServerTagIDI").Value = Equipment & "." & LpName & ".IGain"
-                    .Rows(i).Cells("OPCServerTagIDD").Value = Equipment & "." & LpName & ".DGain"
-                    .Rows(i).Cells("OPCServerTagIDDB").Value = Equipment & "." & LpName & ".DeadBand"
-                    .Rows(i).Cells("OPCServerTagIDCM").Value = Equipment & "." & LpName & ".CtrlMode"
-                    .Rows(i).Cells("OPCServerTagIDTotal").Value = Equipment & "." & LpName & ".Total"
-                    .Rows(i).Cells("OPCServerTagIDSPL").Value = Equipment & "." & LpName & ".SPLowLim"
-                    .Rows(i).Cells("OPCServerTagIDSPH").Value = Equipment & "." & LpName & ".SPHighLim"
+                    If mbHasNewColumns Then
+                        .Rows(i).Cells("OPCServerTagIDP").Value = Equipment & "." & LpName & ".PGain"
+                        .Rows(i).Cells("OPCServerTagIDI").Value = Equipment & "." & LpName & ".IGain"
+                        .Rows(i).Cells("OPCServerTagIDD").Value = Equipment & "." & LpName & ".DGain"
+                        .Rows(i).Cells("OPCServerTagIDDB").Value = Equipment & "." & LpName & ".DeadBand"
+                        .Rows(i).Cells("OPCServerTagIDCM").Value = Equipment & "." & LpName & ".CtrlMode"
+                        .Rows(i).Cells("OPCServerTagIDTotal").Value = Equipment & "." & LpName & ".Total"
+                        .Rows(i).Cells("OPCServerTagIDSPL").Value = Equipment & "." & LpName & ".SPLowLim"
+                        .Rows(i).Cells("OPCServerTagIDSPH").Value = Equipment & "." & LpName & ".SPHighLim"
+                    End If
                     ' Only an alias ending in "_" is replaced, so an alias the user edited is
                     ' kept. Example: TIC1_ with equipment Reactor_A becomes TIC1_A.
                     If Microsoft.VisualBasic.Right(.Rows(i).Cells("AliasName").Value, 1) = "_" Then
@@ -1100,15 +1112,17 @@ Public Class frmAsgnEq
                         oLoop.OPCServerTagPV = .Rows(i).Cells("OPCServerTagIDPV").Value
                         oLoop.OPCServerTagSP = .Rows(i).Cells("OPCServerTagIDSP").Value
                         oLoop.OPCServerTagUNITS = .Rows(i).Cells("OPCServerTagIDUNITS").Value
-                        oLoop.OPCServerTagProp = .Rows(i).Cells("OPCServerTagIDP").Value
-                        oLoop.OPCServerTagIntegral = .Rows(i).Cells("OPCServerTagIDI").Value
-                        oLoop.OpcServerTagDerivative = .Rows(i).Cells("OPCServerTagIDD").Value
-                        oLoop.OPCServerTagDeadBand = .Rows(i).Cells("OPCServerTagIDDB").Value
-                        oLoop.OPCServerTagControlMode = .Rows(i).Cells("OPCServerTagIDCM").Value
-                        oLoop.OPCServerTagTotalizer = .Rows(i).Cells("OPCServerTagIDTotal").Value
-                        oLoop.OPCServerTagSPL = .Rows(i).Cells("OPCServerTagIDSPL").Value
-                        oLoop.OPCServerTagSPH = .Rows(i).Cells("OPCServerTagIDSPH").Value
-                        oLoop.Unused1 = .Rows(i).Cells("Unused1").Value 'this is for the Loop Type Description
+                        If mbHasNewColumns Then
+                            oLoop.OPCServerTagProp = .Rows(i).Cells("OPCServerTagIDP").Value
+                            oLoop.OPCServerTagIntegral = .Rows(i).Cells("OPCServerTagIDI").Value
+                            oLoop.OpcServerTagDerivative = .Rows(i).Cells("OPCServerTagIDD").Value
+                            oLoop.OPCServerTagDeadBand = .Rows(i).Cells("OPCServerTagIDDB").Value
+                            oLoop.OPCServerTagControlMode = .Rows(i).Cells("OPCServerTagIDCM").Value
+                            oLoop.OPCServerTagTotalizer = .Rows(i).Cells("OPCServerTagIDTotal").Value
+                            oLoop.OPCServerTagSPL = .Rows(i).Cells("OPCServerTagIDSPL").Value
+                            oLoop.OPCServerTagSPH = .Rows(i).Cells("OPCServerTagIDSPH").Value
+                            oLoop.Unused1 = .Rows(i).Cells("Unused1").Value 'this is for the Loop Type Description
+                        End If
                         oLoop.InActive = .Rows(i).Cells("InActive").Value
                         ' InitialSetpoint is copied only when present, so a null leaves the Loops
                         ' object's own value.
