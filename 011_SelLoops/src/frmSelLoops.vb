@@ -285,6 +285,7 @@ Public Class frmSelLoops
             Dim oInfo As DbSetup.SqlInformation
             Dim oTable As New DataTable
             oInfo = moDB.GetDb(False, oTable, msDBName, "EFT")
+            If oTable.Rows.Count = 0 Then Return DateTime.Now
             Dim oRow As DataRow = oTable.Rows(oTable.Rows.Count - 1)
             If IsDate(oRow.Item("StartTime")) Then ' Get Last Start Time
                 Return CDate(oRow.Item("StartTime"))
@@ -415,6 +416,10 @@ Public Class frmSelLoops
             If Not moErrLog Is Nothing Then moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.ErrorMsg, _
             NbsEventLogger.NBSEventLogger.LogTargets.File, _
             "Error in frmSelLoop.BrowseOPCServer get status - " & Result.ToString)
+            Try
+                moOPC.Disconnect()
+            Catch excp As Exception
+            End Try
             moOPC = Nothing
             Exit Sub
         End If
@@ -954,6 +959,8 @@ Public Class frmSelLoops
                         oCont.LoopID = CDec(aRow(0).Item("LoopID"))
                         oCont.UserName = CStr(aRow(0).Item("Username"))
                         oCont.AliasName = CStr(aRow(0).Item("AliasName"))
+                        If IsNumeric(aRow(0).Item("InitialSetpoint")) Then oCont.InitialSetpoint = CSng(aRow(0).Item("InitialSetpoint"))
+                        If Not IsDBNull(aRow(0).Item("LoopShutdown")) Then oCont.LoopShutdown = CBool(aRow(0).Item("LoopShutdown"))
                         oInfo = moDB.UpdateDb(oCont, msDBName, "Loops")
                         mbLoopChanged = True
                     End If
@@ -1604,8 +1611,8 @@ Public Class frmSelLoops
     End Sub
     ''' <summary>
     ''' Rebuilds the complete loop record from the row's visible and hidden cells, marks it active,
-    ''' writes it, tells the parent and reloads the grid. The extended tag columns are read without
-    ''' checking mbHasNewColumns, so the bound table is expected to contain them. If a lookup
+    ''' writes it, tells the parent and reloads the grid. The extended tag columns are read only
+    ''' when mbHasNewColumns is set. If a lookup
     ''' throws, the outer catch logs it and nothing is written, but the grid is still reloaded.
     ''' </summary>
     Private Sub UpdateEditsRow(ByVal Index As Integer)
@@ -1628,17 +1635,19 @@ Public Class frmSelLoops
             oContLoop.OPCServerTagPV = CStr(dgvLoops.Item("OPCServerTagIDPV", Index).Value)
             oContLoop.OPCServerTagSP = CStr(dgvLoops.Item("OPCServerTagIDSP", Index).Value)
             oContLoop.OPCServerTagUNITS = CStr(dgvLoops.Item("OPCServerTagIDUNITS", Index).Value)
-            oContLoop.OPCServerTagProp = CStr(dgvLoops.Item("OPCServerTagIDP", Index).Value)
-            oContLoop.OPCServerTagIntegral = CStr(dgvLoops.Item("OPCServerTagIDI", Index).Value)
-            oContLoop.OpcServerTagDerivative = CStr(dgvLoops.Item("OPCServerTagIDD", Index).Value)
-            oContLoop.OPCServerTagDeadBand = CStr(dgvLoops.Item("OPCServerTagIDDB", Index).Value)
-            oContLoop.OPCServerTagControlMode = CStr(dgvLoops.Item("OPCServerTagIDCM", Index).Value)
-            oContLoop.OPCServerTagTotalizer = CStr(dgvLoops.Item("OPCServerTagIDTotal", Index).Value)
-            oContLoop.OPCServerTagSPL = CStr(dgvLoops.Item("OPCServerTagIDSPL", Index).Value)
-            oContLoop.OPCServerTagSPH = CStr(dgvLoops.Item("OPCServerTagIDSPH", Index).Value)
+            If mbHasNewColumns Then
+                oContLoop.OPCServerTagProp = CStr(dgvLoops.Item("OPCServerTagIDP", Index).Value)
+                oContLoop.OPCServerTagIntegral = CStr(dgvLoops.Item("OPCServerTagIDI", Index).Value)
+                oContLoop.OpcServerTagDerivative = CStr(dgvLoops.Item("OPCServerTagIDD", Index).Value)
+                oContLoop.OPCServerTagDeadBand = CStr(dgvLoops.Item("OPCServerTagIDDB", Index).Value)
+                oContLoop.OPCServerTagControlMode = CStr(dgvLoops.Item("OPCServerTagIDCM", Index).Value)
+                oContLoop.OPCServerTagTotalizer = CStr(dgvLoops.Item("OPCServerTagIDTotal", Index).Value)
+                oContLoop.OPCServerTagSPL = CStr(dgvLoops.Item("OPCServerTagIDSPL", Index).Value)
+                oContLoop.OPCServerTagSPH = CStr(dgvLoops.Item("OPCServerTagIDSPH", Index).Value)
+                oContLoop.Unused1 = CStr(dgvLoops.Item("Unused1", Index).Value)
+            End If
             oContLoop.LoopShutdownable = CBool(dgvLoops.Item("LoopShutdownable", Index).Value)
             oContLoop.LoopShutdown = CBool(dgvLoops.Item("LoopShutdown", Index).Value)
-            oContLoop.Unused1 = CStr(dgvLoops.Item("Unused1", Index).Value)
             oContLoop.InActive = False
             Try
                 If msDBType = "Batch" Then
@@ -1976,15 +1985,17 @@ Public Class frmSelLoops
                 oContLoop.OPCServerTagPV = CStr(iRow.Cells("OPCServerTagIDPV").Value)
                 oContLoop.OPCServerTagSP = CStr(iRow.Cells("OPCServerTagIDSP").Value)
                 oContLoop.OPCServerTagUNITS = CStr(iRow.Cells("OPCServerTagIDUNITS").Value)
-                oContLoop.OPCServerTagProp = CStr(iRow.Cells("OPCServerTagIDP").Value)
-                oContLoop.OPCServerTagIntegral = CStr(iRow.Cells("OPCServerTagIDI").Value)
-                oContLoop.OpcServerTagDerivative = CStr(iRow.Cells("OPCServerTagIDD").Value)
-                oContLoop.OPCServerTagDeadBand = CStr(iRow.Cells("OPCServerTagIDDB").Value)
-                oContLoop.OPCServerTagControlMode = CStr(iRow.Cells("OPCServerTagIDCM").Value)
-                oContLoop.OPCServerTagTotalizer = CStr(iRow.Cells("OPCServerTagIDTotal").Value)
-                oContLoop.OPCServerTagSPL = CStr(iRow.Cells("OPCServerTagIDSPL").Value)
-                oContLoop.OPCServerTagSPH = CStr(iRow.Cells("OPCServerTagIDSPH").Value)
-                oContLoop.Unused1 = CStr(iRow.Cells("Unused1").Value)
+                If mbHasNewColumns Then
+                    oContLoop.OPCServerTagProp = CStr(iRow.Cells("OPCServerTagIDP").Value)
+                    oContLoop.OPCServerTagIntegral = CStr(iRow.Cells("OPCServerTagIDI").Value)
+                    oContLoop.OpcServerTagDerivative = CStr(iRow.Cells("OPCServerTagIDD").Value)
+                    oContLoop.OPCServerTagDeadBand = CStr(iRow.Cells("OPCServerTagIDDB").Value)
+                    oContLoop.OPCServerTagControlMode = CStr(iRow.Cells("OPCServerTagIDCM").Value)
+                    oContLoop.OPCServerTagTotalizer = CStr(iRow.Cells("OPCServerTagIDTotal").Value)
+                    oContLoop.OPCServerTagSPL = CStr(iRow.Cells("OPCServerTagIDSPL").Value)
+                    oContLoop.OPCServerTagSPH = CStr(iRow.Cells("OPCServerTagIDSPH").Value)
+                    oContLoop.Unused1 = CStr(iRow.Cells("Unused1").Value)
+                End If
                 oContLoop.InActive = True
                 If msDBType = "Batch" Then
                     moDB.UpdateDb(oContLoop, msDBName, "Loops")
@@ -2045,9 +2056,10 @@ Public Class frmSelLoops
             If InStr(Servername, "\", CompareMethod.Binary) > 0 Then Return False
             Dim strStartPath As String
             strStartPath = Application.StartupPath
-            Dim objSR As IO.StreamReader = New IO.StreamReader(strStartPath & "\NBSServerList.txt")
-            Dim StreamText As String = UCase(objSR.ReadToEnd)
-            objSR.Close()
+            Dim StreamText As String
+            Using objSR As IO.StreamReader = New IO.StreamReader(strStartPath & "\NBSServerList.txt")
+                StreamText = UCase(objSR.ReadToEnd)
+            End Using
             If InStr(StreamText, UCase(Servername), CompareMethod.Binary) > 0 Then
                 Return True
             Else
@@ -2082,9 +2094,12 @@ Public Class frmSelLoops
         mousepos = Me.PointToScreen(mousepos)
         Dim graph1 As Graphics = Me.CreateGraphics()
         Dim sz As New Size(Me.ClientSize.Width, Me.ClientSize.Height - StatusStrip1.Height)
+        If Not memImage Is Nothing Then memImage.Dispose()
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - StatusStrip1.Height, graph1)
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         memGraphics.CopyFromScreen(mousepos.X, mousepos.Y, 0, 0, sz)
+        memGraphics.Dispose()
+        graph1.Dispose()
         My.Computer.Clipboard.SetImage(memImage)
     End Sub
 
@@ -2101,6 +2116,8 @@ Public Class frmSelLoops
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - StatusStrip1.Height, graph1)
         Dim memGraphics As Graphics = Graphics.FromImage(memImage)
         memGraphics.CopyFromScreen(mousepos.X, mousepos.Y, 0, 0, sz)
+        memGraphics.Dispose()
+        graph1.Dispose()
         PD = New System.Drawing.Printing.PrintDocument
         PPD = New PrintDialog
         PPD.Document = PD
@@ -2109,6 +2126,7 @@ Public Class frmSelLoops
             PD.Print()
         End If
         PD.Dispose()
+        memImage.Dispose()
     End Sub
 
     Private Sub btnCls_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCls.Click
