@@ -26,10 +26,17 @@ public class AppCallback
 
         IntPtr pSZReason;
         // The string is copied to unmanaged memory in the platform's default character set and is
-        // not freed here.
+        // freed once the native call returns.
         pSZReason = System.Runtime.InteropServices.Marshal.StringToHGlobalAuto(reason);
         pszSZReason = (char*)pSZReason;
+        try
+        {
             Module1.ShutdownServer(pszSZReason, true);
+        }
+        finally
+        {
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pSZReason);
+        }
     }
 
     // the instance the server runs as: its ProgID
