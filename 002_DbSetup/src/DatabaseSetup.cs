@@ -67,7 +67,7 @@ namespace DbSetup
             {
                 RegistryKey registryKey = Registry.LocalMachine;
                 eventLogger = eventlogger;
-                RegistryKey datInfo = registryKey.OpenSubKey("Software\\DorvoRia\\BioCommand\\Database");
+                using (RegistryKey datInfo = registryKey.OpenSubKey("Software\\DorvoRia\\BioCommand\\Database"))
                 if (datInfo != null)
                 {
                     // The cast expects a string value. A value of another registry type throws
