@@ -309,9 +309,11 @@ namespace BioCommandReports
         {
             try
             {
-                frmTrend MyForm = new frmTrend(Convert.ToString(ComboBoxBatchName.SelectedValue), "Report", errorLogger);
-                MyForm.ReadOnlyMode = false;
-                MyForm.ShowDialog();
+                using (frmTrend MyForm = new frmTrend(Convert.ToString(ComboBoxBatchName.SelectedValue), "Report", errorLogger))
+                {
+                    MyForm.ReadOnlyMode = false;
+                    MyForm.ShowDialog();
+                }
             }
             catch(Exception ex)
             {
@@ -359,9 +361,8 @@ namespace BioCommandReports
                 batch.BatchName = Convert.ToString(ComboBoxBatchName.SelectedValue);
                 string SQLStatement;
                 // A 1/1/1753 end time means no end was chosen, so only the lower bound applies.
-                // The string match holds only when the current culture prints dates in this en-US
-                // form. Both bounds are exclusive.
-                if (dataLog.UserEndTime.ToString() == "1/1/1753 12:00:00 AM")
+                // Both bounds are exclusive.
+                if (dataLog.UserEndTime == new DateTime(1753, 1, 1))
                     SQLStatement = " Select [Datetime],AliasName,[Proportional],[Integral],[Derivative],[DeadBand],[Totalizer] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
                 else
                     SQLStatement = " Select [Datetime],AliasName,[Proportional],[Integral],[Derivative],[DeadBand],[Totalizer] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime < '" + dataLog.UserEndTime.ToString () + "' and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
@@ -403,7 +404,7 @@ namespace BioCommandReports
                 string SQLStatement;
                 // Same sentinel rule as in DisplayAllLoopParameter: a 1753 end time means no upper
                 // bound.
-                if (dataLog.UserEndTime.ToString() == "1/1/1753 12:00:00 AM")
+                if (dataLog.UserEndTime == new DateTime(1753, 1, 1))
                     SQLStatement = " Select [Datetime],AliasName,[Setpoint],[PV],[Output],[Mode],[Units] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
                 else
                     SQLStatement = " Select [Datetime],AliasName,[Setpoint],[PV],[Output],[Mode],[Units] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime < '" + dataLog.UserEndTime.ToString () + "' and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
@@ -502,17 +503,17 @@ namespace BioCommandReports
         /// </summary>
         private void ReportPreparation()
         {
+            CrystalReportMain previousReport = MainReport;
             try
             {
-                // The old report is disposed before it is replaced, so repeated builds do not keep
-                // report engines alive.
-                MainReport.Dispose();
+                // The old report is disposed once the new one is shown, so repeated builds do not
+                // keep report engines alive.
                  this.MainReport = new CrystalReportMain ();
                              
                 batch.BatchName = Convert.ToString(ComboBoxBatchName.SelectedValue);
                 // An empty result makes batchRows[0] throw. Column 2 is the description and column
                 // 3 is the recipe ID.
-                var batchRows = dtBatch.Select("BatchName = '" + batch.BatchName + "'");
+                var batchRows = dtBatch.Select("BatchName = '" + batch.BatchName.Replace("'", "''") + "'");
 
                 var textbatchNAme = MainReport.ReportDefinition.ReportObjects["BatchName"] as TextObject;
                 if (textbatchNAme != null)
@@ -535,9 +536,8 @@ namespace BioCommandReports
                 var textEndTime = MainReport.ReportDefinition.ReportObjects["EndTime"] as TextObject;
                 if (textEndTime != null)
                 {
-                    // An end time equal to the 1753 sentinel means the batch has not ended. Like
-                    // the query filters, this string match depends on the culture.
-                    if (Operators.ConditionalCompareObjectEqual(batchStatus.Rows[0][2], "1/1/1753 12:00:00 AM", false))                    
+                    // An end time equal to the 1753 sentinel means the batch has not ended.
+                    if (batchStatus.Rows[0][2].Equals(new DateTime(1753, 1, 1)))                    
                         textEndTime.Text = "Batch Running";
                     else
                         textEndTime.Text = Convert.ToString(batchStatus.Rows[0][2]);
@@ -565,10 +565,12 @@ namespace BioCommandReports
                 // A new data log object is made for each build, using this batch and culture.
                 dataLog = new DataLogFrm(batch.BatchName, false, false, "Batch", errorLogger, this.culture);
                 dataLog.DataLogInitialize();              
-                SettingsFrm setBatchtRecordFrm = new SettingsFrm(batch.BatchName, dataLog, errorLogger);
-                // Modal dialog. It must close before the sections are filled, because they read
-                // the start and end times it sets on dataLog.
-                setBatchtRecordFrm.ShowDialog();
+                using (SettingsFrm setBatchtRecordFrm = new SettingsFrm(batch.BatchName, dataLog, errorLogger))
+                {
+                    // Modal dialog. It must close before the sections are filled, because they read
+                    // the start and end times it sets on dataLog.
+                    setBatchtRecordFrm.ShowDialog();
+                }
                 
                 DisplayAllItems();
                 DisplayAllLoopParameter();                
@@ -580,15 +582,21 @@ namespace BioCommandReports
                 DisplayPVMain();
                 // Assigned last, so the viewer only ever sees a fully built report.
                 CrystalReportViewer1.ReportSource = MainReport;
+                previousReport?.Dispose();
             }
             catch (Exception ex)
             {
+                if (MainReport != previousReport)
+                {
+                    MainReport.Dispose();
+                    MainReport = previousReport;
+                }
                 errorLogger.LogEvent(QUAVOVEXEventLogger.LogType.Error, QUAVOVEXEventLogger.LogTargets.BOTH, "FrmReports.ReportPreparation -  " + ex.ToString());
             }
         }
 
         /// <summary>
-        /// Standalone start: forces en-US on this thread so the 1753 string comparisons match, and
+        /// Standalone start: forces en-US on this thread, which the queries write dates in, and
         /// assumes the EFT type.
         /// </summary>
         public FrmReport()
