@@ -115,6 +115,26 @@ Public Class FrmSynopticTests
         frm.Close()
     End Sub
 
+    ''' <summary>
+    ''' An element with no format is copied and pasted with its position, size and colour.
+    ''' </summary>
+    <Fact>
+    Public Sub PastedElementWithAnEmptyFieldKeepsItsPlace()
+        Dim sDB As String = NewBatch(CDate("1/1/1753"))
+        moDB.AddDb(New Synoptic With {.SynopticID = 1, .SynopticViewName = "V", .Element = "SynVessel", .Param = "PV", .Format = "",
+                                      .X1 = 150, .Y1 = 60, .X2 = 100, .Y2 = 120, .DisplayHigh = 100, .DisplayLow = 0, .Color = "Blue", .UserName = ""}, sDB, "Synoptic")
+        Dim frm As frmSynoptic = Open(sDB, Nothing)
+        frm.Controls.OfType(Of synVessel)().Single().Selected = True
+        frm.mnuCopy.PerformClick()
+        frm.btnPaste.PerformClick()
+        Dim oVessels() As synVessel = frm.Controls.OfType(Of synVessel)().ToArray()
+        Assert.Equal(2, oVessels.Length)
+        Assert.Equal(oVessels(0).Bounds, oVessels(1).Bounds)
+        frm.Close()
+
+        Assert.Equal(2, Rows(sDB).Select("Element = 'SynVessel' AND X1 = 150 AND Y1 = 60 AND X2 = 100 AND Y2 = 120 AND Color = 'Blue'").Length)
+    End Sub
+
     <Fact>
     Public Sub EndedBatchStaysReadOnly()
         Dim frm As frmSynoptic = Open(NewBatch(Now), Nothing)
