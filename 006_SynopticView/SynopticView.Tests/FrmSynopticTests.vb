@@ -135,6 +135,19 @@ Public Class FrmSynopticTests
         Assert.Equal(2, Rows(sDB).Select("Element = 'SynVessel' AND X1 = 150 AND Y1 = 60 AND X2 = 100 AND Y2 = 120 AND Color = 'Blue'").Length)
     End Sub
 
+    ''' <summary>
+    ''' A press on the last pixel of a pump's picture, which is wider than its bitmap, is taken.
+    ''' </summary>
+    <Fact>
+    Public Sub PressAtThePictureEdgeOfAnElementIsTaken()
+        Dim frm As frmSynoptic = Open(NewBatch(CDate("1/1/1753")), Nothing)
+        frm.btnPump.PerformClick()
+        frm.MouseDownHandler(Click(120, 80))
+        Dim oPic As PictureBox = frm.Controls.OfType(Of synPump)().Single().Controls.OfType(Of PictureBox)().Single()
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oPic, New Object() {Click(oPic.Width - 1, oPic.Height - 1)})
+        frm.Close()
+    End Sub
+
     <Fact>
     Public Sub EndedBatchStaysReadOnly()
         Dim frm As frmSynoptic = Open(NewBatch(Now), Nothing)
