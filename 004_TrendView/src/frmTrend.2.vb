@@ -596,6 +596,7 @@ Partial Public Class frmTrend
 
         G.FillPath(loBrush, lPoints)
         G.DrawPath(loPen, lPoints)
+        lPoints.Dispose()
         loPen.Dispose()
         loBrush.Dispose()
 
@@ -655,6 +656,7 @@ Partial Public Class frmTrend
 
         G.FillPath(loBrush, lPoints)
         G.DrawPath(loPen, lPoints)
+        lPoints.Dispose()
         loPen.Dispose()
         loBrush.Dispose()
 
