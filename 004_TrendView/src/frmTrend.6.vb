@@ -213,7 +213,10 @@ Partial Public Class frmTrend
         dlgSetup.Min = mfDispLow(Index)
         dlgSetup.Format = msFormat(Index)
         dlgSetup.ShowDialog()
-        If dlgSetup.Cancel Then Exit Sub
+        If dlgSetup.Cancel Then
+            dlgSetup.Dispose()
+            Exit Sub
+        End If
 
         msLpNames(Index) = dlgSetup.LoopName
         oRows = moLpTbl.Select("AliasName = '" & msLpNames(Index).Replace("'", "''") & "'")
@@ -223,6 +226,7 @@ Partial Public Class frmTrend
         mfDispHigh(Index) = dlgSetup.Max
         mfDispLow(Index) = dlgSetup.Min
         msFormat(Index) = dlgSetup.Format
+        dlgSetup.Dispose()
         mbLoopChanged = True
 
         If Not mbReportMode Then
