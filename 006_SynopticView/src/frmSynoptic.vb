@@ -115,6 +115,7 @@ Reinput:
         dlgViewname.Viewname = msViewName
         dlgViewname.ShowDialog()
         sNewName = dlgViewname.Viewname
+        dlgViewname.Dispose()
 
         If IsViewnameUsed(sNewName) Then
             MsgBox(sNewName & " is already used as a synoptic view name in this " & msDBType & ".  Please enter a unique name.", , "BioCommand Synoptic View")
