@@ -67,6 +67,7 @@ Public Class SynElement
         End Get
         Set(ByVal Value As Windows.Forms.Form)
             moHost = Value
+            If moSizers IsNot Nothing Then moSizers.Dispose()
             moSizers = New clsSizerControl(moHost)
         End Set
     End Property
