@@ -153,4 +153,29 @@ Public Class ProgramViewTests
         Assert.Equal(CInt(row(0)("LoopID")), CInt(usr.LoopID1))
         Assert.Contains("Loops Table Changed/" & msBatch, notices)
     End Sub
+
+    <Fact>
+    Public Sub TwoLooseLinkEndsAtOneInputJoinOnlyOneLink()
+        ' Where input 0 of a SetPt block placed at (300, 80) lies, measured in another view.
+        Dim probe = Place(Open(7), "btnSP", 300, 80)
+        Dim x As Integer = probe.Left + CInt(probe(0))
+        Dim y As Integer = probe.Top + CInt(probe.InY(0))
+
+        Dim f = Open(6)
+        Dim a = Place(f, "btnInp", 40, 80)
+        Dim b = Place(f, "btnInp", 40, 200)
+        ' Two links drawn from the two inputs to the same empty point stay loose there.
+        CType(Field(f, "_btnLink"), ToolStripButton).PerformClick()
+        For Each src In {a, b}
+            Mouse(f, "OnMouseDown", src.Left + CInt(src.OutX), src.Top + CInt(src.OutY))
+            Mouse(f, "OnMouseUp", x, y)
+        Next
+        Assert.Equal(2, Links(f).Items.Where(Function(l) l.OutputID = 0).Count())
+
+        ' The block placed there takes one of them into its free input; the other stays loose.
+        Dim sp = Place(f, "btnSP", 300, 80)
+        Dim joined = Rows().Select("Element = 'Link' AND Input2 = " & sp.RecordID)
+        Assert.Single(joined)
+        Assert.Equal(CInt(joined(0)("RecordID")), CInt(Rows().Select("RecordID = " & sp.RecordID)(0)("Input1")))
+    End Sub
 End Class
