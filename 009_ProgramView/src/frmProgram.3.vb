@@ -12,7 +12,7 @@ Partial Public Class frmProgram
 
     ''' <summary>
     ''' Reads the program's view name, works out the lock and read-only state, and builds the button
-    ''' collection. Any exception is only logged, so the form can be left partly set up. miRecipeID
+    ''' collection. Any exception is logged, and the form then opens empty. miRecipeID
     ''' and msDBType must be settled here before GetLoopsTable, GetEquipementTable and the loop
     ''' methods can hit the right database.
     ''' </summary>
@@ -118,6 +118,9 @@ Partial Public Class frmProgram
             Timer1.Enabled = True
         Catch ex As Exception
             If moErrLog IsNot Nothing Then moErrLog.LogEvent(QUAVOVEXEventLogger.QUAVOVEXEventLogger.LogType.ErrorMessage, QUAVOVEXEventLogger.QUAVOVEXEventLogger.LogTargets.All, "Error in frmProgram.InitializeProgFormControls - " + ex.ToString)
+            If colProgCtrl Is Nothing Then colProgCtrl = New clsPBlkCollection(Me)
+            If colLinks Is Nothing Then colLinks = New clsLinkCollection(Me)
+            If colButtons Is Nothing Then colButtons = New Collection
         End Try
     End Sub
 
