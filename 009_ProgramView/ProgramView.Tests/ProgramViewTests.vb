@@ -178,4 +178,17 @@ Public Class ProgramViewTests
         Assert.Single(joined)
         Assert.Equal(CInt(joined(0)("RecordID")), CInt(Rows().Select("RecordID = " & sp.RecordID)(0)("Input1")))
     End Sub
+
+    <Fact>
+    Public Sub AViewWhoseBatchCannotBeReadOpensAndPaints()
+        ' No database of this name exists, so the form's first read of the Program table fails.
+        Dim f As New ProgramView.frmProgram(msBatch & " gone", "Batch", 1, moLog, "Program 1", New GlobalVariables.GlobalVar)
+        moForms.Add(f)
+        f.Show()
+        Application.DoEvents()
+        Using g = f.CreateGraphics()
+            GetType(Control).GetMethod("OnPaint", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {New PaintEventArgs(g, f.ClientRectangle)})
+        End Using
+        Assert.Empty(Blocks(f))
+    End Sub
 End Class
