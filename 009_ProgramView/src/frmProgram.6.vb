@@ -48,6 +48,7 @@ Partial Public Class frmProgram
                 _selectedControl.ProgramText = dialog.ProgramString
                 SaveProgramElementToDB(_selectedControl)
             End If
+            dialog.Dispose()
         ElseIf _selectedControl.Element = "VB" Then
             ' The script editor runs without a result check, so whatever ScriptCode holds
             ' afterwards is stored and saved, even when the user changed nothing.
@@ -95,7 +96,7 @@ Partial Public Class frmProgram
 
 #Region "Copy and Paste from and to clipboard ********************************************************************************************************************************************"
     'copies the selected components to the clipboard in the form of a string
-    Private Sub CopyToClipboard()
+    Private Function CopyToClipboard() As Boolean
         Dim ProgID As ProgControl
         Dim LinkID As clsLink
         Dim iMinX As Integer
@@ -104,10 +105,10 @@ Partial Public Class frmProgram
         Dim ClipStr As String
         'find the IDs of all selected controls
         Try
-            ' The minimum starts at the form size so that any selected item lowers it; with
+            ' The minimum starts at the largest integer so that any selected item lowers it; with
             ' nothing selected, the clipboard gets only the header and pasting it adds nothing.
-            iMinX = Me.Width
-            iMinY = Me.Height
+            iMinX = Integer.MaxValue
+            iMinY = Integer.MaxValue
 
             ' Finds the top-left corner of the selection's bounding box. Elements at (200,150) and
             ' (260,90) give a minimum of (200,90), so they are serialized at (0,60) and (60,0).
@@ -145,20 +146,21 @@ Partial Public Class frmProgram
                 End If
             Next
             Clipboard.SetText(ClipStr)
+            Return True
         Catch Ex As Exception
-            ' Copy failures are only logged, while paste failures are shown to the user in a
-            ' message box.
+            ' Copy failures are only logged and return False, while paste failures are shown to
+            ' the user in a message box.
             If Not moErrLog Is Nothing Then
                 moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Exception, NbsEventLogger.NBSEventLogger.LogTargets.Both, "Error in frmProgram.CopyToClipBoard - " & Ex.ToString)
             End If
         End Try
-    End Sub
+    End Function
 
     'copies an element to the clipboard and deletes it from the program
     Private Sub CutToClipboard()
         ' Copying comes first so the clipboard holds the items before they are deleted; deletion
-        ' works from the same Selected flags that the copy read.
-        CopyToClipboard()
+        ' works from the same Selected flags that the copy read. A failed copy deletes nothing.
+        If Not CopyToClipboard() Then Exit Sub
         DeleteSelectedControls() 'to delete any selected elements
         DeleteSelectedLinks()
     End Sub
