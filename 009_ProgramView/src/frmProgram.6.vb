@@ -700,9 +700,12 @@ Partial Public Class frmProgram
         Dim g As Graphics = Me.CreateGraphics
         Dim gs As Graphics
         Dim sz As Size = New Size(ClientSize.Width - VScrollBar1.Width, ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height - HScrollBar1.Height)
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(ClientSize.Width - VScrollBar1.Width, ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height - HScrollBar1.Height, g)
         gs = Graphics.FromImage(memImage)
         gs.CopyFromScreen(pt.X, pt.Y, 0, 0, sz)
+        gs.Dispose()
+        g.Dispose()
         My.Computer.Clipboard.SetImage(memImage)
 
     End Sub
@@ -724,6 +727,8 @@ Partial Public Class frmProgram
         memImage = New Bitmap(ClientSize.Width - VScrollBar1.Width, ClientSize.Height - ToolStrip1.Height - StatusStrip1.Height - HScrollBar1.Height, g)
         gs = Graphics.FromImage(memImage)
         gs.CopyFromScreen(pt.X, pt.Y, 0, 0, sz)
+        gs.Dispose()
+        g.Dispose()
 
         PrintJob = New Printing.PrintDocument
         PPD = New PrintDialog
@@ -731,6 +736,8 @@ Partial Public Class frmProgram
         PPD.UseEXDialog = True
         If PPD.ShowDialog = DialogResult.OK Then PrintJob.Print()
         PrintJob.Dispose()
+        PPD.Dispose()
+        memImage.Dispose()
 
     End Sub
     ''' <summary>
