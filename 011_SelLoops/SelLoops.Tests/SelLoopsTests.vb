@@ -225,6 +225,20 @@ Public Class SelLoopsTests
     End Sub
 
     <Fact>
+    Public Sub AddingALoopAgainKeepsItsInitialSetpoint()
+        Dim sBatch As String = mo.NewBatch()
+        Dim oForm As frmSelLoops = Open(sBatch, "Batch")
+        AddLoop(oForm, "TEMP")
+        oForm.dgvLoops.Rows(0).Cells("InitialSetpoint").Value = 37.5
+        Application.DoEvents()
+
+        AddLoop(oForm, "TEMP")
+        oForm.Close()
+
+        Assert.Equal(37.5, CDbl(LoopRows(sBatch).Rows.Cast(Of DataRow)().Single()("InitialSetpoint")), 3)
+    End Sub
+
+    <Fact>
     Public Sub AssigningEquipmentRebindsTheRecipesLoops()
         Dim dID As Decimal = mo.NewRecipe(False)
         Dim oForm As frmSelLoops = Open(mo.RecipeName(dID), "Recipe")
