@@ -85,10 +85,9 @@ Public Class frmAsgnEq
         msDBName = DBName
         msDBType = DBType
         moErrLog = ErrLog
-        ' Anything other than a recipe is refused with a message at construction.
+        ' Anything other than a recipe is refused with a message at construction; Load closes it.
         If msDBType <> "Recipe" Then
             MsgBox("Assign equipment services are only available for recipes")
-            Me.Close()
         End If
 
     End Sub
@@ -136,7 +135,11 @@ Public Class frmAsgnEq
             If GetRecipeInUse() = True Then
                 MsgBox("Equipment cannot be re-assigned for a recipe that is in use.")
                 Me.Close()
+                Exit Sub
             End If
+        Else
+            Me.Close()
+            Exit Sub
         End If
 
         Call FillLoopsGrid()
@@ -329,10 +332,10 @@ Public Class frmAsgnEq
                 End Try
 
                 ' Colours every row that has a loop name pink, meaning not yet assigned in this
-                ' session. Errors here are ignored and leave the grid uncoloured.
-                Try
-                    Dim dRow As DataGridViewRow
-                    For Each dRow In .Rows
+                ' session. An error on a row is logged and the next row is still coloured.
+                Dim dRow As DataGridViewRow
+                For Each dRow In .Rows
+                    Try
                         If dRow.Cells("LoopName").Value <> "" Then
                             Dim sName As String = CStr(dRow.Cells("LoopName").Value)
                             ' Resets an alias built from this loop name back to its stem; for
@@ -347,10 +350,13 @@ Public Class frmAsgnEq
                             dRow.Cells("OPCServer").Style.BackColor = Color.Pink
                             dRow.Cells("AliasName").Style.BackColor = Color.Pink
                         End If
-                    Next
-                Catch ex As Exception
-
-                End Try
+                    Catch ex As Exception
+                        If Not moErrLog Is Nothing Then
+                            moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Errors, NbsEventLogger.NBSEventLogger.LogTargets.EventLog, _
+                                "Error in frmSelLoop.RefreshloopsGrid mark rows - " & ex.ToString)
+                        End If
+                    End Try
+                Next
 
             End With 'dgvLoops
 
@@ -426,7 +432,7 @@ Public Class frmAsgnEq
             ' Connects to the first server in the sorted list so that a BrowseTree exists and its
             ' ImageList can be given to the tree view.
             moOPC = New OpcServer
-            moOPC.Connect(StrList(0))
+            If StrList.Length > 0 Then moOPC.Connect(StrList(0))
             moItemTree = New BrowseTree(moOPC)
             tvOPC.ImageList = moItemTree.ImageList
 
@@ -447,7 +453,7 @@ Public Class frmAsgnEq
             End If
         End Try
         Me.Cursor = Cursors.Arrow
-        tvOPC.Nodes(0).Expand()
+        If tvOPC.Nodes.Count > 0 Then tvOPC.Nodes(0).Expand()
         GroupBox1.Text = msOPCServers
     End Sub
 
@@ -485,7 +491,10 @@ Public Class frmAsgnEq
                     Node.Nodes.Add(msNoItems)
                 Next
             Catch ex As Exception
-
+                If Not moErrLog Is Nothing Then
+                    moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Errors, NbsEventLogger.NBSEventLogger.LogTargets.EventLog, _
+                        "Error in frmSelLoop.tvOPC_AfterExpand network servers - " & ex.ToString)
+                End If
             End Try
         ElseIf Strings.Left(e.Node.FullPath, 16) = "Network Servers\" Then
             Dim ParentNode As TreeNode = e.Node.Parent
@@ -660,6 +669,10 @@ Public Class frmAsgnEq
                 moErrLog.LogEvent(NbsEventLogger.NBSEventLogger.LogType.Errors, NbsEventLogger.NBSEventLogger.LogTargets.EventLog, _
             "Error in frmSelLoop.BrowseOPCServer get status - " & hr.ToString)
             End If
+            Try
+                moOPC.Disconnect()
+            Catch ex As Exception
+            End Try
             moOPC = Nothing
             Exit Sub
         End If
@@ -999,15 +1012,17 @@ Public Class frmAsgnEq
                 dgvLoops.Rows(iLp).Cells("OPCServerTagIDMODE").Value = Equipment & "." & LpName & ".Mode"
                 dgvLoops.Rows(iLp).Cells("OPCServerTagIDUNITS").Value = Equipment & "." & LpName & ".Units"
 
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDP").Value = Equipment & "." & LpName & ".PGain"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDI").Value = Equipment & "." & LpName & ".IGain"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDD").Value = Equipment & "." & LpName & ".DGain"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDDB").Value = Equipment & "." & LpName & ".DeadBand"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDCM").Value = Equipment & "." & LpName & ".CtrlMode"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDTotal").Value = Equipment & "." & LpName & ".Total"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPL").Value = Equipment & "." & LpName & ".SPLowLim"
-                dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPH").Value = Equipment & "." & LpName & ".SPHighLim"
-                dgvLoops.Rows(iLp).Cells("Unused1").Value = Equipment & "." & LpName & ".Primary"
+                If mbHasNewColumns Then
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDP").Value = Equipment & "." & LpName & ".PGain"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDI").Value = Equipment & "." & LpName & ".IGain"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDD").Value = Equipment & "." & LpName & ".DGain"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDDB").Value = Equipment & "." & LpName & ".DeadBand"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDCM").Value = Equipment & "." & LpName & ".CtrlMode"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDTotal").Value = Equipment & "." & LpName & ".Total"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPL").Value = Equipment & "." & LpName & ".SPLowLim"
+                    dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPH").Value = Equipment & "." & LpName & ".SPHighLim"
+                    dgvLoops.Rows(iLp).Cells("Unused1").Value = Equipment & "." & LpName & ".Primary"
+                End If
 
                 ' Only an alias ending in "_", as left by FillLoopsGrid, is rebuilt: loop TIC1 on
                 ' "Ctl_3" gets the alias "TIC1_3".
@@ -1266,15 +1281,17 @@ Public Class frmAsgnEq
                         rec.OPCServerTagPV = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDPV").Value)
                         rec.OPCServerTagSP = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDSP").Value)
                         rec.OPCServerTagUNITS = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDUNITS").Value)
-                        rec.OPCServerTagProp = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDP").Value)
-                        rec.OPCServerTagIntegral = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDI").Value)
-                        rec.OpcServerTagDerivative = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDD").Value)
-                        rec.OPCServerTagDeadBand = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDDB").Value)
-                        rec.OPCServerTagControlMode = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDCM").Value)
-                        rec.OPCServerTagTotalizer = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDTotal").Value)
-                        rec.OPCServerTagSPL = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPL").Value)
-                        rec.OPCServerTagSPH = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPH").Value)
-                        rec.Unused1 = CStr(dgvLoops.Rows(iLp).Cells("Unused1").Value)
+                        If mbHasNewColumns Then
+                            rec.OPCServerTagProp = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDP").Value)
+                            rec.OPCServerTagIntegral = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDI").Value)
+                            rec.OpcServerTagDerivative = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDD").Value)
+                            rec.OPCServerTagDeadBand = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDDB").Value)
+                            rec.OPCServerTagControlMode = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDCM").Value)
+                            rec.OPCServerTagTotalizer = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDTotal").Value)
+                            rec.OPCServerTagSPL = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPL").Value)
+                            rec.OPCServerTagSPH = CStr(dgvLoops.Rows(iLp).Cells("OPCServerTagIDSPH").Value)
+                            rec.Unused1 = CStr(dgvLoops.Rows(iLp).Cells("Unused1").Value)
+                        End If
                         rec.InActive = CBool(dgvLoops.Rows(iLp).Cells("InActive").Value)
                         ' A null InitialSetpoint is left unset on the record rather than converted
                         ' from DBNull.
