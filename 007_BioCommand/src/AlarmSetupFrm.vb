@@ -848,10 +848,13 @@ Public Class AlarmSetupFrm
         MyPoint = Me.PointToScreen(MyPoint)
         Dim myGraphics As Graphics = Me.CreateGraphics()
         Dim s As Size = New Size(Me.ClientSize.Width, Me.ClientSize.Height)
+        If memImage IsNot Nothing Then memImage.Dispose()
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, myGraphics)
+        myGraphics.Dispose()
         Dim memoryGraphics As Graphics = Graphics.FromImage(memImage)
         ' This copies screen pixels, so anything covering the client area is captured too.
         memoryGraphics.CopyFromScreen(MyPoint.X, MyPoint.Y, 0, 0, s)
+        memoryGraphics.Dispose()
         My.Computer.Clipboard.SetImage(memImage)
 
     End Sub
@@ -864,8 +867,10 @@ Public Class AlarmSetupFrm
         ' The capture is taken before the print dialog opens, so the dialog does not appear in the
         ' image.
         memImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, myGraphics)
+        myGraphics.Dispose()
         Dim memoryGraphics As Graphics = Graphics.FromImage(memImage)
         memoryGraphics.CopyFromScreen(MyPoint.X, MyPoint.Y, 0, 0, theSize)
+        memoryGraphics.Dispose()
 
         PD = New Printing.PrintDocument
         PPD = New PrintDialog
@@ -875,6 +880,7 @@ Public Class AlarmSetupFrm
             PD.Print()
         End If
         PD.Dispose()
+        memImage.Dispose()
 
     End Sub
 
