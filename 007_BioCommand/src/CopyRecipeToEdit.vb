@@ -485,9 +485,7 @@ Public Class CopyRecipeToEdit
     End Property
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' New folders are created under the node last clicked in the folder tree. selectedNode is
-        ' Nothing until the first click.
-        MainForm.CreateNewFolder(selectedNode, TreeViewFolder)
+        MainForm.CreateNewFolder(TreeViewFolder.SelectedNode, TreeViewFolder)
     End Sub
 
     Private Sub TreeViewFolder_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TreeViewFolder.MouseUp
