@@ -24,6 +24,8 @@ Public Class BatchTests
     Private ReadOnly mDone As New HashSet(Of Form)
     ''' <summary>The answer to message boxes.</summary>
     Private mReply As DialogResult = DialogResult.OK
+    ''' <summary>The value typed into the change dialog: a number is confirmed with OK, other text closes the dialog as its close box does.</summary>
+    Private msValue As String = "42"
 
     ''' <summary>The recipe: Bioreactor_1 with loops Temp (initial set point 33) and pH, and an alarm on Temp that shuts pH down.</summary>
     Public Sub New()
@@ -94,8 +96,8 @@ Public Class BatchTests
                 oNew.TreeViewRecipe.SelectedNode = Find(oNew.TreeViewRecipe.Nodes, Function(n) n.Text = msRecipe)
                 oButton = oNew.ButtonStartBatch
             ElseIf TypeOf oForm Is BioCommand.ChangeSetpoint Then
-                DirectCast(oForm, BioCommand.ChangeSetpoint).TextBoxSP.Text = "42"
-                oButton = DirectCast(oForm, BioCommand.ChangeSetpoint).OK_Button
+                DirectCast(oForm, BioCommand.ChangeSetpoint).TextBoxSP.Text = msValue
+                If IsNumeric(msValue) Then oButton = DirectCast(oForm, BioCommand.ChangeSetpoint).OK_Button Else oForm.Close()
             ElseIf TypeOf oForm Is BioCommand.CopyBatchAsRecipe Then
                 Dim oCopy As BioCommand.CopyBatchAsRecipe = oForm
                 oCopy.TextBoxRecipeName.Text = msCopy
@@ -206,6 +208,15 @@ Public Class BatchTests
         Raise(oBatch.BSummaryFrm.dgvSummary, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(2, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
         WaitFor(Function() CSng(mController.Get(0, "SP")) = 42)
         WaitFor(Function() CSng(oBatch.currentstatusDT.Rows(0)("SP")) = 42)
+    End Sub
+
+    <Fact>
+    Public Sub SetpointDialogClosedOnTextThatIsNoNumberChangesNothing()
+        Dim oBatch As Batches = NewBatch(Start())
+        WaitFor(Function() CSng(mController.Get(0, "SP")) = 33)
+        msValue = "abc"
+        Raise(oBatch.BSummaryFrm.dgvSummary, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(2, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        Assert.Equal(33.0F, CSng(mController.Get(0, "SP")))
     End Sub
 
     <Fact>
