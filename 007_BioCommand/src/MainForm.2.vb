@@ -157,10 +157,10 @@ Partial Public Class MainForm
                                         decval = decval + 1
                                         Dim SynopticViewName As String = LocRM.GetString("StrSynoptic") & CStr(decval)
                                         Dim index As Integer = 0
-                                        ' If that name is already stored, the suffix is bumped
+                                        ' If that name is already stored or open, the suffix is bumped
                                         ' until it is free. decval itself is not changed, so the
                                         ' constructor still gets 5 even when the name ends in 6.
-                                        While dt.Select("SynopticViewName = '" & SynopticViewName & "'").Length > 0
+                                        While dt.Select("SynopticViewName = '" & SynopticViewName & "'").Length > 0 OrElse (bDict(batchName).synopticViewDict IsNot Nothing AndAlso bDict(batchName).synopticViewDict.ContainsKey(SynopticViewName))
                                             index = index + 1
                                             SynopticViewName = LocRM.GetString("StrSynoptic") & CStr(decval + index)
                                         End While
@@ -243,7 +243,7 @@ Partial Public Class MainForm
                                         decval = decval + 1
                                         Dim TrendName As String = "Trend" & CStr(decval)
                                         Dim index As Integer = 0
-                                        While dt.Select("TrendViewName = '" & TrendName & "'").Length > 0
+                                        While dt.Select("TrendViewName = '" & TrendName & "'").Length > 0 OrElse (bDict(batchName).trendViewDict IsNot Nothing AndAlso bDict(batchName).trendViewDict.ContainsKey(TrendName))
                                             index = index + 1
                                             TrendName = "Trend" & CStr(decval + index)
                                         End While
@@ -319,7 +319,7 @@ Partial Public Class MainForm
                                         Dim ProgramViewName As String = LocRM.GetString("StrProgram") & CStr(decval)
                                         Dim index As Integer = 0
 
-                                        While dt.Select("ProgramViewName = '" & ProgramViewName & "'").Length > 0
+                                        While dt.Select("ProgramViewName = '" & ProgramViewName & "'").Length > 0 OrElse (bDict(batchName).ProgramViewDict IsNot Nothing AndAlso bDict(batchName).ProgramViewDict.ContainsKey(ProgramViewName))
                                             index = index + 1
                                             ProgramViewName = LocRM.GetString("StrProgram") & CStr(decval + index)
                                         End While
