@@ -59,7 +59,7 @@ Public Class UserAccounts
 
     Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            If GetGroupMembers("BioCommand Administrator") <> 0 Then
+            If GetGroupMembers(LocRM.GetString("StrBioCommandAdministrator")) <> 0 Then
                 Me.Close()
             Else
                 MsgBox("Please create atleast one user in the group 'BioCommand Administrator', you will not be able to axis the system with out administrator account", , "BioCommand Security")
@@ -179,7 +179,7 @@ Public Class UserAccounts
         Try
             ' Closing is refused while the count is zero. GetGroupMembers also returns zero when
             ' the lookup fails.
-            If GetGroupMembers("BioCommand Administrator") <> 0 Then
+            If GetGroupMembers(LocRM.GetString("StrBioCommandAdministrator")) <> 0 Then
                 Me.Close()
             Else
                 MsgBox("Please create atleast one user in the group 'BioCommand Administrator', you will not be able to axis the system with out administrator account", , "BioCommand Security")
