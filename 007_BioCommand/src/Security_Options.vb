@@ -19,6 +19,7 @@ Public Class Security_Options
     Public Sub New(ByVal errorLog As QuavovexEventLogger.QUAVOVEXEventLogger, ByVal culture As System.Globalization.CultureInfo, ByVal gbl As GlobalVar)
         Try
             System.Threading.Thread.CurrentThread.CurrentUICulture = culture
+            LogOffTime = New String() {5, 10, 15, 30, 60, 90, 120, LocRM.GetString("StrNever")}
             InitializeComponent()
             errorLogger = errorLog
             glbs = gbl
