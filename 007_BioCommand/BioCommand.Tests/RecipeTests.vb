@@ -183,6 +183,17 @@ Public Class RecipeTests
     End Sub
 
     <Fact>
+    Public Sub SecondNewViewOpenedWhileTheFirstIsOpenGetsANameOfItsOwn()
+        For Each sView As String In {"Trend", "Synoptic", "Program"}
+            Click(Node(msRecipe, sView, "New " & sView))
+            Click(Node(msRecipe, sView, "New " & sView))
+            Assert.Equal({"frm" & sView, "frm" & sView}, Windows())
+            Assert.Equal({sView & "1", sView & "2"}, Node(msRecipe, sView).Nodes.Cast(Of TreeNode)().Skip(1).Select(Function(n) n.Text))
+            CloseWindows()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CopiedRecipeCarriesLoopsViewsAndAlarmsWithNewIDs()
         Dim dSource As Decimal = RecipeID(msRecipe)
         mDb.AddDb(New Equipment With {.EquipmentName = "Bioreactor_1", .OPCServerName = "NBS.R320TCPModbus.1", .RecipeID = dSource}, "RecipeDatabase", "Equipment")
