@@ -245,6 +245,28 @@ Public Class RecipeTests
     End Sub
 
     <Fact>
+    Public Sub NestedFoldersListedBeforeTheirParentsAreAllInTheTree()
+        For i As Integer = 1 To 4
+            mDb.AddDb(New Folder With {.Name = msFolder, .Description = msFolder, .ParentFolderID = RootFolderID(), .IsBatch = True}, "RecipeDatabase", "Folder")
+        Next
+        ' Moved so that each folder's parent has a higher ID: the two deepest wait for parents that are placed after them.
+        Dim dt As New DataTable
+        mDb.GetDb(dt, "RecipeDatabase", "Folder")
+        Dim oMine() As DataRow = dt.Select("Name = '" & msFolder & "'", "FolderID ASC")
+        For i As Integer = 0 To 2
+            oMine(i)("ParentFolderID") = oMine(i + 1)("FolderID")
+        Next
+        mDb.UpdateDb(dt, "RecipeDatabase", "Folder")
+        mMain.RecipeExplorerAdd()
+
+        Dim oFolders() As TreeNode = mMain.TreeViewRecipe.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) All(n)).Where(Function(n) n.Text = msFolder).ToArray()
+        Assert.Equal(4, oFolders.Length)
+        For i As Integer = 0 To 2
+            Assert.Equal(oMine(i + 1)("FolderID").ToString, oFolders.Single(Function(n) n.Tag = oMine(i)("FolderID").ToString).Parent.Tag)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub DeletedRecipeLeavesTheExplorer()
         Click(Node(msRecipe), MouseButtons.Right)
         mMain.DeleteToolStripMenuItem.PerformClick()
