@@ -315,7 +315,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
             string eftString = null;
             // Until a start time is loaded, a tick fetches it instead of showing a time, and the
             // label stays hidden for that tick.
-            if (startTimeDatalog.Date.ToString() != "1/1/0001 12:00:00 AM" & startTimeDatalog.Date.ToString() != null)
+            if (startTimeDatalog.Date != DateTime.MinValue & startTimeDatalog.Date.ToString() != null)
             {
                 if (BatchRunning == false)
                 {
