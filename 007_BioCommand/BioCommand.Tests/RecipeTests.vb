@@ -183,6 +183,17 @@ Public Class RecipeTests
     End Sub
 
     <Fact>
+    Public Sub SecondNewViewOpenedWhileTheFirstIsOpenGetsANameOfItsOwn()
+        For Each sView As String In {"Trend", "Synoptic", "Program"}
+            Click(Node(msRecipe, sView, "New " & sView))
+            Click(Node(msRecipe, sView, "New " & sView))
+            Assert.Equal({"frm" & sView, "frm" & sView}, Windows())
+            Assert.Equal({sView & "1", sView & "2"}, Node(msRecipe, sView).Nodes.Cast(Of TreeNode)().Skip(1).Select(Function(n) n.Text))
+            CloseWindows()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CopiedRecipeCarriesLoopsViewsAndAlarmsWithNewIDs()
         Dim dSource As Decimal = RecipeID(msRecipe)
         mDb.AddDb(New Equipment With {.EquipmentName = "Bioreactor_1", .OPCServerName = "NBS.R320TCPModbus.1", .RecipeID = dSource}, "RecipeDatabase", "Equipment")
@@ -231,6 +242,28 @@ Public Class RecipeTests
         Assert.Equal(CDec(oFolder.Tag), CDec(mMain.GetRecipeID(msRecipe)(0)("FolderID")))
         mMain.RecipeExplorerAdd()
         Assert.Equal(msFolder, Node(msRecipe).Parent.Text)
+    End Sub
+
+    <Fact>
+    Public Sub NestedFoldersListedBeforeTheirParentsAreAllInTheTree()
+        For i As Integer = 1 To 4
+            mDb.AddDb(New Folder With {.Name = msFolder, .Description = msFolder, .ParentFolderID = RootFolderID(), .IsBatch = True}, "RecipeDatabase", "Folder")
+        Next
+        ' Moved so that each folder's parent has a higher ID: the two deepest wait for parents that are placed after them.
+        Dim dt As New DataTable
+        mDb.GetDb(dt, "RecipeDatabase", "Folder")
+        Dim oMine() As DataRow = dt.Select("Name = '" & msFolder & "'", "FolderID ASC")
+        For i As Integer = 0 To 2
+            oMine(i)("ParentFolderID") = oMine(i + 1)("FolderID")
+        Next
+        mDb.UpdateDb(dt, "RecipeDatabase", "Folder")
+        mMain.RecipeExplorerAdd()
+
+        Dim oFolders() As TreeNode = mMain.TreeViewRecipe.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) All(n)).Where(Function(n) n.Text = msFolder).ToArray()
+        Assert.Equal(4, oFolders.Length)
+        For i As Integer = 0 To 2
+            Assert.Equal(oMine(i + 1)("FolderID").ToString, oFolders.Single(Function(n) n.Tag = oMine(i)("FolderID").ToString).Parent.Tag)
+        Next
     End Sub
 
     <Fact>
