@@ -1,6 +1,6 @@
 // Stand-in for a bioreactor controller on Modbus TCP (a device): six named loops (PV, SP, output,
 // mode, control mode, units, gains, dead band, totalizer, set point limits, shutdown) and an
-// operator panel lock, served at 127.0.0.1 with the register map of 008's TCPModbus.clsRegMap.
+// operator panel lock, served at 127.0.0.1 with the register map of NSPlugin's TCPModbus.clsRegMap.
 // A loop under control moves its PV toward its SP.
 using System;
 using System.IO;

@@ -1,6 +1,6 @@
 // Stand-in for the OPC DA client library OPCDA.NET (namespaces OPCDA.NET, OPCDA, OPC and
-// OPC.Common): the members 011 SelLoops calls (server list, connect, status, browse tree) and the
-// synchronous read and write by item ID that the batch data logger (005) needs. Served by the
+// OPC.Common): the members SelLoops calls (server list, connect, status, browse tree) and the
+// synchronous read and write by item ID that the batch data logger (BCDataLogger) needs. Served by the
 // in-process server host (ServerHost.cs).
 using System;
 using System.Collections.Generic;

@@ -1,7 +1,7 @@
 // Stand-in for the OPC DA client library OPCDA.NET: the part that a COM server process would do.
 // There is no COM here, so the one server this machine has, the project's own TCP Modbus server
 // (ProgID below), runs in-process: the first client starts it the way the native server host
-// does (001's AppWrapper: mciInit → NSPlugin.AppPlugin → CreateServerItems), the last one to
+// does (CrtImplementationDetails' AppWrapper: mciInit → NSPlugin.AppPlugin → CreateServerItems), the last one to
 // disconnect shuts it down. Its address space is the toolkit's item table (Module1's cache).
 using System;
 

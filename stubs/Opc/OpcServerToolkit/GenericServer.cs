@@ -1,5 +1,5 @@
 // Stand-in for the OPC DA server toolkit's managed API: GenericServer (the server's item table),
-// DeviceItemValue, OPCAccess, OPCQuality and PropertyDef, as 008 NSPlugin calls them. There is no
+// DeviceItemValue, OPCAccess, OPCQuality and PropertyDef, as NSPlugin calls them. There is no
 // native server: the table lives here and the OPC client stand-in (stubs/Opc/OpcDaNet) serves it.
 using System;
 using System.Collections.Generic;

@@ -1,5 +1,5 @@
 // Stand-in for the native OPC DA server that hosts the plug-in (its item cache CopcClientCache,
-// its string class COpcString, the VARIANT struct, and the Module1 globals that 001's glue calls).
+// its string class COpcString, the VARIANT struct, and the Module1 globals that CrtImplementationDetails' glue calls).
 // The server's part is done in-process by the OPC client stand-in (stubs/Opc/OpcDaNet).
 using System;
 using System.Collections.Generic;
