@@ -94,7 +94,7 @@ Public Class frmAsgnEq
             msNoItems = rm.GetString("strNoItems")
 
         Catch ex As Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.LocalizeForm - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.LocalizeForm - " & _
                 ex.ToString)
         End Try
     End Sub
@@ -126,10 +126,10 @@ Public Class frmAsgnEq
 
             'If we get here, the we didn't find the specified recipe
             MsgBox("Could Not find the specified recipe")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Could not find specied recipe")
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Could not find specied recipe")
             Return 0
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.GetRecipeID - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.GetRecipeID - " & _
                     ex.ToString)
             Return 0
         End Try
@@ -154,7 +154,7 @@ Public Class frmAsgnEq
             Next
 
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.GetRecipeInUse - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.GetRecipeInUse - " & _
                     ex.ToString)
             Return False
         End Try
@@ -183,7 +183,7 @@ Public Class frmAsgnEq
                         tblmain = ShowOnlyHdwLoops(tblmain)
                         .DataSource = tblmain
                     Catch ex As System.Exception
-                        If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.RefreshloopsGrid set datasource - " & _
+                        If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.RefreshloopsGrid set datasource - " & _
                                ex.ToString)
                     End Try
 
@@ -241,7 +241,7 @@ Public Class frmAsgnEq
                         .Columns("Equipment").ReadOnly = True
                     Catch ex As System.Exception
                         MsgBox(ex.ToString)
-                        If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.RefreshloopsGrid set columns - " & _
+                        If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.RefreshloopsGrid set columns - " & _
                                ex.ToString)
                     End Try
                     Dim oGridRow As DataGridViewRow
@@ -263,7 +263,7 @@ Public Class frmAsgnEq
                                 oGridRow.Cells("AliasName").Style.BackColor = Color.Pink
                             End If
                         Catch ex As System.Exception
-                            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.RefreshloopsGrid mark rows - " & _
+                            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.RefreshloopsGrid mark rows - " & _
                                ex.ToString)
                         End Try
                     Next
@@ -296,7 +296,7 @@ Public Class frmAsgnEq
             ' return the filtered table
             Return FilteredTbl
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.ShowOnlyhdwLoops - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.ShowOnlyhdwLoops - " & _
                ex.ToString)
             Return Nothing
         End Try
@@ -360,7 +360,7 @@ Public Class frmAsgnEq
                 oNode.Nodes.Add(msNoItems)
             Next i
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseServers - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseServers - " & _
                ex.ToString)
         End Try
         Me.Cursor = Cursors.Arrow
@@ -400,7 +400,7 @@ Public Class frmAsgnEq
                         oNode.Nodes.Add(msNoItems)
                     Next i
                 Catch Excep As System.Exception
-                    If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.tvOPC_AfterExpand network servers - " & _
+                    If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.tvOPC_AfterExpand network servers - " & _
                        Excep.ToString)
                 End Try
 
@@ -465,7 +465,7 @@ Public Class frmAsgnEq
                 moDragNode = Nothing
             End If
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.tvOPCMouseDown - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.tvOPCMouseDown - " & _
                ex.ToString)
             Servername = ""
         End Try
@@ -503,7 +503,7 @@ Public Class frmAsgnEq
                 IsQUAVOVEXServer = False
             End If
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.IsQUAVOVEXServer - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.IsQUAVOVEXServer - " & _
                ex.ToString)
             Return False
         End Try
@@ -525,7 +525,7 @@ Public Class frmAsgnEq
                 moOPC = Nothing
             End If
         Catch ex As Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer disconnecting - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseOPCServer disconnecting - " & _
                ex.ToString)
         End Try
 
@@ -537,7 +537,7 @@ Public Class frmAsgnEq
             If OPC.HRESULTS.Failed(ValResult) Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("Error " & ValResult.ToString & " at connection to server.", , "QUAVOVEX OPC Browser")
-                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer - " & _
+                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseOPCServer - " & _
                ValResult.ToString)
                 moOPC = Nothing
                 Exit Sub
@@ -545,7 +545,7 @@ Public Class frmAsgnEq
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox(ex.Message, , "QUAVOVEX OPC Browser")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer connecting - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseOPCServer connecting - " & _
                ex.ToString)
             moOPC = Nothing
             Exit Sub
@@ -555,7 +555,7 @@ Public Class frmAsgnEq
         If OPC.HRESULTS.Failed(ValResult) Then
             Me.Cursor = Cursors.Arrow
             MsgBox("Error " & ValResult.ToString & " at GetStatus.", , "QUAVOVEX OPC Browser")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer get status - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseOPCServer get status - " & _
                ValResult.ToString)
             Try
                 moOPC.Disconnect()
@@ -576,14 +576,14 @@ Public Class frmAsgnEq
             If OPC.HRESULTS.Failed(ValResult) Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("Error " & ValResult.ToString & " at browsing the server.", , "QUAVOVEX OPC Browser")
-                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer refresh tree - " & _
+                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseOPCServer refresh tree - " & _
                ValResult.ToString)
                 Exit Sub
             End If
 
             If Not moItemTree.Root Is Nothing Then Node.Nodes.AddRange(moItemTree.Root())
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseOPCServer refresh tree - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseOPCServer refresh tree - " & _
                ex.ToString)
         End Try
 
@@ -605,7 +605,7 @@ Public Class frmAsgnEq
                 moOPC = Nothing
             End If
         Catch ex As Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseNetServer disconnecting - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseNetServer disconnecting - " & _
                ex.ToString)
         End Try
 
@@ -617,7 +617,7 @@ Public Class frmAsgnEq
             If OPC.HRESULTS.Failed(ValResult) Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("Error " & ValResult.ToString & " at connection to server.", , "QUAVOVEX net OPC Browser")
-                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseNetServer - " & _
+                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseNetServer - " & _
                ValResult.ToString)
                 moOPC = Nothing
                 Exit Sub
@@ -625,7 +625,7 @@ Public Class frmAsgnEq
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox(ex.Message, , "QUAVOVEX net OPC Browser")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseNetServer connecting - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseNetServer connecting - " & _
                ex.ToString)
             moOPC = Nothing
             Exit Sub
@@ -635,7 +635,7 @@ Public Class frmAsgnEq
         If OPC.HRESULTS.Failed(ValResult) Then
             Me.Cursor = Cursors.Arrow
             MsgBox("Error " & ValResult.ToString & " at GetStatus.", , "QUAVOVEX net OPC Browser")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseNetServer get status - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseNetServer get status - " & _
                ValResult.ToString)
             moOPC = Nothing
             Exit Sub
@@ -650,14 +650,14 @@ Public Class frmAsgnEq
             If OPC.HRESULTS.Failed(ValResult) Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("Error " & ValResult.ToString & " at browsing the server.", , "QUAVOVEX net OPC Browser")
-                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseNetServer refresh tree - " & _
+                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseNetServer refresh tree - " & _
                ValResult.ToString)
                 Exit Sub
             End If
 
             If Not moItemTree.Root Is Nothing Then Node.Nodes.AddRange(moItemTree.Root())
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseNetServer refresh tree - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseNetServer refresh tree - " & _
                ex.ToString)
         End Try
 
@@ -680,7 +680,7 @@ Public Class frmAsgnEq
                 moOPC = Nothing
             End If
         Catch ex As Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseQUAVOVEXServer disconnecting - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseQUAVOVEXServer disconnecting - " & _
                ex.ToString)
         End Try
 
@@ -692,7 +692,7 @@ Public Class frmAsgnEq
             If OPC.HRESULTS.Failed(ValResult) Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("Error " & ValResult.ToString & " at connection to server.", , "QUAVOVEX OPC Browser")
-                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseQUAVOVEXServer connecting - " & _
+                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseQUAVOVEXServer connecting - " & _
                ValResult.ToString)
                 moOPC = Nothing
                 Exit Sub
@@ -700,7 +700,7 @@ Public Class frmAsgnEq
         Catch ex As Exception
             Me.Cursor = Cursors.Arrow
             MsgBox(ex.Message, , "QUAVOVEX OPC Browser")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseQUAVOVEXServer connecting - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseQUAVOVEXServer connecting - " & _
                ex.ToString)
             moOPC = Nothing
             Exit Sub
@@ -710,7 +710,7 @@ Public Class frmAsgnEq
         If OPC.HRESULTS.Failed(ValResult) Then
             Me.Cursor = Cursors.Arrow
             MsgBox("Error " & ValResult.ToString & " at GetStatus.", , "QUAVOVEX OPC Browser")
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseQUAVOVEXServer get status - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseQUAVOVEXServer get status - " & _
                ValResult.ToString)
             moOPC = Nothing
             Exit Sub
@@ -725,7 +725,7 @@ Public Class frmAsgnEq
             If OPC.HRESULTS.Failed(ValResult) Then
                 Me.Cursor = Cursors.Arrow
                 MsgBox("Error " & ValResult.ToString & " at browsing the server.", , "QUAVOVEX OPC Browser")
-                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseQUAVOVEXServer refresh tree - " & _
+                If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseQUAVOVEXServer refresh tree - " & _
                ValResult.ToString)
                 Exit Sub
             End If
@@ -749,7 +749,7 @@ Public Class frmAsgnEq
             End If
 
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.BrowseQUAVOVEXServer refresh tree - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.BrowseQUAVOVEXServer refresh tree - " & _
                ex.ToString)
         End Try
         Me.Cursor = Cursors.Arrow
@@ -795,7 +795,7 @@ Public Class frmAsgnEq
 
             Return sServer
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.GetServerFromFullPath - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.GetServerFromFullPath - " & _
                ex.ToString)
             Return ""
         End Try
@@ -982,7 +982,7 @@ Public Class frmAsgnEq
 
             Return sNode
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.GetItemFromFullPath - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.GetItemFromFullPath - " & _
                   ex.ToString)
             Return ""
         End Try
@@ -1028,7 +1028,7 @@ Public Class frmAsgnEq
             ' If we get here, there was some problem getting/adding to the database
             Return -1
         Catch ex As System.Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmSelLoop.AddEquipToTable - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmSelLoop.AddEquipToTable - " & _
                 ex.ToString)
             Return -1
         End Try
@@ -1084,7 +1084,7 @@ Public Class frmAsgnEq
                 e.Effect = DragDropEffects.Copy
             End If
         Catch ex As Exception
-            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(2, 1, "Error in frmAsgnEq.DragEnterHandler - " & _
+            If Not (moErrLog Is Nothing) Then moErrLog.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "Error in frmAsgnEq.DragEnterHandler - " & _
                     ex.ToString)
         End Try
     End Sub
