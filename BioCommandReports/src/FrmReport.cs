@@ -362,7 +362,7 @@ namespace BioCommandReports
                 string SQLStatement;
                 // A 1/1/1753 end time means no end was chosen, so only the lower bound applies.
                 // Both bounds are exclusive.
-                if (dataLog.UserEndTime == new DateTime(1753, 1, 1))
+                if (dataLog.UserEndTime == SettingsFrm.NullDate)
                     SQLStatement = " Select [Datetime],AliasName,[Proportional],[Integral],[Derivative],[DeadBand],[Totalizer] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
                 else
                     SQLStatement = " Select [Datetime],AliasName,[Proportional],[Integral],[Derivative],[DeadBand],[Totalizer] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime < '" + dataLog.UserEndTime.ToString () + "' and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
@@ -404,7 +404,7 @@ namespace BioCommandReports
                 string SQLStatement;
                 // Same sentinel rule as in DisplayAllLoopParameter: a 1753 end time means no upper
                 // bound.
-                if (dataLog.UserEndTime == new DateTime(1753, 1, 1))
+                if (dataLog.UserEndTime == SettingsFrm.NullDate)
                     SQLStatement = " Select [Datetime],AliasName,[Setpoint],[PV],[Output],[Mode],[Units] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
                 else
                     SQLStatement = " Select [Datetime],AliasName,[Setpoint],[PV],[Output],[Mode],[Units] From DataLog, Loops Where DataLog.LoopID = Loops.LoopID and DataLog.Datetime < '" + dataLog.UserEndTime.ToString () + "' and DataLog.Datetime > '" + dataLog.UserStartTime.ToString () + "'";
@@ -537,7 +537,7 @@ namespace BioCommandReports
                 if (textEndTime != null)
                 {
                     // An end time equal to the 1753 sentinel means the batch has not ended.
-                    if (batchStatus.Rows[0][2].Equals(new DateTime(1753, 1, 1)))                    
+                    if (batchStatus.Rows[0][2].Equals(SettingsFrm.NullDate))                    
                         textEndTime.Text = "Batch Running";
                     else
                         textEndTime.Text = Convert.ToString(batchStatus.Rows[0][2]);

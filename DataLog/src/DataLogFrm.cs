@@ -132,7 +132,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
 
             if (!extraColumnsPresent)
             {
-                if (UserEndTime == new DateTime(1753, 1, 1))  //if UserEndtime has not been chnaged and is still set to nulldate, don't use time filter
+                if (UserEndTime == SettingsFrm.NullDate)  //if UserEndtime has not been chnaged and is still set to nulldate, don't use time filter
                 {
                     strSql = " Select Loops.AliasName,DataLog.Setpoint,DataLog.PV,DataLog.Output,DataLog.Mode,DataLog.Units,DataLog.DateTime from DataLog,Loops where Loops.LoopID = DataLog.LoopID and DataLog.Datetime > '" + UserStartTime.ToString() + "'";
                 }
@@ -143,7 +143,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
             }
             else
             {
-                if (UserEndTime == new DateTime(1753, 1, 1))  //if UserEndtime has not been chnaged and is still set to nulldate, don't use time filter
+                if (UserEndTime == SettingsFrm.NullDate)  //if UserEndtime has not been chnaged and is still set to nulldate, don't use time filter
                 {
                     strSql = " Select Loops.AliasName,DataLog.Setpoint,DataLog.PV,DataLog.Output,DataLog.Mode,DataLog.Units,DataLog.Proportional,DataLog.Integral,DataLog.Derivative,DataLog.Deadband,DataLog.Totalizer,DataLog.DateTime from DataLog,Loops where Loops.LoopID = DataLog.LoopID and DataLog.Datetime > '" + UserStartTime.ToString() + "'";
                 }
@@ -378,7 +378,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
             DataTable loopsDT = new DataTable();
             DataTable dataLogDTtemp = new DataTable();
             string strSql;
-            if (UserEndTime == new DateTime(1753, 1, 1))  //if UserEndtime has not been chnaged and is still set to nulldate, don't use time filter
+            if (UserEndTime == SettingsFrm.NullDate)  //if UserEndtime has not been chnaged and is still set to nulldate, don't use time filter
             {
 
 

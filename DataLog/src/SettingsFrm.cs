@@ -12,7 +12,7 @@ namespace DataLog;
 /// </summary>
 public class SettingsFrm : Form
 {
-    static readonly DateTime NullDate = new DateTime(1753, 1, 1);
+    public static readonly DateTime NullDate = new DateTime(1753, 1, 1);
     readonly DataLogFrm dataLog;
     readonly NbsEventLogger.NBSEventLogger errorLogger;
     readonly DateTimePicker dtpStart = new DateTimePicker();
