@@ -11,7 +11,7 @@ Public Class Security_Options
     ''' <summary>
     ''' The numbers are minutes; the last entry is the localized "Never" text.
     ''' </summary>
-    Dim LogOffTime As String() = New String() {5, 10, 15, 30, 60, 90, 120, LocRM.GetString("StrNever")}
+    Dim LogOffTime As String()
     Dim db As DatabaseSetup
     Dim dt As New DataTable
     Dim glbs As GlobalVar

@@ -17,7 +17,7 @@ Public Class UserAccounts
     ''' The selected text is used directly as the local group name, so these resource strings must
     ''' match group names on this machine.
     ''' </summary>
-    Dim accessLevels() As String = {LocRM.GetString("StrBioCommandAdministrator"), LocRM.GetString("StrBioCommandSupervisor"), LocRM.GetString("StrBioCommandOperator")}
+    Dim accessLevels() As String
     Dim LogOffTime() As String = {5, 10, 15, 30, 60, 90, 120, LocRM.GetString("StrNever")}
     Dim db As DbSetup.DatabaseSetup   'database object holds connection
     Dim dt As New DataTable   'datatable holds information from database
