@@ -14,7 +14,6 @@ Partial Public Class frmProgram
 #Region " Program Members"
 
   Private _globalVariables As GlobalVar
-  Private _copySucceeded As Boolean
 
 
   ' Print Members
@@ -172,7 +171,7 @@ Partial Public Class frmProgram
 
 #Region " Copy, Cut, and Paste"
 
-  Private Sub CopyToClipboard()
+  Private Function CopyToClipboard() As Boolean
     Try
       Dim ctrl As ProgControl
       Dim link As clsLink
@@ -208,19 +207,17 @@ Partial Public Class frmProgram
         If link.Selected Then str &= SerializeLink(link, intXAdj, intYAdj) & delim
       Next
       Clipboard.SetText(str)
-      _copySucceeded = True
+      Return True
     Catch ex As Exception
-      _copySucceeded = False
-      ' Copy errors are only logged, while paste errors are shown to the user.
+      ' Copy errors are only logged and return False, while paste errors are shown to the user.
       If moErrLog IsNot Nothing Then moErrLog.LogEvent(LogType.Errors, LogTargets.Database, "Error in frmProgram.CopyToClipBoard - " & ex.ToString)
     End Try
-  End Sub
+  End Function
 
   Private Sub CutToClipboard()
     ' The selection is copied before it is deleted. If copying fails, the error is only logged and
     ' the selection is kept.
-    CopyToClipboard()
-    If Not _copySucceeded Then Exit Sub
+    If Not CopyToClipboard() Then Exit Sub
     DeleteSelectedControls()
     DeleteSelectedLinks()
   End Sub
