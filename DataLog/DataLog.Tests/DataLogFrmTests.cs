@@ -130,6 +130,9 @@ namespace DataLog.Tests
                 Assert.Equal("1.500", form.DatalogDisplayEFT(T0.AddSeconds(5400)));
                 form.timeFrmt = DataLogFrm.TimeFormat.HHMMSS;
                 Assert.Equal("25:01:05", form.DatalogDisplayEFT(T0.AddHours(25).AddSeconds(65)));
+                bool parsed = true;
+                Assert.Equal(T0, form.DatalogDisplayCalendar("1:30", DataLogFrm.TimeFormat.HHMMSS, ref parsed));
+                Assert.False(parsed);
             }
         }
     }

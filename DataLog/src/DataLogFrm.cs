@@ -723,7 +723,7 @@ public partial class DataLogFrm : System.Windows.Forms.Form
     /// startTimeEFT: "1.5" as DecimalHRS and "1:30:00" as HHMMSS both give startTimeEFT plus 1 h 30
     /// min.
     /// </summary>
-    public DateTime DatalogDisplayCalendar(string Timevalue, TimeFormat timeFmt, bool success)
+    public DateTime DatalogDisplayCalendar(string Timevalue, TimeFormat timeFmt, ref bool success)
     {
         DateTime dt = startTimeEFT;
         try
