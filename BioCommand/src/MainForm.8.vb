@@ -53,6 +53,9 @@ Partial Public Class MainForm
             ' MdiParent has to be set before Show so the summary opens as a child of this form.
             bDict.Item(batchName).BSummaryFrm.MdiParent = Me
             bDict.Item(batchName).BSummaryFrm.Show()
+            If (gbls.BioCommandType = GlobalVariables.GlobalVar.Type.BioCommandRO) And (gbls.SecurityEnabled = True) Then
+                bDict.Item(batchName).BSummaryFrm.ReadOnlyMode = True
+            End If
             bDict.Item(batchName).AlarmCheck = New AlarmCheck(Me, batchName, bDict.Item(batchName).currentstatusDT,
                                                               bDict.Item(batchName).CurrentAlarmDT, errorLogger, culture, gbls)
             AddHandler bDict.Item(batchName).AlarmCheck.ParentNotify, AddressOf Me.Parentnotify_alarmCheck
