@@ -204,6 +204,7 @@ Public Class LoginForm1
             Finally
                 Me.Cursor = Cursors.Default
             End Try
+            Me.DialogResult = DialogResult.OK
             Me.Close()
         Catch ex As Exception
             errorLogger.LogEvent(QuavovexEventLogger.QUAVOVEXEventLogger.LogType.Error, QuavovexEventLogger.QUAVOVEXEventLogger.LogTargets.File, "LoginForm1.OK_Click -  " & ex.ToString)

@@ -514,11 +514,11 @@ Partial Public Class MainForm
         Dim logEntry As DbSetup.EventLog
         Try
             If Unlock = True Then
-                ' The login dialog is modal. The entry below is written only after it closes, and
-                ' it takes gbls.UserName as it stands at that point.
+                ' The login dialog is modal. The entry below is written only after a successful
+                ' logon closes it, and it takes gbls.UserName as it stands at that point.
                 Using lfLogin As New LoginForm1(errorLogger, culture, True)
                     lfLogin.StartPosition = FormStartPosition.CenterParent
-                    lfLogin.ShowDialog()
+                    If lfLogin.ShowDialog() <> DialogResult.OK Then Exit Sub
                 End Using
             End If
             logEntry = New DbSetup.EventLog
