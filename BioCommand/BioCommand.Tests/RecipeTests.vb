@@ -326,6 +326,15 @@ Public Class RecipeTests
     End Sub
 
     <Fact>
+    Public Sub RecipeLoopsReloadedIntoAnOpenAlarmSetupCanBeChosen()
+        Dim oSetup As BioCommand.AlarmSetupFrm = OpenAlarmSetup()
+        oSetup.RefreshAlarmSetup = True   ' as the Loops window's change reloads them
+        EnterAlarm(oSetup, "DO")
+        oSetup.ButtonSaveandclose.PerformClick()
+        Assert.Equal({"DO"}, AlarmLoops())
+    End Sub
+
+    <Fact>
     Public Sub AlarmRowDeletedFromItsRowHeaderMenuStaysDeleted()
         Dim oSetup As BioCommand.AlarmSetupFrm = OpenAlarmSetup()
         EnterAlarm(oSetup, "pH")

@@ -253,13 +253,14 @@ Public Class AlarmSetupFrm
         End Get
         Set(ByVal value)
             Try
-                ' Only True reloads the tables. noNoneLoopsDT gets the loops without NONE, and
-                ' loopsDT gets them with a NONE row whose LoopID is DBNull.
+                ' Only True reloads the tables, from the recipe database for a recipe as in Load.
+                ' noNoneLoopsDT gets the loops without NONE, and loopsDT gets them with a NONE row
+                ' whose LoopID is DBNull.
                 If value = True Then
                     noNoneLoopsDT.Clear()
-                    db.GetDb(False, noNoneLoopsDT, databaseName, "Loops")
+                    If databaseType = "Recipe" Then db.GetDb(recipeID, noNoneLoopsDT, "RecipeDatabase", "Loops") Else db.GetDb(False, noNoneLoopsDT, databaseName, "Loops")
                     loopsDT.Clear()
-                    db.GetDb(False, loopsDT, databaseName, "Loops")
+                    If databaseType = "Recipe" Then db.GetDb(recipeID, loopsDT, "RecipeDatabase", "Loops") Else db.GetDb(False, loopsDT, databaseName, "Loops")
                     Dim DR As DataRow = loopsDT.NewRow
                     DR("LoopID") = System.DBNull.Value
                     DR("AliasName") = "NONE"
