@@ -38,7 +38,7 @@ Public Class RecipeTests
         Dim dt As New DataTable
         mDb.GetDb(dt, "RecipeDatabase", "Recipe")
         Dim oMine() As DataRow = dt.Select("RecipeName IN ('" & msRecipe & "','" & msCopy & "') OR Description = 'Recipe Deleted' AND Owner = 'tester'")
-        For Each sTable As String In {"Equipment", "Loops", "Alarm", "Trend", "Synoptic", "Program"}
+        For Each sTable As String In {"Equipment", "Loops", "Alarm", "Trend", "Synoptic", "Program", "Email"}
             Dim dtView As New DataTable
             mDb.GetDb(dtView, "RecipeDatabase", sTable)
             For Each oView As DataRow In dtView.Rows
@@ -264,6 +264,23 @@ Public Class RecipeTests
         For i As Integer = 0 To 2
             Assert.Equal(oMine(i + 1)("FolderID").ToString, oFolders.Single(Function(n) n.Tag = oMine(i)("FolderID").ToString).Parent.Tag)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub EMailSetupOfARecipeInUseListsEachAddressAndClearChangesNothing()
+        mDb.AddDb(New Email With {.EmailFrom = "bc@example.com", .EmailTo = "a@example.com;;b@example.com;", .SMTPServer = "127.0.0.1", .UserName = "bc",
+            .Password = "pw", .RecipeID = RecipeID(msRecipe)}, "RecipeDatabase", "Email")
+        Dim dt As New DataTable
+        mDb.GetDb(dt, "RecipeDatabase", "Recipe")
+        dt.Select("RecipeName = '" & msRecipe & "'")(0)("UsedInBatch") = True
+        mDb.UpdateDb(dt, "RecipeDatabase", "Recipe")
+        Using oSetup As New BioCommand.frmEMailSetup(msRecipe, "Recipe", mLog)   ' as Alarm Setup's E-Mail button opens it
+            oSetup.Show()
+            Application.DoEvents()
+            Assert.Equal({"a@example.com", "b@example.com"}, oSetup.lstToAddr.Items.Cast(Of String)())
+            oSetup.btnClear.PerformClick()
+            Assert.Equal("a@example.com;;b@example.com;", Rows(msRecipe, "Email").Single()("EmailTo"))
+        End Using
     End Sub
 
     <Fact>

@@ -67,6 +67,7 @@ Public Class frmEMailSetup
                 txtPort.ReadOnly = True
                 Me.Text = Me.Text & " - (ReadOnly)"
                 ButtonClose.Enabled = False
+                btnClear.Enabled = False
             End If
             Try
                 arEMail = New ArrayList
@@ -110,14 +111,16 @@ Public Class frmEMailSetup
             txtPW.Text = EMailObj.Password
             sTemp = EMailObj.EmailTo
             ' Peels one address off the front at each ";". "a;b;" adds "a", then "b", then stops
-            ' when the remainder is empty. A final piece without ";" is added whole, and the loop
-            ' ends because InStr returned 0.
+            ' when the remainder is empty. An empty piece, as in "a;;b;", is skipped. A final piece
+            ' without ";" is added whole, and the loop ends because InStr returned 0.
             While iCounter > 0
                 If Not (sTemp = "") Then
                     iCounter = InStr(sTemp, ";")
                     If iCounter > 1 Then
                         lstToAddr.Items.Add(Strings.Left(sTemp, iCounter - 1))
                         sTemp = Strings.Right(sTemp, Len(sTemp) - iCounter)
+                    ElseIf iCounter = 1 Then
+                        sTemp = Strings.Right(sTemp, Len(sTemp) - 1)
                     Else
                         lstToAddr.Items.Add(sTemp)
                     End If
