@@ -461,6 +461,10 @@ Public Class CopyRecipeToEdit
 
         Catch ex As Exception
             errorLogger.LogEvent(Exception, FileOnly, "CopyRecipeToEdit.CopyRecipe -  " + ex.ToString)
+            MsgBox("The recipe could not be copied", , "Copy Recipe")
+            ' Save waits for a name that the Leave check finds free again, so the recipe row
+            ' already written is not saved a second time under the same name.
+            ButtonSave.Enabled = False
         End Try
     End Sub
 
