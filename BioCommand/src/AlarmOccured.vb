@@ -108,10 +108,13 @@ Public Class AlarmOccured
             If gbls.BioCommandType = GlobalVar.Type.Enterprise And gbls.SecurityEnabled = True Then
                 aLog.AcknowledgeBy = gbls.UserName
             End If
-            db.AddDb(aLog, dbName, "AlarmLog")
+            Dim sqlInfo As SqlInformation = db.AddDb(aLog, dbName, "AlarmLog")
             aLog.AcknowledgeBy = Nothing
+            If sqlInfo.SqlError <> SqlInformation.SqlExceptionType.NoError Then Throw New Exception(sqlInfo.ExceptionMessage)
         Catch ex As Exception
             errorLogger.LogEvent(LogType.SystemError, LogTargets.MsgboxandFile, "AlarmCheck.AlarmAckLog -  " + ex.ToString)
+            ' The caller keeps the pop-up open and the sound on when the entry was not written.
+            Throw
         End Try
     End Sub
 
