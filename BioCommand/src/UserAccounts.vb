@@ -177,8 +177,8 @@ Public Class UserAccounts
 
     Private Sub ButtonClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClose.Click
         Try
-            ' Closing is refused while the count is zero. GetGroupMembers also returns zero when
-            ' the lookup fails.
+            ' Closing is refused while the count is zero. A failed lookup (-1) lets the dialog
+            ' close instead of holding it open for good, e.g. when the group is absent.
             If GetGroupMembers(LocRM.GetString("StrBioCommandAdministrator")) <> 0 Then
                 Me.Close()
             Else
@@ -191,8 +191,8 @@ Public Class UserAccounts
     End Sub
 
     ''' <summary>
-    ''' Counts the members of a local group. It returns 0 when the group has no members or when any
-    ''' error is caught.
+    ''' Counts the members of a local group. It returns 0 when the group has no members and -1 when
+    ''' any error is caught.
     ''' </summary>
     Public Function GetGroupMembers(ByVal strGroup As String) As Integer
         Dim collectionOfMembers As New StringCollection
@@ -217,6 +217,7 @@ Public Class UserAccounts
             End Using
         Catch ex As Exception
             errorLogger.LogEvent(LogType.ERROR_MESSAGE, LogTargets.LOG_BOTH, "UserAccounts.GetGroupMembers -  " & ex.ToString)
+            memberCount = -1
         End Try
         Return memberCount
     End Function
