@@ -902,10 +902,10 @@ Public Class frmAsgnEq
                     And Microsoft.VisualBasic.Right(LpName, 6) <> ".Units" And Microsoft.VisualBasic.Right(LpName, 5) <> ".Mode" Then
                 For i = 0 To .RowCount - 1
                     ' Rows match by containment, not equality: the first row in grid order whose
-                    ' loop name occurs anywhere in the item tag is taken. For example, row TIC1
-                    ' also matches TIC10.PV.
+                    ' loop name occurs in the item tag followed by a dot, a backslash or the tag's
+                    ' end is taken. For example, row TIC1 matches Dev_TIC1.PV but not TIC10.PV.
                     If .Rows(i).Cells("LoopName").Value <> "" _
-                            And InStr(LpName, .Rows(i).Cells("LoopName").Value) > 0 _
+                            And InStr(Replace(LpName, "\", ".") & ".", .Rows(i).Cells("LoopName").Value & ".") > 0 _
                             And .Rows(i).Cells("Equipment").Value = Nothing Then
                         .Rows(i).Cells("OPCServer").Value = Server
                         .Rows(i).Cells("Equipment").Value = Equipment
@@ -932,7 +932,7 @@ Public Class frmAsgnEq
             Else
                 For i = 0 To .RowCount - 1
                     Dim sGridLpName As String = .Rows(i).Cells("LoopName").Value
-                    If InStr(LpName, sGridLpName) > 0 And .Rows(i).Cells("Equipment").Value = Equipment _
+                    If InStr(Replace(LpName, "\", ".") & ".", sGridLpName & ".") > 0 And .Rows(i).Cells("Equipment").Value = Equipment _
                             And .Rows(i).Cells("OPCServer").Value = Server Then
                         If Microsoft.VisualBasic.Right(LpName, 3) = ".SP" Then
                             .Rows(i).Cells("OPCServerTagIDSP").Value = Equipment & "." & LpName

@@ -1041,11 +1041,11 @@ Public Class frmAsgnEq
 
     ''' <summary>
     ''' Maps one third-party tag. A tag not ending in .SP, .OU, .Units or .Mode is treated as the
-    ''' PV. It goes to the first unassigned row whose loop name occurs within the tag: tag
-    ''' "FIC101.PV" on equipment "Dev" sets PV to "Dev.FIC101.PV" and clears the other four tags. A
-    ''' .SP, .OU, .Units or .Mode tag fills its column only on a row already assigned to the same
-    ''' equipment and server. The PV item must therefore be assigned first; otherwise nothing
-    ''' changes.
+    ''' PV. It goes to the first unassigned row whose loop name occurs within the tag followed by a
+    ''' dot, a backslash or the tag's end, so row FIC10 does not take "FIC101.PV": tag "FIC101.PV"
+    ''' on equipment "Dev" sets PV to "Dev.FIC101.PV" and clears the other four tags. A .SP, .OU,
+    ''' .Units or .Mode tag fills its column only on a row already assigned to the same equipment
+    ''' and server. The PV item must therefore be assigned first; otherwise nothing changes.
     ''' </summary>
     Private Sub Change3PEquipment(ByVal Server As String, ByVal LpName As String, ByVal Equipment As String, ByVal EqID As Integer)
         If Strings.Right(LpName, 3) <> ".SP" And Strings.Right(LpName, 3) <> ".OU" And _
@@ -1053,7 +1053,7 @@ Public Class frmAsgnEq
             Dim iLp As Integer
             For iLp = 0 To dgvLoops.RowCount - 1
                 If dgvLoops.Rows(iLp).Cells("LoopName").Value <> "" And _
-                        InStr(LpName, CStr(dgvLoops.Rows(iLp).Cells("LoopName").Value)) > 0 And _
+                        InStr(Replace(LpName, "\", ".") & ".", CStr(dgvLoops.Rows(iLp).Cells("LoopName").Value) & ".") > 0 And _
                         dgvLoops.Rows(iLp).Cells("Equipment").Value = Nothing Then
                     dgvLoops.Rows(iLp).Cells("OPCServer").Value = Server
                     dgvLoops.Rows(iLp).Cells("Equipment").Value = Equipment
@@ -1083,7 +1083,7 @@ Public Class frmAsgnEq
                 Dim sName As String = CStr(dgvLoops.Rows(iLp).Cells("LoopName").Value)
                 ' Requiring the same equipment and server ties this tag to the row that its PV
                 ' item assigned.
-                If InStr(LpName, sName) > 0 And _
+                If InStr(Replace(LpName, "\", ".") & ".", sName & ".") > 0 And _
                     dgvLoops.Rows(iLp).Cells("Equipment").Value = Equipment And _
                         dgvLoops.Rows(iLp).Cells("OPCServer").Value = Server Then
                     If Strings.Right(LpName, 3) = ".SP" Then
