@@ -39,8 +39,8 @@ Public Class ControllerFixture
         Return sName
     End Function
 
-    ''' <summary>A new recipe whose loops TEMP and pH sit on equipment Bioreactor_9 of another server.</summary>
-    Public Function NewRecipe(ByVal InUse As Boolean) As Decimal
+    ''' <summary>A new recipe whose loops, TEMP and pH unless named, sit on equipment Bioreactor_9 of another server.</summary>
+    Public Function NewRecipe(ByVal InUse As Boolean, Optional ByVal LoopNames() As String = Nothing) As Decimal
         Dim sName As String = "SelRecipe" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim arRecipes As New ArrayList, dtEq As New DataTable
         Db.AddDb(New Recipe With {.RecipeName = sName, .Description = "", .Owner = "tester", .DateTime = Date.Now, .UsedInBatch = InUse}, "RecipeDatabase", "Recipe")
@@ -48,7 +48,7 @@ Public Class ControllerFixture
         Dim dID As Decimal = arRecipes.Cast(Of Recipe)().Single(Function(r) r.RecipeName = sName).RecipeID
         Db.AddDb(New Equipment With {.EquipmentName = "Bioreactor_9", .OPCServerName = "Old.Server.1", .Description = "NBS Controller", .RecipeID = dID}, "RecipeDatabase", "Equipment")
         Db.GetDb(dID, dtEq, "RecipeDatabase", "Equipment")
-        For Each sLoop As String In {"TEMP", "pH"}
+        For Each sLoop As String In If(LoopNames, {"TEMP", "pH"})
             Db.AddDb(New Loops With {.LoopName = sLoop, .AliasName = sLoop & "_9", .EquipmentID = dtEq.Rows(0)("EquipmentID"), .RecipeID = dID,
                                      .OPCServerTagPV = "Bioreactor_9." & sLoop & ".PV"}, "RecipeDatabase", "Loops")
         Next
@@ -331,6 +331,27 @@ Public Class SelLoopsTests
 
         Assert.Equal(oAt, oBounds.Location)
         Assert.True(New Rectangle(Point.Empty, oClient).Contains(oBounds))
+    End Sub
+
+    <Fact>
+    Public Sub AThirdPartyItemGoesToItsOwnLoopNotToAnEarlierLoopWhoseNameItContains()
+        ' Loop TEM comes first in the grid; TEMP's PV is double-clicked on a server that is not on the controller list.
+        Dim dID As Decimal = mo.NewRecipe(False, {"TEM", "TEMP"})
+        Dim oDlg As New frmAsgnEq(mo.RecipeName(dID), "Recipe", mo.Log)
+        IO.File.WriteAllText(mo.ListFile, "")
+        Try
+            oDlg.Show()
+            Press(oDlg.tvOPC, Child(Child(ExpandServer(oDlg.tvOPC), "TEMP"), "PV"))
+            Raise(oDlg.tvOPC, "OnDoubleClick", EventArgs.Empty)
+            oDlg.Close()
+        Finally
+            IO.File.WriteAllText(mo.ListFile, ControllerFixture.Server & vbCrLf)
+        End Try
+
+        Dim dtLoops As New DataTable
+        mo.Db.GetDb(dID, dtLoops, "RecipeDatabase", "Loops")
+        Assert.Equal("Bioreactor_9.TEM.PV", dtLoops.Rows(0)("OPCServerTagIDPV"))
+        Assert.StartsWith("Bioreactor_1.TEMP", CStr(dtLoops.Rows(1)("OPCServerTagIDPV")))
     End Sub
 
     <Fact>
