@@ -364,7 +364,7 @@ Public Class frmSearch
                 Count = 0
                 ' The controller being edited is excluded by its DevID, so it never conflicts with
                 ' itself.
-                For j = 0 To 15
+                For j = 0 To 31
                     'count existing controllers on the port            'ignore our own settings
                     If QUAVOVEXCfg.Devices(j).DevID <> "none" And QUAVOVEXCfg.Devices(j).DevID <> mCtrlr.DevID Then
                         ' controllers on cmb port?
@@ -453,7 +453,7 @@ Public Class frmSearch
             End If
 
             ' Check for duplicate IDs
-            For j As Integer = 0 To 15
+            For j As Integer = 0 To 31
                 ' IDs must be unique per port, not globally; the edited controller's own slot is
                 ' skipped.
                 If QUAVOVEXCfg.Devices(j).DevID <> "none" And QUAVOVEXCfg.Devices(j).DevID <> mCtrlr.DevID Then
