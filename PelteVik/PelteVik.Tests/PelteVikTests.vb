@@ -119,6 +119,18 @@ Public Class PelteVikTests
         Return cb.Items.Cast(Of String)().ToArray()
     End Function
 
+    ''' <summary>Answers Yes (or OK) to every message box until disposed.</summary>
+    Private Shared Function AnswerMessageBoxes() As Timer
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso Not TypeOf x Is frmMain AndAlso Not TypeOf x Is frmSearch).ToList()
+                                    f.DialogResult = DialogResult.Yes
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
     <Fact>
     Public Sub Search_adds_the_controllers_found_on_a_serial_port_with_their_loops()
         SerialControllers("MOD|1|Temp,pH,NoLp3,DO|BIOFLO 3000 REV K2 B310CTRL|",
@@ -146,6 +158,38 @@ Public Class PelteVikTests
                            Dim c As clsCtrlConfig = QUAVOVEXCfg.GetControllerByName("Reactor7")
                            Assert.Equal({"Active", "127.0.0.1", "TCPMOD", CStr(TCPModbusSrv.DefaultPort)}, {c.Status, c.Port, c.Protocol, c.Option1})
                            Assert.Equal({"TEMP", "pH", "DO", "AGIT", "PUMP1", "GASFLO"}, Loops(m.cmbDev1Loops))
+                       End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Add_wizard_refuses_another_protocol_and_a_taken_ID_on_a_port_whose_controller_is_in_a_slot_above_15()
+        ' 16 controllers on COM9 fill slots 0 to 15, so the search puts Controller 1M in slot 16
+        File.WriteAllText(QUAVOVEXCfg.MODCFGFILE, "<DEVICE_TABLE>" & String.Concat(Enumerable.Range(1, 16).Select(Function(i) _
+            "<DEVICELIST><item key=""" & i & """ value=""Dev" & i & """/></DEVICELIST><Dev" & i & "><item key=""name"" value=""C" & i & """/><item key=""port"" value=""COM9""/></Dev" & i & ">")) & "</DEVICE_TABLE>")
+        SerialControllers("MOD|1|Temp|BIOFLO 3000 REV K2 B310CTRL|")
+        Using AnswerMessageBoxes()
+            RunProgram(Sub(m)
+                           Search(m, Function(s) s.optModbus, 1)
+                           Assert.Same(QUAVOVEXCfg.Devices(16), QUAVOVEXCfg.GetControllerByName("Controller 1M"))
+                           m.lstDevices.SelectedIndex = 1
+                           m.cmdRmv.PerformClick()
+                           WhenShown(Of frmSearch)(Sub(s)
+                                                       Do While s.Timer1.Enabled
+                                                           Application.DoEvents()
+                                                       Loop
+                                                       s.cmbPort.SelectedItem = mPort
+                                                       s.optAfs_Add.Checked = True
+                                                       s.btnSearch.PerformClick()
+                                                       Assert.Equal(3, s.TabControl.SelectedIndex) ' still on the port page
+                                                       s.optModbus_Add.Checked = True
+                                                       s.btnSearch.PerformClick()
+                                                       s.txtID.Text = "1"
+                                                       s.btnSearch.PerformClick()
+                                                       Assert.Equal(4, s.TabControl.SelectedIndex) ' still on the ID page
+                                                       s.Close()
+                                                   End Sub)
+                           m.cmdAdd.PerformClick()
                        End Sub)
         End Using
     End Sub
