@@ -897,6 +897,8 @@ Public Class frmAsgnEq
     ''' </summary>
     Private Sub Change3PEquipment(ByVal Server As String, ByVal LpName As String, ByVal Equipment As String, ByVal EqID As Integer)
         Dim i As Integer
+        ' The tag with "\" read as "." and a closing dot, so a loop name matches only where a dot follows it.
+        Dim sTagParts As String = Replace(LpName, "\", ".") & "."
         With dgvLoops
             If Microsoft.VisualBasic.Right(LpName, 3) <> ".SP" And Microsoft.VisualBasic.Right(LpName, 3) <> ".OU" _
                     And Microsoft.VisualBasic.Right(LpName, 6) <> ".Units" And Microsoft.VisualBasic.Right(LpName, 5) <> ".Mode" Then
@@ -905,7 +907,7 @@ Public Class frmAsgnEq
                     ' loop name occurs in the item tag followed by a dot, a backslash or the tag's
                     ' end is taken. For example, row TIC1 matches Dev_TIC1.PV but not TIC10.PV.
                     If .Rows(i).Cells("LoopName").Value <> "" _
-                            And InStr(Replace(LpName, "\", ".") & ".", .Rows(i).Cells("LoopName").Value & ".") > 0 _
+                            And InStr(sTagParts, .Rows(i).Cells("LoopName").Value & ".") > 0 _
                             And .Rows(i).Cells("Equipment").Value = Nothing Then
                         .Rows(i).Cells("OPCServer").Value = Server
                         .Rows(i).Cells("Equipment").Value = Equipment
@@ -932,7 +934,7 @@ Public Class frmAsgnEq
             Else
                 For i = 0 To .RowCount - 1
                     Dim sGridLpName As String = .Rows(i).Cells("LoopName").Value
-                    If InStr(Replace(LpName, "\", ".") & ".", sGridLpName & ".") > 0 And .Rows(i).Cells("Equipment").Value = Equipment _
+                    If InStr(sTagParts, sGridLpName & ".") > 0 And .Rows(i).Cells("Equipment").Value = Equipment _
                             And .Rows(i).Cells("OPCServer").Value = Server Then
                         If Microsoft.VisualBasic.Right(LpName, 3) = ".SP" Then
                             .Rows(i).Cells("OPCServerTagIDSP").Value = Equipment & "." & LpName

@@ -1048,12 +1048,14 @@ Public Class frmAsgnEq
     ''' and server. The PV item must therefore be assigned first; otherwise nothing changes.
     ''' </summary>
     Private Sub Change3PEquipment(ByVal Server As String, ByVal LpName As String, ByVal Equipment As String, ByVal EqID As Integer)
+        ' The tag with "\" read as "." and a closing dot, so a loop name matches only where a dot follows it.
+        Dim sTagParts As String = Replace(LpName, "\", ".") & "."
         If Strings.Right(LpName, 3) <> ".SP" And Strings.Right(LpName, 3) <> ".OU" And _
                 Strings.Right(LpName, 6) <> ".Units" And Strings.Right(LpName, 5) <> ".Mode" Then
             Dim iLp As Integer
             For iLp = 0 To dgvLoops.RowCount - 1
                 If dgvLoops.Rows(iLp).Cells("LoopName").Value <> "" And _
-                        InStr(Replace(LpName, "\", ".") & ".", CStr(dgvLoops.Rows(iLp).Cells("LoopName").Value) & ".") > 0 And _
+                        InStr(sTagParts, CStr(dgvLoops.Rows(iLp).Cells("LoopName").Value) & ".") > 0 And _
                         dgvLoops.Rows(iLp).Cells("Equipment").Value = Nothing Then
                     dgvLoops.Rows(iLp).Cells("OPCServer").Value = Server
                     dgvLoops.Rows(iLp).Cells("Equipment").Value = Equipment
@@ -1083,7 +1085,7 @@ Public Class frmAsgnEq
                 Dim sName As String = CStr(dgvLoops.Rows(iLp).Cells("LoopName").Value)
                 ' Requiring the same equipment and server ties this tag to the row that its PV
                 ' item assigned.
-                If InStr(Replace(LpName, "\", ".") & ".", sName & ".") > 0 And _
+                If InStr(sTagParts, sName & ".") > 0 And _
                     dgvLoops.Rows(iLp).Cells("Equipment").Value = Equipment And _
                         dgvLoops.Rows(iLp).Cells("OPCServer").Value = Server Then
                     If Strings.Right(LpName, 3) = ".SP" Then
